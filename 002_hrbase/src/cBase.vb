@@ -156,6 +156,7 @@ Public Class cBase
         cnn = New SqlConnection(connstring)
         If dsCache IsNot Nothing Then dsCache.Clear() : dsCache = Nothing
         dsCache = New DataSet
+        AlreadyLoadCollectID.Clear()
         da = New SqlDataAdapter
 
         '结构集

@@ -256,7 +256,7 @@ Public Class dbTreeView
     ''' The members are set before DataSource because the DataSource setter may fill the tree at
     ''' once.
     ''' </summary>
-    Public Sub Init(ByVal dispmember As String, ByVal valuemember As String, ByVal datasource As DataView, ByVal rootText As String, ByVal hasChild As Boolean, Optional ByVal fillNow As Boolean = True)
+    Public Sub Init(ByVal dispmember As String, ByVal valuemember As String, ByVal datasource As DataView, Optional ByVal rootText As String = "", Optional ByVal hasChild As Boolean = False, Optional ByVal fillNow As Boolean = True)
         Me.ValueMember = valuemember
         Me.DisplayMember = dispmember
         Me.rootText = rootText

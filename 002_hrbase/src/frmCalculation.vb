@@ -459,7 +459,7 @@ Public Class frmCalculation
 
 
     Private Sub cbKeepTreeLevel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbKeepTreeLevel.SelectedIndexChanged
-        If Me.tvGroupbyItem(True) Is Nothing Then Exit Sub
+        If Me.tvGroupbyItem.DataSource(True) Is Nothing Then Exit Sub
 
         Dim selindex As Integer = cbKeepTreeLevel.SelectedIndex
 

@@ -541,10 +541,10 @@ err_:
         RemoveNodeWhenMenuClick(EditType.myDTPicker, mnuDate)
     End Sub
     Private Sub mnuNumeric_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNumeric.Click
-        RemoveNodeWhenMenuClick(CStr(EditType.Value) & "," & CStr(EditType.Money), mnuNumeric)
+        RemoveNodeWhenMenuClick(CStr(EditType.IntegerTextBox) & "," & CStr(EditType.NumericTextBox), mnuNumeric)
     End Sub
     Private Sub mnuString_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuString.Click
-        RemoveNodeWhenMenuClick(CStr(EditType.Text) & "," & CStr(EditType.Varchar) & "," & CStr(EditType.CodeItem), mnuString)
+        RemoveNodeWhenMenuClick(CStr(EditType.StringTextBox) & "," & CStr(EditType.MemoTextBox) & "," & CStr(EditType.myComboBox), mnuString)
     End Sub
     Private Sub RemoveNodeWhenMenuClick(ByVal eType As Object, ByVal menu As MenuItem)
         If tvStructItem.Tag = eType Then Exit Sub

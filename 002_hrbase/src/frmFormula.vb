@@ -19,7 +19,7 @@ Partial Public Class frmFormula
         InitializeComponent()
 
         Dim dv As DataView = cBase.GetDataset("select * from formulas", CommandType.Text).Tables(0).DefaultView
-        tvFunction.Init_myTreeNode(FormulaTypeList, dv, "fname;body", "collect", "returntype", , "fmemo", vbCrLf, True)
+        tvFunction.Init_myTreeNode(FormulaTypeList, dv, "fname;body", "collect", "returntype", "", "fmemo", vbCrLf, True)
         ' Whether this tree is visible also decides whether a function double-click inserts at the
         ' caret or wraps the whole formula.
         tvStructItem.Visible = showfields

@@ -92,10 +92,10 @@ Public Class frmRelate
             Exit Sub
         End If
 
-        strRelativeFld = Left(Me.tvRight.SelectedNode.Text, 5)
+        strRelativeFld = Strings.Left(Me.tvRight.SelectedNode.Text, 5)
         strFromTable = GetStructItemTableName(strRelativeFld)
 
-        strLocalFld = Left(Me.tvLeft.SelectedNode.Text, 5)
+        strLocalFld = Strings.Left(Me.tvLeft.SelectedNode.Text, 5)
         strToTable = GetStructItemTableName(strLocalFld)
         Dim triggername As String
         triggername = strFromTable & "_" & strRelativeFld & "_update_" & strLocalFld

@@ -447,10 +447,10 @@ ErrHandler:
         ClearDsXml()
         e.Button.Pushed = True
         ' The two buttons are told apart by ImageIndex.
-        If e.Button.ImageIndex = MyImage.单视图 Then
+        If e.Button.ImageIndex = IMG_SINGLEFORM Then
             ToolBar1.Buttons(1).Pushed = False
             IsSingleView = True
-        ElseIf e.Button.ImageIndex = MyImage.多视图 Then
+        ElseIf e.Button.ImageIndex = IMG_MULTIFORM Then
             ToolBar1.Buttons(0).Pushed = False
             IsSingleView = False
         End If

@@ -19,6 +19,11 @@ Public Module mdlConst
         BlobFile = 12
     End Enum
 
+    '测试窗体的图片、文档框所显示的记录
+    Public Enum TableType
+        tt_Self = 1
+    End Enum
+
     Public Enum SysDefineTable
         CodeCollectTable = -1
         CodeCollectField = -2

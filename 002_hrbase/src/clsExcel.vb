@@ -1,0 +1,82 @@
+''' <summary>
+''' 导出到 Excel，或在 Excel 中显示统计图形。每个方法都在工作线程中运行，所以构造函数
+''' 先把要写的标题和数据复制下来，错误也由这里自己报告。
+''' </summary>
+Public Class clsExcel
+    Private mTable As DataTable
+    Private mFileName As String
+
+    ''' <summary>
+    ''' The grid's visible columns, under their captions, in the order shown; code fields as
+    ''' their names.
+    ''' </summary>
+    Public Sub New(ByVal ds As DataSet, ByVal grid As DataGrid, ByVal fileName As String)
+        mFileName = fileName
+        mTable = New DataTable
+        Dim dv As DataView = CType(grid.DataSource, DataView)
+        Dim ts As DataGridTableStyle = grid.TableStyles(dv.Table.TableName)
+        Dim cols As New ArrayList
+        For Each cs As DataGridColumnStyle In ts.GridColumnStyles
+            If cs.Width > 0 Then
+                cols.Add(cs)
+                mTable.Columns.Add(cs.HeaderText, GetType(Object))
+            End If
+        Next
+        For Each drv As DataRowView In dv
+            Dim r As DataRow = mTable.NewRow
+            For i As Integer = 0 To cols.Count - 1
+                Dim cs As DataGridColumnStyle = CType(cols(i), DataGridColumnStyle)
+                Dim v As Object = drv(cs.MappingName)
+                If TypeOf cs Is DataGridTreeViewBoxColumn AndAlso Not IsDBNull(v) Then v = cBase.GetCodeName(CInt(v), "name")
+                r(i) = v
+            Next
+            mTable.Rows.Add(r)
+        Next
+    End Sub
+
+    Public Sub New(ByVal dt As DataTable)
+        mTable = dt.Copy
+    End Sub
+
+    Private Function WriteSheet() As Object
+        Dim xl As Object = CreateObject("Excel.Application")
+        Dim ws As Object = xl.Workbooks.Add().Worksheets(1)
+        For c As Integer = 0 To mTable.Columns.Count - 1
+            ws.Cells(1, c + 1).Value = mTable.Columns(c).ColumnName
+        Next
+        For r As Integer = 0 To mTable.Rows.Count - 1
+            For c As Integer = 0 To mTable.Columns.Count - 1
+                ws.Cells(r + 2, c + 1).Value = mTable.Rows(r)(c)
+            Next
+        Next
+        Return xl
+    End Function
+
+    Public Sub Export2Excel()
+        Try
+            Dim xl As Object = WriteSheet()
+            xl.ActiveWorkbook.SaveAs(mFileName)
+            xl.Quit()
+        Catch ex As Exception
+            MsgBox("导出失败：" & ex.Message, MsgBoxStyle.Exclamation)
+        End Try
+    End Sub
+
+    Public Sub Export2Excel_SingleTable()
+        Try
+            WriteSheet().Visible = True
+        Catch ex As Exception
+            MsgBox("导出失败：" & ex.Message, MsgBoxStyle.Exclamation)
+        End Try
+    End Sub
+
+    Public Sub DisplayChart()
+        Try
+            Dim xl As Object = WriteSheet()
+            xl.ActiveWorkbook.Charts.Add()
+            xl.Visible = True
+        Catch ex As Exception
+            MsgBox("显示图形失败：" & ex.Message, MsgBoxStyle.Exclamation)
+        End Try
+    End Sub
+End Class
