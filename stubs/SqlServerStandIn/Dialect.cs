@@ -1,0 +1,419 @@
+// T-SQL to SQLite translation, data definition and the catalog of the SQL Server stand-in.
+using System.Globalization;
+using System.Text;
+using Microsoft.Data.Sqlite;
+
+namespace SqlServerStandIn;
+
+sealed partial class Engine
+{
+    static readonly Dictionary<string, string> Funcs = new(StringComparer.OrdinalIgnoreCase)
+    {
+        ["len"] = "tsql_len", ["left"] = "tsql_left", ["right"] = "tsql_right", ["getdate"] = "tsql_getdate",
+        ["isnull"] = "ifnull", ["substring"] = "substr", ["charindex"] = "tsql_charindex", ["newid"] = "tsql_newid",
+        ["is_srvrolemember"] = "tsql_srvrole", ["datalength"] = "length", ["year"] = "tsql_year", ["month"] = "tsql_month",
+        ["day"] = "tsql_day", ["str"] = "tsql_str",
+    };
+
+    /// <summary>
+    /// Rewrites the tokens of one statement for SQLite and lists the variables it reads.
+    /// </summary>
+    string Translate(List<Token> t, Frame f, out HashSet<string> vars)
+    {
+        vars = new HashSet<string>();
+        var sb = new StringBuilder();
+        var closeExtra = new Stack<int>();   // paren depths that close an object_id lookup
+        int depth = 0;
+        string limit = null;
+        Token prevTok = null;
+        void Emit(string s, bool tight = false)
+        {
+            if (sb.Length > 0 && !tight && sb[^1] != '.' && sb[^1] != '(') sb.Append(' ');
+            sb.Append(s);
+        }
+        for (int i = 0; i < t.Count; i++)
+        {
+            var k = t[i];
+            var next = i + 1 < t.Count ? t[i + 1] : null;
+            if ((k.Is("dbo") || (k.Kind == TK.Bracket && k.Name.Equals("dbo", StringComparison.OrdinalIgnoreCase))) && next != null && next.IsOp(".")) { i++; prevTok = k; continue; }
+            switch (k.Kind)
+            {
+                case TK.Str:
+                    Emit("'" + k.StrValue.Replace("'", "''") + "'");
+                    break;
+                case TK.Global:
+                    var g = k.Text.ToLowerInvariant();
+                    if (g == "@@identity" || g == "@@rowcount") { var v = g == "@@identity" ? "@__identity" : "@__rowcount"; vars.Add(v); Emit(v); }
+                    else if (g == "@@servername") Emit("'standin'");
+                    else Emit("0");
+                    break;
+                case TK.Var:
+                    vars.Add(k.Text.ToLowerInvariant());
+                    Emit(k.Text.ToLowerInvariant());
+                    break;
+                case TK.Op:
+                    if (k.Text == "(") { depth++; Emit("(", prevTok != null && (prevTok.Kind == TK.Word)); }
+                    else if (k.Text == ")")
+                    {
+                        sb.Append(')');
+                        if (closeExtra.Count > 0 && closeExtra.Peek() == depth) { closeExtra.Pop(); sb.Append(')'); }
+                        depth--;
+                    }
+                    else if (k.Text == "+" && ((prevTok != null && prevTok.Kind == TK.Str) || (next != null && next.Kind == TK.Str))) Emit("||");
+                    else if (k.Text == "." || k.Text == ",") sb.Append(k.Text);
+                    else Emit(k.Text);
+                    break;
+                case TK.Word:
+                    if (next != null && next.IsOp("("))
+                    {
+                        if (k.Is("update") && i + 3 < t.Count && t[i + 3].IsOp(")"))
+                        { Emit("tsql_updated('" + t[i + 2].Name.Replace("'", "''") + "')"); i += 3; prevTok = t[i]; continue; }
+                        if (k.Is("object_id"))
+                        { Emit("(select id from __objects where name="); depth++; sb.Append('('); closeExtra.Push(depth); i++; prevTok = t[i]; continue; }
+                        if (Funcs.TryGetValue(k.Text, out var fn)) { Emit(fn); prevTok = k; continue; }
+                    }
+                    if (k.Is("insert") && next != null && !next.Is("into")) { Emit("insert into"); break; }
+                    if (k.Is("delete") && next != null && !next.Is("from")) { Emit("delete from"); break; }
+                    if (k.Is("top") && next != null && next.Kind == TK.Num && depth == 0) { limit = next.Text; i++; prevTok = next; continue; }
+                    if (k.Is("top") && next != null && next.IsOp("(") && depth == 0 && i + 3 < t.Count) { limit = t[i + 2].Text; i += 3; prevTok = t[i]; continue; }
+                    Emit(k.Text);
+                    break;
+                default:
+                    Emit(k.Kind == TK.Quoted ? "[" + k.Name + "]" : k.Text);
+                    break;
+            }
+            prevTok = k;
+        }
+        if (limit != null) sb.Append(" limit ").Append(limit);
+        return sb.ToString();
+    }
+
+    Frame trigFrame;
+
+    void RegisterFunctions()
+    {
+        db.CreateFunction("tsql_len", (string s) => s == null ? (long?)null : s.TrimEnd(' ').Length);
+        db.CreateFunction("tsql_left", (object s, long n) => s is DBNull || s == null ? null : Str(s).Substring(0, (int)Math.Min(Math.Max(n, 0), Str(s).Length)));
+        db.CreateFunction("tsql_right", (object s, long n) => { if (s is DBNull || s == null) return null; var x = Str(s); return x.Substring(x.Length - (int)Math.Min(Math.Max(n, 0), x.Length)); });
+        db.CreateFunction("tsql_getdate", () => DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
+        db.CreateFunction("tsql_charindex", (string a, string b) => b == null || a == null ? 0 : b.IndexOf(a, StringComparison.OrdinalIgnoreCase) + 1);
+        db.CreateFunction("tsql_newid", () => Guid.NewGuid().ToString().ToUpperInvariant());
+        db.CreateFunction("tsql_str", (object v) => v is DBNull || v == null ? null : Convert.ToDouble(v, CultureInfo.InvariantCulture).ToString("0", CultureInfo.InvariantCulture).PadLeft(10));
+        db.CreateFunction("tsql_year", (string d) => DateTime.TryParse(d, CultureInfo.InvariantCulture, DateTimeStyles.None, out var x) ? x.Year : (long?)null);
+        db.CreateFunction("tsql_month", (string d) => DateTime.TryParse(d, CultureInfo.InvariantCulture, DateTimeStyles.None, out var x) ? x.Month : (long?)null);
+        db.CreateFunction("tsql_day", (string d) => DateTime.TryParse(d, CultureInfo.InvariantCulture, DateTimeStyles.None, out var x) ? x.Day : (long?)null);
+        db.CreateFunction("tsql_srvrole", (string role) =>
+        {
+            if (!string.Equals(role, "sysadmin", StringComparison.OrdinalIgnoreCase)) return 0L;
+            var r = Query("select sysadmin from __logins where name=$n", ("$n", cur?.Login ?? ""));
+            return r.Count > 0 ? Convert.ToInt64(r[0][0]) : 0L;
+        });
+        db.CreateFunction("tsql_updated", (string col) => trigFrame?.Updated == null || trigFrame.Updated.Contains(col) ? 1L : 0L);
+    }
+
+    static string Str(object o) => Convert.ToString(o, CultureInfo.InvariantCulture);
+
+    // ---------------------------------------------------------------- tables
+
+    sealed class ColDef { public string Name, Type; public int Length, Prec, Scale; public bool Null = true, Identity, Pk; public string Sql; }
+
+    static List<List<Token>> SplitComma(List<Token> t, int from, int to)
+    {
+        var res = new List<List<Token>>(); var curr = new List<Token>(); int d = 0;
+        for (int i = from; i < to; i++)
+        {
+            if (t[i].IsOp("(")) d++; else if (t[i].IsOp(")")) d--;
+            if (d == 0 && t[i].IsOp(",")) { res.Add(curr); curr = new(); continue; }
+            curr.Add(t[i]);
+        }
+        if (curr.Count > 0) res.Add(curr);
+        return res;
+    }
+
+    static int Close(List<Token> t, int open)
+    {
+        int d = 0;
+        for (int i = open; i < t.Count; i++) { if (t[i].IsOp("(")) d++; else if (t[i].IsOp(")") && --d == 0) return i; }
+        throw new SqlError("Incorrect syntax: a parenthesis is not closed.", 102);
+    }
+
+    ColDef ParseColumn(List<Token> c, Frame f)
+    {
+        var d = new ColDef { Name = c[0].Name, Type = c.Count > 1 ? c[1].Name.ToLowerInvariant() : "int" };
+        int i = 2;
+        if (i < c.Count && c[i].IsOp("("))
+        {
+            int e = Close(c, i);
+            var nums = c.GetRange(i + 1, e - i - 1).Where(x => x.Kind == TK.Num || x.Is("max")).Select(x => x.Is("max") ? -1 : int.Parse(x.Text)).ToList();
+            if (d.Type is "numeric" or "decimal") { d.Prec = nums.ElementAtOrDefault(0); d.Scale = nums.ElementAtOrDefault(1); }
+            else d.Length = nums.ElementAtOrDefault(0);
+            i = e + 1;
+        }
+        if (d.Type is "int" or "bit" or "datetime" or "image" or "text" or "ntext" or "money" or "float" or "smallint" or "bigint" or "tinyint" or "real")
+            d.Length = d.Type switch { "int" => 4, "bit" => 1, "datetime" => 8, "smallint" => 2, "bigint" => 8, "tinyint" => 1, "float" => 8, "real" => 4, "money" => 8, _ => 16 };
+        if (d.Type == "int") d.Prec = 10;
+        string def = null; bool unique = false;
+        for (; i < c.Count; i++)
+        {
+            if (c[i].Is("identity")) { d.Identity = true; if (i + 1 < c.Count && c[i + 1].IsOp("(")) i = Close(c, i + 1); }
+            else if (c[i].Is("not") && i + 1 < c.Count && c[i + 1].Is("null")) { d.Null = false; i++; }
+            else if (c[i].Is("null")) d.Null = true;
+            else if (c[i].Is("primary")) { d.Pk = true; i++; }
+            else if (c[i].Is("unique")) unique = true;
+            else if (c[i].Is("default"))
+            {
+                var e = new List<Token>();
+                int dd = 0;
+                for (i++; i < c.Count; i++)
+                {
+                    if (dd == 0 && e.Count > 0 && (c[i].Is("not") || c[i].Is("null") || c[i].Is("constraint") || c[i].Is("primary") || c[i].Is("unique"))) { i--; break; }
+                    if (c[i].IsOp("(")) dd++; else if (c[i].IsOp(")")) dd--;
+                    e.Add(c[i]);
+                }
+                def = Translate(e, f, out _);
+            }
+        }
+        bool chars = d.Type.Contains("char") || d.Type.Contains("text");
+        string typeText = d.Type + (d.Type is "numeric" or "decimal" ? $"({d.Prec},{d.Scale})" : d.Type.Contains("char") || d.Type.Contains("binary") ? $"({(d.Length < 0 ? "max" : d.Length.ToString())})" : "");
+        d.Sql = d.Identity ? $"[{d.Name}] INTEGER PRIMARY KEY AUTOINCREMENT"
+            : $"[{d.Name}] {typeText}{(chars ? " COLLATE NOCASE" : "")}{(d.Null ? "" : " NOT NULL")}{(def != null ? " DEFAULT (" + def + ")" : "")}{(unique ? " UNIQUE" : "")}";
+        return d;
+    }
+
+    void CreateTable(List<Token> t, Frame f)
+    {
+        int i = 2;
+        if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+        string name = t[i].Name;
+        int open = i + 1, close = Close(t, open);
+        var cols = new List<ColDef>(); var pk = new List<string>(); var extra = new List<string>();
+        foreach (var part in SplitComma(t, open + 1, close))
+        {
+            int j = 0;
+            if (part[0].Is("constraint")) j = 2;
+            if (part[j].Is("primary") || part[j].Is("unique"))
+            {
+                int o = part.FindIndex(x => x.IsOp("("));
+                var keys = part.GetRange(o + 1, Close(part, o) - o - 1).Where(x => x.IsName && !x.Is("asc") && !x.Is("desc")).Select(x => x.Name).ToList();
+                if (part[j].Is("primary")) pk.AddRange(keys); else extra.Add("UNIQUE (" + string.Join(",", keys.Select(k => "[" + k + "]")) + ")");
+                continue;
+            }
+            if (part[j].Is("foreign") || part[j].Is("check")) continue;
+            cols.Add(ParseColumn(part, f));
+        }
+        foreach (var c in cols) if (pk.Contains(c.Name, StringComparer.OrdinalIgnoreCase)) c.Pk = true;
+        var defs = cols.Select(c => c.Sql).ToList();
+        var nonIdPk = cols.Where(c => c.Pk && !c.Identity).Select(c => "[" + c.Name + "]").ToList();
+        if (nonIdPk.Count > 0 && !cols.Any(c => c.Identity)) defs.Add("PRIMARY KEY (" + string.Join(",", nonIdPk) + ")");
+        defs.AddRange(extra);
+        Exec(null, $"create table [{name}] ({string.Join(", ", defs)})");
+        Exec(null, "insert into __objects(name,type) values ($n,'U')", ("$n", name));
+        long id = ObjectId(name);
+        int colid = 0;
+        foreach (var c in cols) AddCatalogColumn(id, c, ++colid);
+    }
+
+    long ObjectId(string name) => Convert.ToInt64(Query("select id from __objects where name=$n", ("$n", name))[0][0]);
+
+    void AddCatalogColumn(long id, ColDef c, int colid) =>
+        Exec(null, "insert into __cols values ($o,$n,$c,$t,$x,$l,$p,$s,$nl,$st,$pk)", ("$o", id), ("$n", c.Name), ("$c", colid), ("$t", c.Type),
+            ("$x", XTypes.TryGetValue(c.Type, out var x) ? x : 231), ("$l", c.Length), ("$p", c.Prec), ("$s", c.Scale),
+            ("$nl", c.Null && !c.Identity ? 1 : 0), ("$st", c.Identity ? 1 : 0), ("$pk", c.Pk || c.Identity ? 1 : 0));
+
+    void AlterTable(List<Token> t, Frame f)
+    {
+        int i = 2;
+        if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+        string name = t[i].Name;
+        var rows = Query("select id from __objects where name=$n and type='U'", ("$n", name));
+        if (rows.Count == 0) throw new SqlError($"Cannot find the object \"{name}\" because it does not exist or you do not have permissions.", 4902);
+        long id = Convert.ToInt64(rows[0][0]);
+        i++;
+        if (t[i].Is("add"))
+        {
+            foreach (var part in SplitComma(t, i + 1, t.Count))
+            {
+                var c = ParseColumn(part[0].Is("column") ? part.Skip(1).ToList() : part, f);
+                Exec(null, $"alter table [{name}] add column {c.Sql}");
+                var next = Convert.ToInt32(Query("select ifnull(max(colid),0)+1 from __cols where objid=$o", ("$o", id))[0][0]);
+                AddCatalogColumn(id, c, next);
+            }
+        }
+        else if (t[i].Is("drop"))
+        {
+            int j = i + 1;
+            if (t[j].Is("column")) j++;
+            foreach (var part in SplitComma(t, j, t.Count))
+            {
+                var col = part[0].Name;
+                Exec(null, $"alter table [{name}] drop column [{col}]");
+                Exec(null, "delete from __cols where objid=$o and name=$n", ("$o", id), ("$n", col));
+            }
+        }
+        else if (t[i].Is("alter") && t[i + 1].Is("column"))
+        {
+            // SQLite keeps its column; the catalog takes the new type, length and nullability.
+            var c = ParseColumn(t.Skip(i + 2).ToList(), f);
+            Exec(null, "update __cols set type=$t, xtype=$x, length=$l, prec=$p, scale=$s, isnullable=$nl where objid=$o and name=$n",
+                ("$t", c.Type), ("$x", XTypes.TryGetValue(c.Type, out var x) ? x : 231), ("$l", c.Length), ("$p", c.Prec), ("$s", c.Scale),
+                ("$nl", c.Null ? 1 : 0), ("$o", id), ("$n", c.Name));
+        }
+        else throw new SqlError($"Incorrect syntax near '{t[i].Text}'.", 102);
+    }
+
+    void Drop(List<Token> t, Frame f)
+    {
+        string kind = t[1].Text.ToLowerInvariant();
+        int i = 2;
+        if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+        string name = t[i].Name;
+        var rows = Query("select id, type from __objects where name=$n", ("$n", name));
+        if (rows.Count == 0)
+            throw new SqlError($"Cannot drop the {kind} '{name}', because it does not exist or you do not have permission.", 3701);
+        long id = Convert.ToInt64(rows[0][0]);
+        if (kind == "table")
+        {
+            Exec(null, $"drop table [{name}]");
+            foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(name, StringComparison.OrdinalIgnoreCase)).ToList())
+                DropModule(m.Name);
+        }
+        else if (kind == "function") db.CreateFunction(name, (Func<object[], object>)null);
+        Exec(null, "delete from __cols where objid=$o", ("$o", id));
+        Exec(null, "delete from __objects where id=$o", ("$o", id));
+        if (kind != "table") DropModule(name);
+    }
+
+    void DropModule(string name)
+    {
+        if (!modules.Remove(name, out var m)) return;
+        Exec(null, "delete from __objects where name=$n", ("$n", name));
+        if (m.Kind == "TR" && !modules.Values.Any(x => x.Kind == "TR" && x.Table.Equals(m.Table, StringComparison.OrdinalIgnoreCase)))
+        {
+            Exec(null, $"drop trigger if exists [__log_{m.Table}_i]");
+            Exec(null, $"drop trigger if exists [__log_{m.Table}_u]");
+        }
+    }
+
+    // ---------------------------------------------------------------- procedures, functions, triggers
+
+    void CreateModule(ModuleStmt m)
+    {
+        var name = ModuleName(m.T);
+        var code = m.Kind switch { "procedure" => "P", "function" => "FN", "trigger" => "TR", _ => "V" };
+        if (code == "V") throw new SqlError("Views are not supported by this server.", 50000);
+        var exists = Query("select id from __objects where name=$n", ("$n", name)).Count > 0;
+        if (m.Alter && !exists) throw new SqlError($"Invalid object name '{name}'.", 208);
+        if (!m.Alter && exists) throw new SqlError($"There is already an object named '{name}' in the database.", 2714);
+        // ALTER keeps the CREATE form of the text, as SQL Server shows it.
+        var text = m.Alter ? "CREATE" + m.Text.Substring(5) : m.Text;
+        var mod = Load(name, text);
+        if (exists) Exec(null, "update __objects set text=$t, parent=$p where name=$n", ("$t", text), ("$p", mod.Table), ("$n", name));
+        else Exec(null, "insert into __objects(name,type,parent,text) values ($n,$c,$p,$t)", ("$n", name), ("$c", code), ("$p", mod.Table), ("$t", text));
+        long id = ObjectId(name);
+        Exec(null, "delete from __cols where objid=$o", ("$o", id));
+        int colid = 0;
+        foreach (var p in mod.Params)
+        {
+            var tt = Lexer.Tokenize(p.Name + " " + p.Type);
+            var c = ParseColumn(tt, null);
+            c.Name = p.Name;
+            AddCatalogColumn(id, c, ++colid);
+        }
+    }
+
+    static string ModuleName(List<Token> t)
+    {
+        int i = 2;
+        if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+        return t[i].Name;
+    }
+
+    Module Load(string name, string text)
+    {
+        var t = Lexer.Tokenize(text);
+        var m = new Module { Name = name, Text = text };
+        var kind = t[1].Text.ToLowerInvariant();
+        int i = 2;
+        if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+        i++;
+        if (kind == "trigger")
+        {
+            m.Kind = "TR";
+            i++; // ON
+            if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+            m.Table = t[i].Name;
+            for (i++; i < t.Count && !t[i].Is("as"); i++)
+                if (t[i].Is("insert") || t[i].Is("update") || t[i].Is("delete")) m.Events.Add(t[i].Text.ToLowerInvariant());
+            m.Body = Parser.Parse(text, t, i + 1);
+            EnsureLogTriggers(m.Table);
+        }
+        else
+        {
+            m.Kind = kind == "function" ? "FN" : "P";
+            int end = i;
+            bool paren = i < t.Count && t[i].IsOp("(");
+            if (paren) end = Close(t, i);
+            else while (end < t.Count && !t[end].Is("as") && !t[end].Is("with")) end++;
+            foreach (var part in SplitComma(t, paren ? i + 1 : i, end))
+            {
+                if (part.Count == 0 || part[0].Kind != TK.Var) continue;
+                int j = 1;
+                if (part[j].Is("as")) j++;
+                var type = part[j].Text; j++;
+                if (j < part.Count && part[j].IsOp("(")) { int e = Close(part, j); type += string.Concat(part.GetRange(j, e - j + 1).Select(x => x.Text)); j = e + 1; }
+                List<Token> def = null;
+                if (j < part.Count && part[j].IsOp("=")) def = part.Skip(j + 1).Where(x => !x.Is("output") && !x.Is("out")).ToList();
+                m.Params.Add((part[0].Text, type, def));
+            }
+            i = paren ? end + 1 : end;
+            if (m.Kind == "FN")
+            {
+                while (i < t.Count && !t[i].Is("as") && !t[i].Is("begin") && !t[i].Is("return")) i++;
+            }
+            else while (i < t.Count && !t[i].Is("as")) i++;
+            if (i < t.Count && t[i].Is("as")) i++;
+            m.Body = Parser.Parse(text, t, i);
+            if (m.Kind == "FN") RegisterUdf(m);
+        }
+        modules[name] = m;
+        return m;
+    }
+
+    void RegisterUdf(Module m)
+    {
+        db.CreateFunction(m.Name, (object[] args) =>
+        {
+            var f = new Frame();
+            for (int i = 0; i < m.Params.Count; i++) f.Vars[m.Params[i].Name.ToLowerInvariant()] = Coerce(i < args.Length ? args[i] ?? DBNull.Value : DBNull.Value, m.Params[i].Type);
+            ExecList(m.Body, f);
+            return f.ReturnValue is DBNull ? null : f.ReturnValue;
+        });
+    }
+
+    void EnsureLogTriggers(string table)
+    {
+        Exec(null, $"create trigger if not exists [__log_{table}_i] after insert on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
+        Exec(null, $"create trigger if not exists [__log_{table}_u] after update on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
+    }
+
+    void FireTriggers(string table, string ev, HashSet<string> updated, long count)
+    {
+        var ids = Query("select distinct rid from __changes where tbl=$t", ("$t", table)).Select(r => Convert.ToInt64(r[0])).ToList();
+        Exec(null, "delete from __changes");
+        foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(table, StringComparison.OrdinalIgnoreCase) && m.Events.Contains(ev)).ToList())
+        {
+            if (++depth > 32) throw new SqlError("Maximum trigger nesting level exceeded (limit 32).", 217);
+            var saved = trigFrame;
+            long savedCount = cur.RowCount;
+            try
+            {
+                Exec(null, "drop table if exists temp.inserted");
+                Exec(null, $"create temp table inserted as select * from main.[{table}] where rowid in ({string.Join(",", ids.DefaultIfEmpty(-1))})");
+                trigFrame = new Frame { Updated = updated };
+                cur.RowCount = count;
+                ExecList(m.Body, trigFrame);
+            }
+            finally { trigFrame = saved; depth--; cur.RowCount = savedCount; }
+        }
+    }
+}
