@@ -24,6 +24,8 @@ Partial Public Class frmChangePassWord
         Catch ex As Exception
             Return ex.Message
         End Try
+        '连接池中以旧密码打开的连接不再使用
+        SqlConnection.ClearAllPools()
         Dim csb As New SqlConnectionStringBuilder(mBase.ConnectionString)
         csb.Password = newPsd
         mBase.ConnectionString = csb.ConnectionString
