@@ -11,7 +11,7 @@ standin=$!
 for _ in $(seq 1 60); do (echo >/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.5; done
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 export MONO_IOMAP=all HRBASE_TEST_SERVER=127.0.0.1,14330
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/hrbase.Tests/bin/$conf/net48/hrbase.Tests.dll \
+timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/hrbase.Tests/bin/$conf/net48/hrbase.Tests.dll \
   -noappdomain -noshadow -xml "$work/result.xml" "$@"
 rc=$?
 kill $standin 2>/dev/null
