@@ -718,6 +718,18 @@ CREATE TABLE [dbo].[A02] (
 	CONSTRAINT [pk_A02] PRIMARY KEY  CLUSTERED ([id])  ON [PRIMARY]
 ) ON [PRIMARY]
 GO
+-- a code item's full path is the ids from the top, each followed by '-'; cptr marks a parent
+CREATE TRIGGER tr_codeitem_path ON codeitem FOR insert, update
+AS
+IF update(pid)
+BEGIN
+	UPDATE codeitem SET fullpath = CAST(id AS varchar(10)) + '-' WHERE pid = 0 AND ISNULL(fullpath, '') <> CAST(id AS varchar(10)) + '-'
+	WHILE EXISTS (SELECT c.id FROM codeitem c INNER JOIN codeitem p ON p.id = c.pid WHERE ISNULL(c.fullpath, '') <> p.fullpath + CAST(c.id AS varchar(10)) + '-')
+		UPDATE codeitem SET fullpath = p.fullpath + CAST(codeitem.id AS varchar(10)) + '-' FROM codeitem p
+		WHERE p.id = codeitem.pid AND ISNULL(codeitem.fullpath, '') <> p.fullpath + CAST(codeitem.id AS varchar(10)) + '-'
+	UPDATE codeitem SET cptr = 1 WHERE id IN (SELECT pid FROM inserted)
+END
+GO
 -- seed rows ------------------------------------------------------------------------------------
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (1, N'单行文字', 'nvarchar', 50, 0, N'字符')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (2, N'多行文字', 'ntext', 16, 0, N'字符')
@@ -737,6 +749,10 @@ INSERT INTO codecollect (id, pid, code, name, istree, colorder, flag) VALUES (12
 INSERT INTO codecollect (id, pid, code, name, istree, colorder, flag) VALUES (1180, -2, 'TABLE', N'信息集属性', 0, 2, 0)
 INSERT INTO codecollect (id, pid, code, name, istree, colorder, flag) VALUES (1187, -2, 'FIELD', N'信息项属性', 0, 3, 0)
 SET IDENTITY_INSERT codecollect OFF
+INSERT INTO codecollect (pid, code, name, fieldtype, length, colorder, flag) VALUES (1, 'code', N'代码', N'单行文字', 20, 1, 0)
+INSERT INTO codecollect (pid, code, name, fieldtype, length, colorder, flag) VALUES (1, 'name', N'名称', N'单行文字', 50, 2, 0)
+INSERT INTO codecollect (pid, code, name, fieldtype, length, colorder, flag) VALUES (1155, 'code', N'代码', N'单行文字', 20, 1, 0)
+INSERT INTO codecollect (pid, code, name, fieldtype, length, colorder, flag) VALUES (1155, 'name', N'名称', N'单行文字', 50, 2, 0)
 INSERT INTO codecollect (pid, code, name, fieldtype, colorder, flag) VALUES (1221, 'fcname', N'名称', N'单行文字', 1, 0)
 INSERT INTO codecollect (pid, code, name, fieldtype, colorder, flag) VALUES (1221, 'memo', N'说明', N'多行文字', 2, 0)
 INSERT INTO codecollect (pid, code, name, fieldtype, colorder, flag) VALUES (1221, 'isstop', N'停用', N'复选框', 3, 0)
@@ -759,11 +775,11 @@ INSERT INTO codecollect (pid, code, name, fieldtype, colorder, flag) VALUES (118
 INSERT INTO codecollect (pid, code, name, fieldtype, colorder, flag) VALUES (1187, 'isstop', N'停用', N'复选框', 14, 0)
 INSERT INTO codecollect (pid, code, name, fieldtype, colorder, flag) VALUES (1187, 'memo', N'说明', N'多行文字', 15, 0)
 GO
-INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (0, 1, '01', N'男', 0, '01', 0)
-INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (0, 1, '02', N'女', 0, '02', 0)
-INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (0, 1155, '01', N'总公司', 1, '01', 1)
-INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (3, 1155, '0101', N'人事部', 0, '01.0101', 1)
-INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (3, 1155, '0102', N'财务部', 0, '01.0102', 1)
+INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (0, 1, '01', N'男', 0, NULL, 0)
+INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (0, 1, '02', N'女', 0, NULL, 0)
+INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (0, 1155, '01', N'总公司', 0, NULL, 1)
+INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (3, 1155, '0101', N'人事部', 0, NULL, 1)
+INSERT INTO codeitem (pid, collectid, code, name, cptr, fullpath, flag) VALUES (3, 1155, '0102', N'财务部', 0, NULL, 1)
 GO
 SET IDENTITY_INSERT structitem ON
 INSERT INTO structitem (id, pid, fname, fcname, ftype, isstop) VALUES (904, -1, 'A', N'人员', 'unittype', 0)
@@ -849,7 +865,7 @@ AS
 SELECT c.name AS code, t.name AS type, c.length, c.scale AS [decimal]
 FROM syscolumns c INNER JOIN systypes t ON c.xtype = t.xtype
 WHERE c.id = object_id('codeitem')
-	AND c.name NOT IN ('id', 'pid', 'collectid', 'code', 'name', 'cptr', 'fullpath', 'flag')
+	AND c.name NOT IN ('id', 'pid', 'collectid', 'cptr', 'fullpath')
 	AND c.name NOT IN (SELECT code FROM codecollect WHERE pid = @pid)
 ORDER BY c.colid
 GO
@@ -904,7 +920,8 @@ AS
 DECLARE @pid int, @code nvarchar(20)
 SELECT @pid = pid, @code = code FROM codecollect WHERE id = @id
 DELETE codecollect WHERE id = @id
-IF @pid > 0 AND NOT EXISTS (SELECT id FROM codecollect WHERE pid > 0 AND code = @code)
+IF @pid > 0 AND @code NOT IN ('id', 'pid', 'collectid', 'code', 'name', 'cptr', 'fullpath', 'flag')
+	AND NOT EXISTS (SELECT id FROM codecollect WHERE pid > 0 AND code = @code)
 BEGIN
 	EXEC b_dropcolumn 'codeitem', @code
 	UPDATE pconfig SET codeitemstructchanged = 1

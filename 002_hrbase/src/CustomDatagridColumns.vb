@@ -727,6 +727,7 @@ Public Class DataGridNotNullBoolColumn    ' rapper.........غلف رقاىق
 
     Protected Overrides Sub SetDataGridInColumn(ByVal value As System.Windows.Forms.DataGrid)
         MyBase.SetDataGridInColumn(value)
+        If value Is Nothing Then Exit Sub
         ' Removing before adding keeps one handler per grid when the column is set into the
         ' same grid again. Without it each reassignment would add another handler, and one
         ' click would toggle the cell more than once.

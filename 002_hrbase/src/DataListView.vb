@@ -370,6 +370,10 @@ Public Class DataListView
             End If
             Me.Items.Item(CurrRow).Selected = True
             x.Show()
+            ' Mono draws the items in a child control of its own, above the list view's other
+            ' children: the editor goes into that control to be seen.
+            Dim items As Reflection.FieldInfo = GetType(ListView).GetField("item_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If items IsNot Nothing Then x.Parent = CType(items.GetValue(Me), Control)
             x.Focus()
             ' An empty Tag marks the editor as holding an unsaved value. This must come after
             ' Focus, which can fire a Leave on the previous editor.
@@ -390,15 +394,17 @@ Public Class DataListView
         ' the client width. For example, with a client width of 400, column 0 at 80 and MinWidth
         ' 100, column 0 becomes 100 and column 1 becomes 300. If the client is no wider than
         ' column 0, column 1 keeps its width.
-        If m.Msg = 15 Then
-            If Me.Columns(0).Width < MinWidth Then
-                Me.Columns(0).Width = MinWidth
-            End If
-            If Me.ClientSize.Width > Me.Columns(0).Width Then
-                Me.Columns(1).Width = Me.ClientSize.Width - Me.Columns(0).Width
-            End If
-        End If
+        If m.Msg = 15 Then FitColumns()
         MyBase.WndProc(m)
+    End Sub
+
+    Private Sub FitColumns()
+        If Me.Columns(0).Width < MinWidth Then
+            Me.Columns(0).Width = MinWidth
+        End If
+        If Me.ClientSize.Width > Me.Columns(0).Width Then
+            Me.Columns(1).Width = Me.ClientSize.Width - Me.Columns(0).Width
+        End If
     End Sub
 
     Private Sub mEditCtrl_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles mEditCtrl.Leave
@@ -526,6 +532,8 @@ Public Class DataListView
 
     Protected Overrides Sub OnSizeChanged(ByVal e As System.EventArgs)
         MyBase.OnSizeChanged(e)
+        ' Mono sends the list view no WM_PAINT, so the columns are fitted here as well.
+        FitColumns()
         ' Hides the editor without saving, because its position no longer matches the resized
         ' rows.
         HideEditCtrl()

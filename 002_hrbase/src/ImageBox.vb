@@ -368,7 +368,7 @@ Public Class ImageBox
         If Not blnpop Then
             HidePnlPop()
         Else
-            SetParent(frmPop.Handle.ToInt32, GetDesktopWindow)
+            frmPop.TopLevel = True
             SetpnlPopLocation(DisplayPicture)
             If mShowModelForm Then
                 ' ShowDialog blocks until the pop-up is closed.

@@ -78,7 +78,7 @@ Public Class MemoTextbox
         Dim rect As Rectangle
         ' Location is relative to Parent, so Parent must be set before the popup opens.
         rect = Me.Parent.RectangleToScreen(New Rectangle(Me.Location, Me.Size))
-        SetParent(frmPop.Handle.ToInt32, GetDesktopWindow())
+        frmPop.TopLevel = True
         If TypeOf frmPop Is System.Windows.Forms.Panel Then
             winStyle = GetWindowLong(frmPop.Handle.ToInt32, GWL_EXSTYLE)
             winStyle = winStyle Or &H80 'WS_EX_TOOLWINDOW

@@ -130,9 +130,9 @@ Public Class PopupFormTextBox
     Private Sub HideRefer()
         If frmPop Is Nothing Then Exit Sub
         If mShowModelForm Then
-            ' A form shown with ShowDialog is hidden, not disposed, on Close, so it can be shown
-            ' again.
-            frmPop.Close()
+            ' Only a dialog that is showing is closed: Close on a hidden form disposes it, and it
+            ' could not be shown again.
+            If frmPop.Modal Then frmPop.Close()
         Else
             If frmPop.Focused OrElse btn.Focused OrElse frmPop.Focused Then txt.Focus()
             frmPop.Visible = False
@@ -172,7 +172,7 @@ Public Class PopupFormTextBox
                 Me("IsFinish") = False
             End If
         Else
-            hr_base.mBase.SetParent(frmPop.Handle.ToInt32(), hr_base.mBase.GetDesktopWindow)
+            frmPop.TopLevel = True
             If mShowModelForm Then
                 ' The current value is pushed into the popup before it opens.
                 Me("Statement") = oldText

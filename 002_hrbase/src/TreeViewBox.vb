@@ -328,16 +328,11 @@ Public Class TreeViewBox
                 .Top -= .Height + mRec.Height
             End If
         End With
-        Dim hWin As Integer = frmPop.Handle.ToInt32()
-        ' Reparenting to the desktop lets the popup reach outside the form. Left and Top above are
-        ' therefore screen coordinates, which is why the control's rectangle goes through
-        ' RectangleToScreen.
-        mBase.SetParent(hWin, mBase.GetDesktopWindow())
-        If TypeOf frmPop Is Panel Then
-            winStyle = mBase.GetWindowLong(frmPop.Handle.ToInt32(), GWL_EXSTYLE)
-            winStyle = (winStyle Or &H80)
-            mBase.SetWindowLong(frmPop.Handle.ToInt32(), GWL_EXSTYLE, winStyle)
-        End If
+        ' The popup lies over every control of the top-level form. Left and Top above are screen
+        ' coordinates, which is why the control's rectangle goes through RectangleToScreen.
+        frmPop.Parent = Me.TopLevelControl
+        frmPop.Location = frmPop.Parent.PointToClient(frmPop.Location)
+        frmPop.BringToFront()
     End Sub
     Private Sub PopRefer(ByVal blnpop As Boolean)
         If blnpop = False Then

@@ -30,9 +30,17 @@ Module mBase
         Application.Run(New frmMain)
     End Sub
 
+    ''' <summary>
+    ''' Moves the window with the mouse while the left button stays down, as a drag of its caption.
+    ''' </summary>
     Public Function Drop_Win(ByVal hWnd As Integer)
-        ReleaseCapture()
-        SendMessage(hWnd, NCLBUTTONCLICK, HTCAPTION, 0&)
+        Dim frm As Control = Control.FromHandle(New IntPtr(hWnd))
+        Dim start As Point = Control.MousePosition, org As Point = frm.Location
+        Do While Control.MouseButtons = MouseButtons.Left
+            frm.Location = New Point(org.X + Control.MousePosition.X - start.X, org.Y + Control.MousePosition.Y - start.Y)
+            Application.DoEvents()
+            System.Threading.Thread.Sleep(10)
+        Loop
     End Function
 
     Public Function GetDisplay(ByVal dr As DataRow, ByVal dispmember As String) As String

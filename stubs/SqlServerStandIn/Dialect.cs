@@ -59,7 +59,7 @@ sealed partial class Engine
                         if (closeExtra.Count > 0 && closeExtra.Peek() == depth) { closeExtra.Pop(); sb.Append(')'); }
                         depth--;
                     }
-                    else if (k.Text == "+" && ((prevTok != null && prevTok.Kind == TK.Str) || (next != null && next.Kind == TK.Str))) Emit("||");
+                    else if (k.Text == "+" && IsStringChain(t, i)) Emit("||");
                     else if (k.Text == "." || k.Text == ",") sb.Append(k.Text);
                     else Emit(k.Text);
                     break;
@@ -88,7 +88,51 @@ sealed partial class Engine
         return sb.ToString();
     }
 
+    static readonly HashSet<string> ChainStops = new(StringComparer.OrdinalIgnoreCase)
+    { "select", "from", "where", "and", "or", "set", "then", "else", "when", "end", "as", "on", "values", "into", "case", "not",
+      "is", "like", "in", "order", "group", "by", "having", "union", "return", "if", "begin", "between", "exists" };
+    static readonly HashSet<string> StringFuncs = new(StringComparer.OrdinalIgnoreCase)
+    { "left", "right", "substring", "ltrim", "rtrim", "upper", "lower", "replace", "str", "char", "nchar", "space" };
+
+    /// <summary>
+    /// T-SQL's + joins strings when one of its operands is a string: a literal, a CAST or CONVERT
+    /// to a character type, or a string function, anywhere in the same chain of + operands.
+    /// </summary>
+    static bool IsStringChain(List<Token> t, int plus)
+    {
+        bool Operand(int from, int step)
+        {
+            int i = from;
+            while (i >= 0 && i < t.Count)
+            {
+                var k = t[i];
+                if (k.IsOp(",") || k.IsOp("=") || k.IsOp("<") || k.IsOp(">") || k.IsOp("<>") || k.IsOp("<=") || k.IsOp(">=") || k.IsOp("!=") || k.IsOp(";")) return false;
+                if (k.Kind == TK.Word && ChainStops.Contains(k.Text)) return false;
+                if (k.Kind == TK.Str) return true;
+                if (k.IsOp(step > 0 ? "(" : ")"))
+                {
+                    int d = 0, j = i;
+                    for (; j >= 0 && j < t.Count; j += step)
+                    {
+                        if (t[j].IsOp("(")) d += step; else if (t[j].IsOp(")")) d -= step;
+                        if (t[j].Kind == TK.Word && (t[j].Text.Contains("char", StringComparison.OrdinalIgnoreCase) || t[j].Is("text") || t[j].Is("ntext")) && d != 0) return true;
+                        if (d == 0) break;
+                    }
+                    int open = step > 0 ? i : j;
+                    if (open > 0 && t[open - 1].Kind == TK.Word && StringFuncs.Contains(t[open - 1].Text)) return true;
+                    i = j + step;
+                    continue;
+                }
+                if (k.IsOp(step > 0 ? ")" : "(")) return false;
+                i += step;
+            }
+            return false;
+        }
+        return Operand(plus - 1, -1) || Operand(plus + 1, 1);
+    }
+
     Frame trigFrame;
+    readonly HashSet<string> activeTriggers = new(StringComparer.OrdinalIgnoreCase);
 
     void RegisterFunctions()
     {
@@ -400,8 +444,10 @@ sealed partial class Engine
     {
         var ids = Query("select distinct rid from __changes where tbl=$t", ("$t", table)).Select(r => Convert.ToInt64(r[0])).ToList();
         Exec(null, "delete from __changes");
-        foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(table, StringComparison.OrdinalIgnoreCase) && m.Events.Contains(ev)).ToList())
+        // A trigger does not fire itself again, as with SQL Server's RECURSIVE_TRIGGERS OFF.
+        foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(table, StringComparison.OrdinalIgnoreCase) && m.Events.Contains(ev) && !activeTriggers.Contains(m.Name)).ToList())
         {
+            activeTriggers.Add(m.Name);
             if (++depth > 32) throw new SqlError("Maximum trigger nesting level exceeded (limit 32).", 217);
             var saved = trigFrame;
             long savedCount = cur.RowCount;
@@ -413,7 +459,7 @@ sealed partial class Engine
                 cur.RowCount = count;
                 ExecList(m.Body, trigFrame);
             }
-            finally { trigFrame = saved; depth--; cur.RowCount = savedCount; }
+            finally { trigFrame = saved; depth--; cur.RowCount = savedCount; activeTriggers.Remove(m.Name); }
         }
     }
 }
