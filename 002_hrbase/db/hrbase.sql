@@ -719,7 +719,7 @@ CREATE TABLE [dbo].[A02] (
 ) ON [PRIMARY]
 GO
 -- a code item's full path is the ids from the top, each followed by '-'; cptr marks a parent
-CREATE TRIGGER tr_codeitem_path ON codeitem FOR insert, update
+CREATE TRIGGER tr_codeitem_path ON codeitem FOR insert, update, delete
 AS
 IF update(pid)
 BEGIN
@@ -727,8 +727,9 @@ BEGIN
 	WHILE EXISTS (SELECT c.id FROM codeitem c INNER JOIN codeitem p ON p.id = c.pid WHERE ISNULL(c.fullpath, '') <> p.fullpath + CAST(c.id AS varchar(10)) + '-')
 		UPDATE codeitem SET fullpath = p.fullpath + CAST(codeitem.id AS varchar(10)) + '-' FROM codeitem p
 		WHERE p.id = codeitem.pid AND ISNULL(codeitem.fullpath, '') <> p.fullpath + CAST(codeitem.id AS varchar(10)) + '-'
-	UPDATE codeitem SET cptr = 1 WHERE id IN (SELECT pid FROM inserted)
 END
+UPDATE codeitem SET cptr = CASE WHEN EXISTS (SELECT c.id FROM codeitem c WHERE c.pid = codeitem.id) THEN 1 ELSE 0 END
+WHERE ISNULL(cptr, 0) <> CASE WHEN EXISTS (SELECT c.id FROM codeitem c WHERE c.pid = codeitem.id) THEN 1 ELSE 0 END
 GO
 -- seed rows ------------------------------------------------------------------------------------
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (1, N'单行文字', 'nvarchar', 50, 0, N'字符')

@@ -162,7 +162,9 @@ Partial Public Class frmCodeManager
                 If blnSaved Then
                     mnuRefresh_Click(Nothing, Nothing)
                     mdlTreeView.SelectNodeByFullpath(tv, curPath, True)
-                    ' The cache is cleared only when the update succeeded.
+                    ' The cache is cleared only when the update succeeded: the cached rows go with
+                    ' the list of loaded classes, so the next use loads each class once again.
+                    cBase.GetDataTable("codeitem").Clear()
                     cBase.AlreadyLoadCollectID.Clear()
                 End If
             Case 35 'hr_base.frmCodeItem.ExitIndex

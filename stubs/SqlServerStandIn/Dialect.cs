@@ -335,6 +335,7 @@ sealed partial class Engine
         {
             Exec(null, $"drop trigger if exists [__log_{m.Table}_i]");
             Exec(null, $"drop trigger if exists [__log_{m.Table}_u]");
+            Exec(null, $"drop trigger if exists [__log_{m.Table}_d]");
         }
     }
 
@@ -438,11 +439,12 @@ sealed partial class Engine
     {
         Exec(null, $"create trigger if not exists [__log_{table}_i] after insert on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
         Exec(null, $"create trigger if not exists [__log_{table}_u] after update on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
+        Exec(null, $"create trigger if not exists [__log_{table}_d] after delete on [{table}] begin insert into __changes values ('{table}', null); end");
     }
 
     void FireTriggers(string table, string ev, HashSet<string> updated, long count)
     {
-        var ids = Query("select distinct rid from __changes where tbl=$t", ("$t", table)).Select(r => Convert.ToInt64(r[0])).ToList();
+        var ids = Query("select distinct rid from __changes where tbl=$t and rid is not null", ("$t", table)).Select(r => Convert.ToInt64(r[0])).ToList();
         Exec(null, "delete from __changes");
         // A trigger does not fire itself again, as with SQL Server's RECURSIVE_TRIGGERS OFF.
         foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(table, StringComparison.OrdinalIgnoreCase) && m.Events.Contains(ev) && !activeTriggers.Contains(m.Name)).ToList())

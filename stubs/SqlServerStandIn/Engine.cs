@@ -402,7 +402,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
         if (curcmd == 0xC3) cur.Identity = Scalar("select last_insert_rowid()", new(), f);
         cur.RowCount = n;
         cur.Output.Add(new Result { Count = n, CurCmd = curcmd });
-        if (hasTriggers && curcmd != 0xC4) FireTriggers(table, curcmd == 0xC3 ? "insert" : "update", curcmd == 0xC5 ? SetColumns(t) : null, n);
+        if (hasTriggers) FireTriggers(table, curcmd == 0xC3 ? "insert" : curcmd == 0xC5 ? "update" : "delete", curcmd == 0xC3 ? null : curcmd == 0xC5 ? SetColumns(t) : new(), n);
     }
 
     static string TargetTable(List<Token> t)

@@ -197,7 +197,7 @@ sealed class Parser
                     if (c.Is("case")) cases++;
                     else if (c.Is("end") && cases > 0) { cases--; res.Add(c); p++; continue; }
                     else if (c.Is("values")) seenValues = true;
-                    if (Starts.Contains(c.Text))
+                    if (Starts.Contains(c.Text) && cases == 0)
                     {
                         bool cont = false;
                         var prev = res.Count > 0 ? res[^1] : null;
