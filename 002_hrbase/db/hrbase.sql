@@ -732,13 +732,13 @@ UPDATE codeitem SET cptr = CASE WHEN EXISTS (SELECT c.id FROM codeitem c WHERE c
 WHERE ISNULL(cptr, 0) <> CASE WHEN EXISTS (SELECT c.id FROM codeitem c WHERE c.pid = codeitem.id) THEN 1 ELSE 0 END
 GO
 -- seed rows ------------------------------------------------------------------------------------
-INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (1, N'单行文字', 'nvarchar', 50, 0, N'字符')
+INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (1, N'单行文字', 'varchar', 50, 0, N'字符')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (2, N'多行文字', 'ntext', 16, 0, N'字符')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (3, N'整数', 'int', 4, 0, N'数字')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (4, N'小数', 'numeric', 18, 2, N'数字')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (5, N'日期', 'datetime', 8, 0, N'日期')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (7, N'复选框', 'bit', 1, 0, N'布尔')
-INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (8, N'选项', 'nvarchar', 50, 0, N'字符')
+INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (8, N'选项', 'varchar', 50, 0, N'字符')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (9, N'从代码中选择', 'int', 4, 0, N'ID')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (11, N'图片', 'image', 16, 0, N'')
 INSERT INTO b_fieldtype (id, typecname, type, length, decimal, smalltype) VALUES (12, N'文档', 'image', 16, 0, N'')
@@ -863,7 +863,10 @@ GO
 CREATE PROCEDURE b_unusedcolumns
 	@pid int
 AS
-SELECT c.name AS code, t.name AS type, c.length, c.scale AS [decimal]
+SELECT c.name AS code,
+	ISNULL((SELECT MAX(f.fieldtype) FROM codecollect f WHERE f.pid > 0 AND f.code = c.name),
+		(SELECT MIN(b.typecname) FROM b_fieldtype b WHERE b.type = t.name)) AS type,
+	c.length, c.scale AS [decimal]
 FROM syscolumns c INNER JOIN systypes t ON c.xtype = t.xtype
 WHERE c.id = object_id('codeitem')
 	AND c.name NOT IN ('id', 'pid', 'collectid', 'cptr', 'fullpath')

@@ -114,13 +114,18 @@ Public Class frmCodeCollect
         AddHandler bListItem.Parse, AddressOf String2Null
         cListItem.DataBindings.Add(bListItem)
 
+        ' An empty number is stored as null: Mono validates every bound box on close, hidden ones
+        ' too, and "" is no integer.
         Dim bDecimal As Binding = New Binding("text", dv, "cdecimal")
+        AddHandler bDecimal.Parse, AddressOf String2Null
         Me.cDecimal.DataBindings.Add(bDecimal)
 
         Dim bOrder As Binding = New Binding("text", dv, "colorder")
+        AddHandler bOrder.Parse, AddressOf String2Null
         Me.colorder.DataBindings.Add(bOrder)
 
         Dim bLen As Binding = New Binding("text", dv, "length")
+        AddHandler bLen.Parse, AddressOf String2Null
         cLength.DataBindings.Add(bLen)
 
         ' ErrP reads the column errors that Row_Changed sets on dv's rows.
