@@ -328,11 +328,24 @@ Public Class TreeViewBox
                 .Top -= .Height + mRec.Height
             End If
         End With
-        ' The popup lies over every control of the top-level form. Left and Top above are screen
-        ' coordinates, which is why the control's rectangle goes through RectangleToScreen.
-        frmPop.Parent = Me.TopLevelControl
-        frmPop.Location = frmPop.Parent.PointToClient(frmPop.Location)
-        frmPop.BringToFront()
+        ' A borderless top-level form around the popup lets it reach outside the form. Left and Top
+        ' above are therefore screen coordinates, which is why the control's rectangle goes
+        ' through RectangleToScreen.
+        Dim host As Form = TryCast(frmPop.Parent, Form)
+        If host Is Nothing Then
+            host = New Form
+            host.FormBorderStyle = FormBorderStyle.None
+            host.ShowInTaskbar = False
+            host.StartPosition = FormStartPosition.Manual
+            host.TopMost = True
+            Dim pop As Panel = frmPop
+            AddHandler pop.VisibleChanged, Sub() If Not pop.Visible Then host.Hide()
+            AddHandler pop.Resize, Sub() host.ClientSize = pop.Size
+        End If
+        host.Bounds = frmPop.Bounds
+        frmPop.Parent = host
+        frmPop.Location = Point.Empty
+        host.Show()
     End Sub
     Private Sub PopRefer(ByVal blnpop As Boolean)
         If blnpop = False Then

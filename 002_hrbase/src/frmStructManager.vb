@@ -84,9 +84,11 @@ Public Class frmStructManager
     Private Function GetMaxFName(ByVal currNode As TreeNode, ByVal flag As Char) As String
         Dim t As String
         If flag = "t" Then              '数据表
+            ' A unit type with no table gets its master table, the letter plus "01": "B" gives "B01".
+            If currNode.Nodes.Count = 0 Then Return Strings.Left(currNode.Text, 1) & "01"
             t = Strings.Left(currNode.Nodes(currNode.Nodes.Count - 1).Text, 3)
             ' The next table name comes from the last child's first three characters, for example
-            ' "A05" gives "A06". The selected node needs at least one child.
+            ' "A05" gives "A06".
             Return Strings.Left(t, 1) & (CInt(Mid(t, 2)) + 1).ToString.PadLeft(2, "0")
         ElseIf flag = "f" Then          '指标项
             If currNode.Nodes.Count = 0 Then
