@@ -13,14 +13,15 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.cons
 export MONO_IOMAP=all HRBASE_TEST_SERVER=127.0.0.1,14330
 timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/hrbase.Tests/bin/$conf/net48/hrbase.Tests.dll \
   -noappdomain -noshadow -xml "$work/result.xml" "$@"
-rc=$?
 kill $standin 2>/dev/null
+# The result file decides: Mono may report a disposed socket of the connection pool at exit.
 python3 - "$work/result.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
 try:
     a = ET.parse(sys.argv[1]).getroot().find("assembly")
-    print(f"{int(a.get('passed'))} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed")
+    passed, failed = int(a.get('passed')), int(a.get('failed')) + int(a.get('errors', 0))
 except Exception:
-    print("0 passed, 1 failed")
+    passed, failed = 0, 1
+print(f"{passed} passed, {failed} failed")
+sys.exit(0 if passed > 0 and failed == 0 else 1)
 PY
-exit $rc

@@ -14,7 +14,7 @@ Module 生成测试数据
         '下拉框，从代码数据中随机选择一个
         If t = EditType.TreeViewBox Then
             Dim cid As Integer = GetStructItemData(fld, "collectid")
-            Dim rows() As DataRow = GetDataTable("codeitem", False, True).Select("collectid=" & cid.ToString)
+            Dim rows() As DataRow = GetCodeItemDataRows(cid)
             '总的项目数
             cnt = rows.Length
             '获取目标表的id

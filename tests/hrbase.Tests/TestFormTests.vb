@@ -26,4 +26,73 @@ Public Class TestFormTests
         Assert.True(CInt(r("id")) > 0)
         Assert.Equal("gen-test", CStr(Scalar("select name from calculations where id=" & r("id"))))
     End Sub
+
+    <Fact>
+    Public Sub TablesAndColumnsFollowTheStructure()
+        LoginSa()
+        Dim xs As New StructManager
+        Dim dt As DataTable = xs.GetDataView.Table
+        Dim u As DataRow = dt.NewRow
+        u("id") = xs.GetMaxID : u("pid") = -1 : u("fname") = "E" : u("fcname") = "Gen" : u("ftype") = "unittype"
+        dt.Rows.Add(u)
+        xs.Update()
+        For Each t As String In New String() {"E01", "E02"}
+            Dim r As DataRow = dt.NewRow
+            r("id") = xs.GetMaxID : r("pid") = u("id") : r("fname") = t : r("fcname") = t : r("ftype") = "table"
+            dt.Rows.Add(r)
+        Next
+        xs.Update()
+        Dim e01 As Integer = CInt(Scalar("select id from structitem where fname='E01'"))
+        For Each f As String() In New String()() {New String() {"E0101", "单行文字"}, New String() {"E0102", "小数"}, New String() {"E0103", "日期"}}
+            Dim r As DataRow = dt.NewRow
+            r("id") = xs.GetMaxID : r("pid") = e01 : r("fname") = f(0) : r("fcname") = f(0) : r("ftype") = f(1) : r("flen") = 50 : r("fdec") = 2
+            dt.Rows.Add(r)
+        Next
+        xs.Update()
+        cBase.GetDataTable("structitem", True, False)
+
+        UpdateAllTableByStructItem()
+        Assert.Equal("id,status,E0101,E0102,E0103", ColumnList("E01"))
+        Assert.Equal("id,pid,status", ColumnList("E02"))
+        Assert.Equal("numeric", CStr(Scalar("select t.name from syscolumns c inner join systypes t on c.xtype=t.xtype where c.id=object_id('E01') and c.name='E0102'")))
+
+        ' a field taken out of the structure loses its column
+        cBase.ExecuteNonQuery("delete structitem where fname='E0102'")
+        cBase.GetDataTable("structitem", True, False)
+        UpdateAllTableByStructItem()
+        Assert.Equal("id,status,E0101,E0103", ColumnList("E01"))
+    End Sub
+
+    Private Function ColumnList(ByVal table As String) As String
+        Dim names As New List(Of String)
+        For Each r As DataRow In cBase.GetDataset("select name from syscolumns where id=object_id('" & table & "') order by colid").Tables(0).Rows
+            names.Add(CStr(r(0)))
+        Next
+        Return String.Join(",", names)
+    End Function
+
+    <Fact>
+    Public Sub RandomValuesAreWrittenInTheKindOfTheField()
+        LoginSa()
+        For i As Integer = 1 To 3
+            cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Z" & i & "')")
+        Next
+        generaterandvalue("A01.A0104", EditType.TreeViewBox)
+        generaterandvalue("A01.A0102", EditType.myComboBox)
+        generaterandvalue("A01.A0103", EditType.myDTPicker)
+        generaterandvalue("A01.A0106", EditType.IntegerTextBox)
+        generaterandvalue("A01.A0109", EditType.MemoTextBox)
+        genarate_a0101()
+        For Each r As DataRow In cBase.GetDataset("select * from A01").Tables(0).Rows
+            Assert.Equal(1155, CInt(Scalar("select collectid from codeitem where id=" & r("A0104"))))
+            Assert.Contains(CStr(r("A0102")), New String() {"男", "女"})
+            Assert.InRange(CDate(r("A0103")), Now.AddDays(-8001), Now)
+            Assert.True(CInt(r("A0106")) >= 0)
+            Assert.Matches("^[A-Z]{2}$", CStr(r("A0109")))
+            Assert.Matches("^Z[A-Z]{2}$", CStr(r("A0101")))
+        Next
+
+        AddNewSubRecord("A02")
+        Assert.Equal(CInt(Scalar("select count(*) from A01")), CInt(Scalar("select count(*) from A02 where status=1 and pid in (select id from A01)")))
+    End Sub
 End Class
