@@ -16,6 +16,8 @@ Partial Public Class frmOptions
         Else
             Me.tfunction.Text = "查看函数"
         End If
+        ' The first tab is selected from the start, so no change of tab loads it.
+        TabControl1_SelectedIndexChanged(Nothing, Nothing)
     End Sub
 
     Private daViewM As SqlDataAdapter
@@ -133,10 +135,11 @@ Partial Public Class frmOptions
                     Case 2
                         dsConfigXml = New DataSet
                         ' pconfig must have at least one row, or Rows(0) throws. DTDs are rejected
-                        ' and no external resources are resolved.
+                        ' and no external resources are resolved. The lists keep their CRLF line
+                        ' breaks, which every reader splits on.
                         Dim sr As New System.IO.StringReader(cBase.GetDataTable("pconfig", False, True).Rows(0)("configxml").ToString)
                         Me.TextBox1.Text = cBase.GetDataTable("pconfig", False, True).Rows(0)("configxml")
-                        dsConfigXml.ReadXml(XmlReader.Create(sr, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
+                        dsConfigXml.ReadXml(New XmlTextReader(sr) With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing})
                         sr.Close()
                         ' Each path is table.column in the parsed XML. A missing element makes the
                         ' binding fail.

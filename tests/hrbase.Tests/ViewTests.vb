@@ -1,0 +1,87 @@
+Imports System.Reflection
+Imports System.Data.SqlClient
+
+Public Class ViewTests
+    Friend Shared Sub Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
+        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Sub
+
+    ''' <summary>A view of A01 and A02 with all their fields, made in the wizard's multi-table mode.</summary>
+    Friend Shared Function MultiTableViewXml() As String
+        Dim w As New frmViewWizard
+        w.Statement = ""
+        w.Show()
+        Try
+            w.IsSingleView = False
+            For Each n As TreeNode In w.tvStructItem.Nodes
+                w.tvStructItem.SelectedNode = n
+                For i As Integer = 0 To w.lbShowFields.Items.Count - 1
+                    w.lbShowFields.SetItemChecked(i, True)
+                Next
+            Next
+            Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
+            Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
+            Assert.True(w.IsFinish)
+            Return w.Statement
+        Finally
+            w.Close()
+        End Try
+    End Function
+
+    Private Shared Function Sqls(ByVal xml As String) As DataTable
+        Dim ds As New DataSet
+        ds.ReadXml(New IO.StringReader(xml))
+        Return ds.Tables("sqls")
+    End Function
+
+    <Fact>
+    Public Sub MultiTableViewIsSavedAndItsSqlRuns()
+        LoginSa()
+        Dim xml As String = MultiTableViewXml()
+        Dim statements As DataTable = Sqls(xml)
+        Assert.Equal(8, statements.Rows.Count)
+        Dim selectall As String = CStr(statements.Select("name='zg_A01_selectall'")(0)("sql"))
+        Assert.Contains("dbo.GETCODENAME(A01.A0104) as A0104_DISP", selectall)
+        Assert.NotNull(cBase.GetDataset(selectall))
+        Assert.Contains("insert into A02 (", CStr(statements.Select("name='zg_A02_insert'")(0)("sql")))
+
+        ' saved through the views adapter, as 视图管理 saves it
+        Dim da As SqlDataAdapter = mdlDataAdapter.GetDataAdpterByTableName("views")
+        Dim dt As New DataTable
+        da.Fill(dt)
+        Dim r As DataRow = dt.NewRow
+        r("name") = "multi" : r("collect") = "人员视图" : r("isstop") = False : r("body") = xml
+        dt.Rows.Add(r)
+        da.Update(dt)
+        Assert.Equal(xml, CStr(Scalar("select body from views where name='multi'")))
+    End Sub
+
+    <Fact>
+    Public Sub SingleViewJoinsItsTablesWithAFilter()
+        LoginSa()
+        Dim w As New frmViewWizard
+        w.Statement = ""
+        w.Show()
+        Try
+            ' in single-view mode a field is picked by a double click on it
+            Dim a01 As TreeNode = w.tvStructItem.Nodes(0)
+            a01.Expand()
+            For Each f As TreeNode In a01.Nodes
+                w.tvStructItem.SelectedNode = f
+                Invoke(w, "tvStructItem_DoubleClick", Nothing, EventArgs.Empty)
+            Next
+            Dim a02 As TreeNode = w.tvStructItem.Nodes(1)
+            a02.Expand()
+            w.tvStructItem.SelectedNode = a02.Nodes(0)
+            Invoke(w, "tvStructItem_DoubleClick", Nothing, EventArgs.Empty)
+            Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
+            Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
+            Dim sql As String = CStr(Sqls(w.Statement).Rows(0)("sql"))
+            Assert.Contains("A02.A0201", sql)
+            Assert.Contains("join A02", sql)
+            Assert.NotNull(cBase.GetDataset(sql))
+        Finally
+            w.Close()
+        End Try
+    End Sub
+End Class
