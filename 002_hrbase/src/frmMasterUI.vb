@@ -554,9 +554,12 @@ Public Class frmMasterUI
             End If
         Else
             ' Tab n shows tblarray(n), so the edit form's tabs must follow the sorted table order,
-            ' with tab 0 being the master.
+            ' with tab 0 being the master. As in dgMasterData_Navigate, the sub-table is filled on
+            ' first use and rows added take the current master id as pid.
+            FillDataSet(tblarray(tc.SelectedIndex))
             dv = dsData.Tables(tblarray(tc.SelectedIndex)).DefaultView
             dv.RowFilter = "pid=" & currMasterID.ToString
+            dv.Table.Columns("pid").DefaultValue = currMasterID
             dv.Sort = "status"
             dgMasterData.DataSource = dv
             dgMasterData.CanMoveRow = True

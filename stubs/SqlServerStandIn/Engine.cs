@@ -351,6 +351,20 @@ create view syscomments as select id, 1 as colid, text from __objects where type
                 try { decl = r.GetDataTypeName(i); } catch { }
                 res.Columns.Add(new Column { Name = r.GetName(i), Decl = decl });
             }
+            // The declared type comes without its precision and scale; a numeric column takes
+            // them from the catalog.
+            if (res.Columns.Any(c => c.Decl is "numeric" or "decimal"))
+            {
+                var schema = r.GetSchemaTable();
+                for (int i = 0; i < res.Columns.Count; i++)
+                {
+                    if (res.Columns[i].Decl is not ("numeric" or "decimal")) continue;
+                    var row = schema.Rows[i];
+                    var ps = Query("select c.prec, c.scale from __cols c inner join __objects o on o.id=c.objid where o.name=$t and c.name=$c",
+                        ("$t", Convert.ToString(row["BaseTableName"])), ("$c", Convert.ToString(row["BaseColumnName"])));
+                    if (ps.Count > 0) res.Columns[i].Decl += $"({ps[0][0]},{ps[0][1]})";
+                }
+            }
             while (r.Read())
             {
                 if (cur.FmtOnly) break;

@@ -1,0 +1,71 @@
+Imports System.Reflection
+
+Public Class DataTests
+    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    Private Shared Function OpenView(ByVal xml As String) As frmMasterUI
+        Dim frm As New frmMasterUI
+        frm.Show()
+        frm.GetType().GetField("ViewName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, "multi")
+        frm.ViewString = xml
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub MasterAndSubRowsAreSavedAndReloaded()
+        LoginSa()
+        Dim xml As String = ViewTests.MultiTableViewXml()
+        Dim frm As frmMasterUI = OpenView(xml)
+        Try
+            Dim ds As DataSet = CType(Field(frm, "dsData"), DataSet)
+            Dim master As DataRow = ds.Tables("A01").NewRow
+            master("A0101") = "Wang" : master("A0105") = 1234.5 : master("status") = 1
+            ds.Tables("A01").Rows.Add(master)
+            ' a new row has a temporary id until it is saved
+            Assert.True(CInt(master("id")) < 0)
+            Using w As New MessageBoxWatcher
+                frm.SaveData()
+                Assert.StartsWith("保存成功", w.Texts(0))
+            End Using
+            Dim id As Integer = CInt(master("id"))
+            Assert.Equal("Wang", CStr(Scalar("select A0101 from A01 where id=" & id)))
+
+            ViewTests.Invoke(frm, "FillDataSet", "A02", False)
+            Dim subRow As DataRow = ds.Tables("A02").NewRow
+            subRow("pid") = id : subRow("status") = 1 : subRow("A0201") = "Acme"
+            ds.Tables("A02").Rows.Add(subRow)
+            Using w As New MessageBoxWatcher
+                frm.SaveData()
+            End Using
+            Assert.Equal(id, CInt(Scalar("select pid from A02 where A0201='Acme'")))
+
+            ' 刷新: the rows come back as saved
+            frm.ViewString = xml
+            ds = CType(Field(frm, "dsData"), DataSet)
+            Dim back As DataRow = ds.Tables("A01").Select("id=" & id)(0)
+            Assert.Equal(1234.5D, CDec(back("A0105")))
+            Assert.True(CBool(Field(frm, "Editable")))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnUnregisteredCopyEditsAtMost200Records()
+        LoginSa()
+        Dim xml As String = ViewTests.MultiTableViewXml()
+        For i As Integer = CInt(Scalar("select count(*) from A01")) To 200
+            cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'N" & i & "')")
+        Next
+        Assert.False(mBase.IsRegister)
+        Dim frm As frmMasterUI = OpenView(xml)
+        Try
+            Assert.False(CBool(Field(frm, "Editable")))
+        Finally
+            frm.Close()
+            cBase.ExecuteNonQuery("delete A01 where A0101 like 'N%'")
+        End Try
+    End Sub
+End Class
