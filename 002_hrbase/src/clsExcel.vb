@@ -7,8 +7,8 @@ Public Class clsExcel
     Private mFileName As String
 
     ''' <summary>
-    ''' The grid's visible columns, under their captions, in the order shown; code fields as
-    ''' their names.
+    ''' The grid's visible columns, under their captions, in the order shown; a code field's
+    ''' column shows its _DISP companion, the code's name.
     ''' </summary>
     Public Sub New(ByVal ds As DataSet, ByVal grid As DataGrid, ByVal fileName As String)
         mFileName = fileName
@@ -25,10 +25,7 @@ Public Class clsExcel
         For Each drv As DataRowView In dv
             Dim r As DataRow = mTable.NewRow
             For i As Integer = 0 To cols.Count - 1
-                Dim cs As DataGridColumnStyle = CType(cols(i), DataGridColumnStyle)
-                Dim v As Object = drv(cs.MappingName)
-                If TypeOf cs Is DataGridTreeViewBoxColumn AndAlso Not IsDBNull(v) Then v = cBase.GetCodeName(CInt(v), "name")
-                r(i) = v
+                r(i) = drv(CType(cols(i), DataGridColumnStyle).MappingName)
             Next
             mTable.Rows.Add(r)
         Next

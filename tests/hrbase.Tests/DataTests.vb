@@ -53,6 +53,28 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub ExportHoldsTheVisibleColumnsUnderTheirCaptionsAndCodeNames()
+        LoginSa()
+        Dim xml As String = ViewTests.MultiTableViewXml()
+        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0104) values (1, 'Export', 4)")
+        Dim frm As frmMasterUI = OpenView(xml)
+        Dim file As String = IO.Path.GetTempFileName()
+        Try
+            Dim ex As New clsExcel(CType(Field(frm, "dsData"), DataSet), frm.dgMasterData, file)
+            ex.Export2Excel()
+            Dim lines() As String = IO.File.ReadAllLines(file)
+            Dim header() As String = lines(0).Split(ControlChars.Tab)
+            Assert.Contains("姓名", header)
+            Assert.Contains("部门", header)
+            Dim row() As String = lines.First(Function(l) l.StartsWith("Export")).Split(ControlChars.Tab)
+            Assert.Equal("人事部", row(Array.IndexOf(header, "部门")))
+        Finally
+            frm.Close()
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnUnregisteredCopyEditsAtMost200Records()
         LoginSa()
         Dim xml As String = ViewTests.MultiTableViewXml()
