@@ -76,7 +76,7 @@ Public Class BlobFileBox
             Dim tempFilePath As String = System.Windows.Forms.Application.StartupPath & "\" & "temp." & GetFileExtendName(filetype)
             Dim fs As FileStream = New FileStream(tempFilePath, FileMode.Create)
             'write to disk
-            fs.Write(buffer, 0, completeCount - 1)
+            fs.Write(buffer, 0, completeCount - 2)
             'close file stream
             fs.Close()
             Dim cmd As String = "C:\Program Files\Internet Explorer\IEXPLORE.EXE "

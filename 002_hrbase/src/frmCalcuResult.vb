@@ -186,6 +186,7 @@ Public Class frmCalcuResult
             If Not isnothistory Then
                 sql &= String.Format("and {0}.status={1}", tmpstr, 1)
             End If
+            myjoinlist.Add(tmpstr)
         End If
         '获取统计条件
         tmpstr = drparam("where")

@@ -572,7 +572,7 @@ err_:
 #End Region
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
         Select Case e.Button.ImageIndex
-            Case 24 '清空用户自定义的条件
+            Case IMG_CLEAR '清空用户自定义的条件
                 FillDataSetFromXml()    '初始化条件集XML
             Case 1  '打开
                 frmCM = New frmConditionM(UnitTypeID(True))

@@ -88,6 +88,7 @@ Partial Public Class frmConditionM
             Me.dr.EndEdit()
             da.Update(Me.dt)
             dt.AcceptChanges()
+            Me.mConditionName = txt
             Me.UpdateTreeView()
         End If
     End Sub

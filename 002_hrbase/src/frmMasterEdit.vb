@@ -167,7 +167,8 @@ Partial Public Class frmMasterEdit
         Dim ID As Integer
         Dim i As Integer
 
-        ID = CInt(CType(cm.Current, DataRowView)("id"))
+        ' A row just added has no id yet; it shows no sub-rows and no picture.
+        ID = GetInt(CType(cm.Current, DataRowView)("id"))
         ' Tab 0 holds the master fields; child tabs start at 1, in the same order as ds.Tables.
         For i = 1 To TabControl1.TabPages.Count - 1
             ' The grid is the only control on each child tab, so it is taken as item 0.
@@ -212,7 +213,7 @@ Partial Public Class frmMasterEdit
         Dim ID As Integer
 
         If cm.Position = cm.Count - 1 Then
-            ID = GetInt(Tag)
+            ID = GetInt(CType(cm.Current, DataRowView)("id"))
             '区分新加的还是读取的/
             If ID > 0 Then
                 cm.AddNew()

@@ -178,7 +178,7 @@ Public Class frmStatCond
 
         Dim exp As String = mBase.GetText(btnCondition.Tag)
 
-        Dim f As New frmCondition(exp, 904, 836, True)
+        Dim f As New frmCondition(exp, UnitType, GetMasterCollID(UnitType), True)
         f.ShowDialog(Me)
 
         btnCondition.Tag = f.GetConditionXml()
