@@ -74,6 +74,7 @@ Public Class TestFormTests
     <Fact>
     Public Sub RandomValuesAreWrittenInTheKindOfTheField()
         LoginSa()
+        Dim before As Integer = CInt(Scalar("select isnull(max(id), 0) from A01"))
         For i As Integer = 1 To 3
             cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Z" & i & "')")
         Next
@@ -83,7 +84,7 @@ Public Class TestFormTests
         generaterandvalue("A01.A0106", EditType.IntegerTextBox)
         generaterandvalue("A01.A0109", EditType.MemoTextBox)
         genarate_a0101()
-        For Each r As DataRow In cBase.GetDataset("select * from A01").Tables(0).Rows
+        For Each r As DataRow In cBase.GetDataset("select * from A01 where id > " & before).Tables(0).Rows
             Assert.Equal(1155, CInt(Scalar("select collectid from codeitem where id=" & r("A0104"))))
             Assert.Contains(CStr(r("A0102")), New String() {"男", "女"})
             Assert.InRange(CDate(r("A0103")), Now.AddDays(-8001), Now)

@@ -1,0 +1,63 @@
+Public Class StatisticsTests
+    ''' <summary>The figures of a simple statistic, as frmCalcuResult shows them, by item name.</summary>
+    Private Shared Function Figures(ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal ParamArray cases() As Object) As Dictionary(Of String, Double)
+        Return Figures("A01.A0104", calcutype, includesub, where, cases)
+    End Function
+
+    Private Shared Function Figures(ByVal groupby As String, ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal cases() As Object) As Dictionary(Of String, Double)
+        Dim ds As New DataSet
+        ds.ReadXml(New IO.StringReader(mdlPublic.CalculationTemplate))
+        ds.Tables("case").Clear()
+        Dim p As DataRow = ds.Tables("param").Rows(0)
+        p("unittype") = 904 : p("groupbyitem") = groupby : p("calcuitem") = "A02.A0204" : p("calcutype") = calcutype
+        p("includesub") = includesub.ToString : p("includehistory") = "False" : p("where") = where
+        For Each c As Object In cases
+            ds.Tables("case").Rows.Add(c.ToString, "")
+        Next
+        Dim f As New frmCalcuResult(True, p, ds.Tables("case"))
+        Dim res As New Dictionary(Of String, Double)
+        For Each r As DataRow In CType(f.dg.DataSource, DataTable).Rows
+            res(CStr(r("cname"))) = If(IsDBNull(r("calcudata")), 0, CDbl(r("calcudata")))
+        Next
+        Return res
+    End Function
+
+    Private Shared Sub Person(ByVal dept As Integer, ByVal ParamArray pay() As Double)
+        Person(dept, "Acme", pay)
+    End Sub
+
+    Private Shared Sub Person(ByVal dept As Integer, ByVal firm As String, ByVal pay() As Double)
+        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0104) values (1, 'S', " & dept & ")")
+        Dim id As Integer = CInt(Scalar("select max(id) from A01"))
+        For i As Integer = 0 To pay.Length - 1
+            ' the current record of a sub-table has status 1
+            cBase.ExecuteNonQuery("insert A02 (pid, status, A0201, A0204) values (" & id & ", " & (i + 1) & ", '" & firm & "', " & pay(i) & ")")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SimpleStatisticByDepartment()
+        LoginSa()
+        cBase.ExecuteNonQuery("delete A02")
+        cBase.ExecuteNonQuery("delete A01")
+        Person(4, 100, 999)
+        Person(4, 300)
+        Person(5, "Bolt", New Double() {50})
+        cBase.GetCodeItemDataRows(1155)
+
+        Dim sum = Figures("sum", False, "", 4, 5)
+        Assert.Equal(400, sum("0101 人事部"))
+        Assert.Equal(50, sum("0102 财务部"))
+        Assert.Equal(200, Figures("avg", False, "", 4)("0101 人事部"))
+        Assert.Equal(300, Figures("max", False, "", 4)("0101 人事部"))
+        Assert.Equal(100, Figures("min", False, "", 4)("0101 人事部"))
+        Assert.Equal(2, Figures("count", False, "", 4)("0101 人事部"))
+        ' 包含下级数据 rolls the departments up into the company
+        Assert.Equal(450, Figures("sum", True, "", 3)("01 总公司"))
+        ' a filter on the table of a sub-table grouping joins that table once
+        Dim cond As String = "<conditions><condition><lbracket /><fname>A02.A0204</fname><operand>&gt;</operand><val>60</val><rbracket /><combine>and</combine><joinfield /><depict /></condition></conditions>"
+        Dim byFirm = Figures("A02.A0201", "count", False, cond, New Object() {"Acme", "Bolt"})
+        Assert.Equal(2, byFirm("Acme"))
+        Assert.Equal(0, byFirm("Bolt"))
+    End Sub
+End Class
