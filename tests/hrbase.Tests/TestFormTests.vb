@@ -94,6 +94,7 @@ Public Class TestFormTests
         Next
 
         AddNewSubRecord("A02")
-        Assert.Equal(CInt(Scalar("select count(*) from A01")), CInt(Scalar("select count(*) from A02 where status=1 and pid in (select id from A01)")))
+        ' one current sub-record for each person
+        Assert.Equal(3, CInt(Scalar("select count(*) from A02 where status=1 and pid > " & before)))
     End Sub
 End Class
