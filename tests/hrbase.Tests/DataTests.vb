@@ -34,12 +34,12 @@ Public Class DataTests
 
             ViewTests.Invoke(frm, "FillDataSet", "A02", False)
             Dim subRow As DataRow = ds.Tables("A02").NewRow
-            subRow("pid") = id : subRow("status") = 1 : subRow("A0201") = "Acme"
+            subRow("pid") = id : subRow("status") = 1 : subRow("A0201") = "Saved sub-row"
             ds.Tables("A02").Rows.Add(subRow)
             Using w As New MessageBoxWatcher
                 frm.SaveData()
             End Using
-            Assert.Equal(id, CInt(Scalar("select pid from A02 where A0201='Acme'")))
+            Assert.Equal(id, CInt(Scalar("select pid from A02 where A0201='Saved sub-row'")))
 
             ' 刷新: the rows come back as saved
             frm.ViewString = xml
