@@ -27,7 +27,7 @@ Partial Public Class frmUdFunction
     ''' by whether the function is already in the database.
     ''' </summary>
     Friend Sub SaveFunction(ByVal body As String)
-        Dim exists As Boolean = Not IsDBNull(cBase.ExecuteScalar("select id from sysobjects where type='FN' and name='" & UdfName.Replace("'", "''") & "'"))
+        Dim exists As Boolean = GetInt(SqlHelper.ExecuteScalar(ConnectionString, CommandType.Text, "select count(*) from sysobjects where type='FN' and name=@name", New SqlParameter("@name", UdfName))) > 0
         body = System.Text.RegularExpressions.Regex.Replace(body, "^\s*(CREATE|ALTER)\s+FUNCTION", IIf(exists, "ALTER", "CREATE") & " FUNCTION", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.Text, body)
         saved = True

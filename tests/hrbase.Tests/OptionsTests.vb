@@ -1,0 +1,81 @@
+Imports System.Reflection
+
+Public Class OptionsTests
+    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    Private Shared Function FindNode(ByVal nodes As TreeNodeCollection, ByVal prefix As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text.StartsWith(prefix & " ") Then Return n
+            Dim found As TreeNode = FindNode(n.Nodes, prefix)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub UserFunctionIsSavedAndListed()
+        LoginSa()
+        Dim frm As New frmUdFunction
+        frm.UdfName = "TWICE"
+        frm.SaveFunction("CREATE FUNCTION dbo.TWICE (@x int) RETURNS int AS BEGIN RETURN (@x * 2) END")
+        Assert.True(frm.saved)
+        Assert.Equal(8, CInt(Scalar("select dbo.TWICE(4)")))
+        ' saving the shown text again alters the function
+        frm.SaveFunction("CREATE FUNCTION dbo.TWICE (@x int) RETURNS int AS BEGIN RETURN (@x * 3) END")
+        Assert.Equal(12, CInt(Scalar("select dbo.TWICE(4)")))
+
+        Dim opt As New frmOptions
+        opt.UpdateUdFunction()
+        Assert.Equal(1, CInt(Scalar("select count(*) from formulas where collect=N'自定义函数' and fname='TWICE'")))
+    End Sub
+
+    <Fact>
+    Public Sub ParametersAreSavedAndReadAtTheNextLogin()
+        LoginSa()
+        Dim opt As New frmOptions
+        opt.Show()
+        opt.TabControl1.SelectedIndex = 2
+        Dim cfg As DataSet = CType(Field(opt, "dsConfigXml"), DataSet)
+        ' the lists keep their line breaks through the form
+        Assert.Contains(vbCrLf, CStr(cfg.Tables("typelist").Rows(0)("formulatypelist")))
+        cfg.Tables("typelist").Rows(0)("ViewTypeList") = "甲视图" & vbCrLf & "乙视图"
+        cfg.Tables("param").Rows(0)("maxfilesize") = "64"
+        Using w As New MessageBoxWatcher
+            opt.GetType().GetMethod("SaveParams", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(opt, Nothing)
+        End Using
+        LoginSa()
+        Assert.Equal("甲视图" & vbCrLf & "乙视图", mdlPublic.ViewTypeList)
+        Assert.Equal(3, Split(mdlPublic.FormulaTypeList, vbCrLf).Length)
+        Assert.Equal(64 * 1024, mdlPublic.MaxFileSize)
+    End Sub
+
+    <Fact>
+    Public Sub RelationTriggerSetsTheMasterFieldFromTheCurrentSubRow()
+        LoginSa()
+        Dim frm As New frmRelate
+        frm.Show()
+        Try
+            frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0101")
+            frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0203")
+            frm.GetType().GetMethod("create_relate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+            Assert.Equal(1, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
+
+            cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'before')")
+            Dim id As Integer = CInt(Scalar("select max(id) from A01"))
+            cBase.ExecuteNonQuery("insert A02 (pid, status, A0203) values (" & id & ", 2, 'old post')")
+            Assert.Equal("before", CStr(Scalar("select A0101 from A01 where id=" & id)))
+            cBase.ExecuteNonQuery("insert A02 (pid, status, A0203) values (" & id & ", 1, 'manager')")
+            Assert.Equal("manager", CStr(Scalar("select A0101 from A01 where id=" & id)))
+
+            ' 取消关联
+            frm.lbRelateFlds.SelectedIndex = 0
+            frm.GetType().GetMethod("delete_relate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+            Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
+            Assert.Equal(0, CInt(Scalar("select count(*) from relate")))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+End Class
