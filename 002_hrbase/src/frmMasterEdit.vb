@@ -47,9 +47,6 @@ Partial Public Class frmMasterEdit
             lblyPos = posY
 
             If i = 0 Then
-                ' The form's Tag follows the current record's id. A value below 1 marks an unsaved
-                ' new record.
-                Me.DataBindings.Add(New Binding("tag", dvMaster, "id"))
                 '第一页，单个记录
                 For colctrl = 0 To dvfields.Count - 1
 
@@ -62,7 +59,10 @@ Partial Public Class frmMasterEdit
                     Select Case myEdittype
                         Case EditType.CheckBox
                             ctrl = New myCheckBox()
-                            ctrl.DataBindings.Add(New Binding("checked", dvMaster, tname))
+                            Dim bCheck As New Binding("checked", dvMaster, tname)
+                            ' An empty bit shows unchecked, as the other forms' check boxes do.
+                            AddHandler bCheck.Format, AddressOf NullToBoolean
+                            ctrl.DataBindings.Add(bCheck)
 
                         Case EditType.StringTextBox, EditType.NumericTextBox, EditType.IntegerTextBox
                             ctrl = New myTextBox()
@@ -122,6 +122,10 @@ Partial Public Class frmMasterEdit
                 Next
                 ' The master table name is read back in PositionChanged for image and file fields.
                 tabview.Tag = dvMaster.Table.TableName
+                ' The form's Tag follows the current record's id. A value below 1 marks an unsaved
+                ' new record. Bound after the fields: under Mono a binding of the form made first
+                ' keeps the fields' bindings from ever binding.
+                Me.DataBindings.Add(New Binding("tag", dvMaster, "id"))
             Else
                 Dim dtg As MyDataGrid
 
@@ -213,7 +217,7 @@ Partial Public Class frmMasterEdit
         Dim ID As Integer
 
         If cm.Position = cm.Count - 1 Then
-            ID = GetInt(CType(cm.Current, DataRowView)("id"))
+            ID = GetInt(Tag)
             '区分新加的还是读取的/
             If ID > 0 Then
                 cm.AddNew()
