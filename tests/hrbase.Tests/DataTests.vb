@@ -2,7 +2,10 @@ Imports System.Reflection
 
 Public Class DataTests
     Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+        Dim f As FieldInfo = target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        ' a WithEvents field is a property
+        If f Is Nothing Then Return target.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target, Nothing)
+        Return f.GetValue(target)
     End Function
 
     Private Shared Function OpenView(ByVal xml As String) As frmMasterUI
@@ -72,6 +75,28 @@ Public Class DataTests
             frm.Close()
             IO.File.Delete(file)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub PictureIsStoredAndReadBack()
+        LoginSa()
+        cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Photo')")
+        Dim id As Integer = CInt(Scalar("select max(id) from A01"))
+        Dim bmp As New Bitmap(12, 7)
+        bmp.SetPixel(3, 4, Color.Red)
+        Dim ms As New IO.MemoryStream
+        bmp.Save(ms, Imaging.ImageFormat.Png)
+        Dim box As New ImageBox
+        box.SetImageInfo(id, "A01", "A0107")
+        Dim pic As PictureBox = CType(Field(box, "Picture1"), PictureBox)
+        pic.Image = Image.FromStream(New IO.MemoryStream(ms.ToArray()))
+        ViewTests.Invoke(box, "SavePicture")
+        Assert.False(IsDBNull(Scalar("select A0107 from A01 where id=" & id)))
+
+        pic.Image = Nothing
+        ViewTests.Invoke(box, "DisplayPicture")
+        Assert.Equal(New Size(12, 7), pic.Image.Size)
+        Assert.Equal(Color.Red.ToArgb(), CType(pic.Image, Bitmap).GetPixel(3, 4).ToArgb())
     End Sub
 
     <Fact>
