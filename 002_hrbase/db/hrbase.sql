@@ -809,8 +809,10 @@ INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES ('>', N'大于
 INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES ('>=', N'大于等于', ',3,4,5,', 4)
 INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES ('<', N'小于', ',3,4,5,', 5)
 INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES ('<=', N'小于等于', ',3,4,5,', 6)
-INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' like ', N'包含', ',1,2,8,', 7)
-INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' not like ', N'不包含', ',1,2,8,', 8)
+INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' LIKE ', N'包含', ',1,2,8,', 7)
+INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' IN ', N'属于', ',3,4,9,', 8)
+INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' NOT IN ', N'不属于', ',3,4,9,', 9)
+INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' BETWEEN ', N'介于', ',3,4,5,', 10)
 GO
 INSERT INTO pconfig (configxml, codeitemstructchanged) VALUES (N'<root><typelist><formulatypelist>字符函数
 数字函数

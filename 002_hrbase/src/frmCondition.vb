@@ -286,6 +286,8 @@ err_:
                 Else
                     JoinField_ToCodeItem = ""
                 End If
+                ' Under Mono the bound list loses its selection when its filter changes.
+                If cbOperand.SelectedIndex < 0 AndAlso cbOperand.Items.Count > 0 Then cbOperand.SelectedIndex = 0
                 cbOperand_SelectedIndexChanged(Nothing, Nothing)
             End If
         End If
