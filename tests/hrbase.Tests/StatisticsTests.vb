@@ -60,4 +60,42 @@ Public Class StatisticsTests
         Assert.Equal(2, byFirm("Acme"))
         Assert.Equal(0, byFirm("Bolt"))
     End Sub
+
+    Private Shared Function Dept(ByVal id As Integer) As String
+        Return "<conditions><condition><lbracket /><fname>A01.A0104</fname><operand>=</operand><val>" & id & "</val><rbracket /><combine>AND</combine><joinfield /><depict /></condition></conditions>"
+    End Function
+
+    <Fact>
+    Public Sub CrossTableOfFiguresByDepartment()
+        LoginSa()
+        cBase.ExecuteNonQuery("delete A02")
+        cBase.ExecuteNonQuery("delete A01")
+        Person(4, 100, 999)
+        Person(4, 300)
+        Person(5, 50)
+
+        Dim ds As New DataSet
+        ds.ReadXml(New IO.StringReader(mdlPublic.StatisticTemplate))
+        Dim conds As DataTable = ds.Tables("cond")
+        conds.Clear()
+        ds.Tables("param").Rows(0)("unittype") = 904 : ds.Tables("param").Rows(0)("stattypeonrow") = 1 : ds.Tables("param").Rows(0)("where") = ""
+        ' rows: the figures; columns: the departments
+        conds.Rows.Add("0", "1", "", "人数", "", "", "", "0", "", "")
+        conds.Rows.Add("1", "1", "", "工资合计", "", "", "", "1", "A02.A0204", "")
+        conds.Rows.Add("0", "2", "", "人事部", "", "", Dept(4), "0", "", "")
+        conds.Rows.Add("1", "2", "", "财务部", "", "", Dept(5), "0", "", "")
+        Dim sw As New IO.StringWriter
+        ds.WriteXml(sw)
+
+        Dim frm As New frmStatistic
+        frm.StatXmlString = sw.ToString
+        frm.GetType().GetMethod("StatisticByConds", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+        Dim table As DataTable = CType(frm.dg.DataSource, DataTable)
+        Dim count As DataRow = table.Select("项目='人数'")(0)
+        Dim pay As DataRow = table.Select("项目='工资合计'")(0)
+        Assert.Equal(2, CInt(count("人事部")))
+        Assert.Equal(1, CInt(count("财务部")))
+        Assert.Equal(400, CDbl(pay("人事部")))
+        Assert.Equal(50, CDbl(pay("财务部")))
+    End Sub
 End Class
