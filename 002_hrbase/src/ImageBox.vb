@@ -369,6 +369,7 @@ Public Class ImageBox
             HidePnlPop()
         Else
             frmPop.TopLevel = True
+            frmPop.StartPosition = FormStartPosition.Manual
             SetpnlPopLocation(DisplayPicture)
             If mShowModelForm Then
                 ' ShowDialog blocks until the pop-up is closed.

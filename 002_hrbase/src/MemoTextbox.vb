@@ -79,6 +79,7 @@ Public Class MemoTextbox
         ' Location is relative to Parent, so Parent must be set before the popup opens.
         rect = Me.Parent.RectangleToScreen(New Rectangle(Me.Location, Me.Size))
         frmPop.TopLevel = True
+        frmPop.StartPosition = FormStartPosition.Manual
         If TypeOf frmPop Is System.Windows.Forms.Panel Then
             winStyle = GetWindowLong(frmPop.Handle.ToInt32, GWL_EXSTYLE)
             winStyle = winStyle Or &H80 'WS_EX_TOOLWINDOW
