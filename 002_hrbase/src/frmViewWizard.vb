@@ -72,7 +72,8 @@ TryAgain:
                 ' empty template is loaded instead.
                 chkLeftJoin.Checked = dsXml.Tables("param").Rows(0)("leftjoin")
                 dvFields = dsXml.Tables("fields").DefaultView
-                cbUnitType.SelectedValue = dsXml.Tables("param").Rows(0)("unittype")
+                ' The XML holds text; the list's values are integers, and Mono matches them exactly.
+                cbUnitType.SelectedValue = CInt(dsXml.Tables("param").Rows(0)("unittype"))
                 tvStructItem.PIDValue = cbUnitType.SelectedValue
                 ' Set after dvFields is assigned, because the IsSingleView setter refills the
                 ' field list from dvFields.

@@ -54,6 +54,14 @@ Public Class ViewTests
         dt.Rows.Add(r)
         da.Update(dt)
         Assert.Equal(xml, CStr(Scalar("select body from views where name='multi'")))
+
+        ' reopened in the wizard for editing, it keeps its mode and fields
+        Dim w As New frmViewWizard
+        Using mb As New MessageBoxWatcher
+            w.Statement = xml
+            Assert.Empty(mb.Texts)
+        End Using
+        Assert.False(w.IsSingleView)
     End Sub
 
     <Fact>
