@@ -8,7 +8,7 @@ Partial Public Class frmAbout
         MyBase.New()
         InitializeComponent()
         lblTitle.Text = New AssemblyInfo().Title
-        lblVersion.Text = "版本 " & Application.ProductVersion
+        lblVersion.Text = "版本 " & GetType(frmAbout).Assembly.GetName().Version.ToString
         lblRegister.Text = IIf(mBase.IsRegister, "软件已注册", "软件还未注册")
     End Sub
 
