@@ -1,10 +1,6 @@
 Imports System.Reflection
 
 Public Class CodeAndStructureTests
-    Private Shared Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Function
-
     <Fact>
     Public Sub CodeClassFieldBecomesACodeItemColumnAndItsProcedures()
         LoginSa()
@@ -63,7 +59,7 @@ Public Class CodeAndStructureTests
         Dim frm As New frmCodeManager
         frm.Show()
         Try
-            Dim xc As CodeManager = CType(frm.GetType().GetField("xCManager", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), CodeManager)
+            Dim xc As CodeManager = CType(Field(frm, "xCManager"), CodeManager)
             Dim items As DataTable = xc.DataSet.Tables("item")
             Dim top As DataRow = items.NewRow
             top("id") = xc.GetMaxID : top("pid") = 0 : top("collectid") = 1155 : top("code") = mdlCodeItem.GetNewCode("", "01") : top("name") = "Branch" : top("cptr") = False

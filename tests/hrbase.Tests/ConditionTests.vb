@@ -1,15 +1,6 @@
 Imports System.Reflection
 
 Public Class ConditionTests
-    Private Shared Function FindNode(ByVal nodes As TreeNodeCollection, ByVal prefix As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text.StartsWith(prefix & " ") Then Return n
-            Dim found As TreeNode = FindNode(n.Nodes, prefix)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     <Fact>
     Public Sub ConditionIsBuiltSavedByNameAndFilters()
         LoginSa()
@@ -38,7 +29,7 @@ Public Class ConditionTests
             cm.strXml = xml
             cm.tv.SelectedNode = cm.tv.Nodes(0)
             cm.txtName.Text = "seniors"
-            cm.GetType().GetMethod("bSave_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cm, New Object() {Nothing, EventArgs.Empty})
+            Invoke(cm, "bSave_Click", Nothing, EventArgs.Empty)
             Assert.Equal("seniors", cm.ConditionName)
             Assert.Equal(xml, CStr(Scalar("select body from conditions where name='seniors'")))
 

@@ -1,13 +1,6 @@
 Imports System.Reflection
 
 Public Class DataTests
-    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
-        Dim f As FieldInfo = target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        ' a WithEvents field is a property
-        If f Is Nothing Then Return target.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target, Nothing)
-        Return f.GetValue(target)
-    End Function
-
     Private Shared Function OpenView(ByVal xml As String) As frmMasterUI
         Dim frm As New frmMasterUI
         frm.Show()
@@ -35,7 +28,7 @@ Public Class DataTests
             Dim id As Integer = CInt(master("id"))
             Assert.Equal("Wang", CStr(Scalar("select A0101 from A01 where id=" & id)))
 
-            ViewTests.Invoke(frm, "FillDataSet", "A02", False)
+            Invoke(frm, "FillDataSet", "A02", False)
             Dim subRow As DataRow = ds.Tables("A02").NewRow
             subRow("pid") = id : subRow("status") = 1 : subRow("A0201") = "Saved sub-row"
             ds.Tables("A02").Rows.Add(subRow)
@@ -90,11 +83,11 @@ Public Class DataTests
         box.SetImageInfo(id, "A01", "A0107")
         Dim pic As PictureBox = CType(Field(box, "Picture1"), PictureBox)
         pic.Image = Image.FromStream(New IO.MemoryStream(ms.ToArray()))
-        ViewTests.Invoke(box, "SavePicture")
+        Invoke(box, "SavePicture")
         Assert.False(IsDBNull(Scalar("select A0107 from A01 where id=" & id)))
 
         pic.Image = Nothing
-        ViewTests.Invoke(box, "DisplayPicture")
+        Invoke(box, "DisplayPicture")
         Assert.Equal(New Size(12, 7), pic.Image.Size)
         Assert.Equal(Color.Red.ToArgb(), CType(pic.Image, Bitmap).GetPixel(3, 4).ToArgb())
     End Sub

@@ -1,19 +1,6 @@
 Imports System.Reflection
 
 Public Class OptionsTests
-    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
-    End Function
-
-    Private Shared Function FindNode(ByVal nodes As TreeNodeCollection, ByVal prefix As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text.StartsWith(prefix & " ") Then Return n
-            Dim found As TreeNode = FindNode(n.Nodes, prefix)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     <Fact>
     Public Sub UserFunctionIsSavedAndListed()
         LoginSa()
@@ -34,6 +21,7 @@ Public Class OptionsTests
     <Fact>
     Public Sub ParametersAreSavedAndReadAtTheNextLogin()
         LoginSa()
+        Dim saved As String = CStr(Scalar("select configxml from pconfig"))
         Dim opt As New frmOptions
         opt.Show()
         opt.TabControl1.SelectedIndex = 2
@@ -43,12 +31,14 @@ Public Class OptionsTests
         cfg.Tables("typelist").Rows(0)("ViewTypeList") = "甲视图" & vbCrLf & "乙视图"
         cfg.Tables("param").Rows(0)("maxfilesize") = "64"
         Using w As New MessageBoxWatcher
-            opt.GetType().GetMethod("SaveParams", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(opt, Nothing)
+            Invoke(opt, "SaveParams")
         End Using
         LoginSa()
         Assert.Equal("甲视图" & vbCrLf & "乙视图", mdlPublic.ViewTypeList)
         Assert.Equal(3, Split(mdlPublic.FormulaTypeList, vbCrLf).Length)
         Assert.Equal(64 * 1024, mdlPublic.MaxFileSize)
+        cBase.ExecuteNonQuery("update pconfig set configxml=N'" & saved.Replace("'", "''") & "'")
+        opt.Close()
     End Sub
 
     <Fact>
@@ -59,7 +49,7 @@ Public Class OptionsTests
         Try
             frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0101")
             frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0203")
-            frm.GetType().GetMethod("create_relate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+            Invoke(frm, "create_relate", Nothing, EventArgs.Empty)
             Assert.Equal(1, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
 
             cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'before')")
@@ -71,7 +61,7 @@ Public Class OptionsTests
 
             ' 取消关联
             frm.lbRelateFlds.SelectedIndex = 0
-            frm.GetType().GetMethod("delete_relate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {Nothing, EventArgs.Empty})
+            Invoke(frm, "delete_relate", Nothing, EventArgs.Empty)
             Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
             Assert.Equal(0, CInt(Scalar("select count(*) from relate")))
         Finally

@@ -89,7 +89,7 @@ Public Class StatisticsTests
 
         Dim frm As New frmStatistic
         frm.StatXmlString = sw.ToString
-        frm.GetType().GetMethod("StatisticByConds", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+        Invoke(frm, "StatisticByConds")
         Dim table As DataTable = CType(frm.dg.DataSource, DataTable)
         Dim count As DataRow = table.Select("项目='人数'")(0)
         Dim pay As DataRow = table.Select("项目='工资合计'")(0)

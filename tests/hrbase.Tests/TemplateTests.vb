@@ -2,10 +2,6 @@ Imports System.Reflection
 Imports hr_base.csharpdll
 
 Public Class TemplateTests
-    Private Shared Sub Raise(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
-        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Sub
-
     <Fact>
     Public Sub DroppedFieldIsFramedMovedAndResizedByAHandle()
         LoginSa()
@@ -20,7 +16,7 @@ Public Class TemplateTests
             Next
             Dim data As New DataObject("hr_base.myTreeNode", node)
             Dim at As Point = frm.Panel2.PointToScreen(New Point(20, 20))
-            Raise(frm, "pnl_DragDrop", frm.pnlParent, New DragEventArgs(data, 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move))
+            Invoke(frm, "pnl_DragDrop", frm.pnlParent, New DragEventArgs(data, 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move))
 
             Dim frame As TrackCom = CType(frm.pnlParent.Controls("A0101"), TrackCom)
             Assert.NotNull(frm.pnlParent.Controls("lblA0101"))
@@ -29,25 +25,25 @@ Public Class TemplateTests
 
             ' move: press inside, drag by (15, 10)
             Dim left As Integer = frame.Left, top As Integer = frame.Top
-            Raise(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.None, 0, 30, 10, 0))
-            Raise(frame, "TrackCom_MouseDown", frame, New MouseEventArgs(MouseButtons.Left, 1, 30, 10, 0))
-            Raise(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.Left, 0, 45, 20, 0))
-            Raise(frame, "TrackCom_MouseUp", frame, New MouseEventArgs(MouseButtons.Left, 1, 45, 20, 0))
+            Invoke(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.None, 0, 30, 10, 0))
+            Invoke(frame, "TrackCom_MouseDown", frame, New MouseEventArgs(MouseButtons.Left, 1, 30, 10, 0))
+            Invoke(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.Left, 0, 45, 20, 0))
+            Invoke(frame, "TrackCom_MouseUp", frame, New MouseEventArgs(MouseButtons.Left, 1, 45, 20, 0))
             Assert.Equal(left + 15, frame.Left)
             Assert.Equal(top + 10, frame.Top)
 
             ' the right-hand handle widens the frame, and the control follows
             Dim width As Integer = frame.Width
             Dim y As Integer = (frame.Height - 6) \ 2 + 2
-            Raise(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.None, 0, width - 3, y, 0))
-            Raise(frame, "TrackCom_MouseDown", frame, New MouseEventArgs(MouseButtons.Left, 1, width - 3, y, 0))
-            Raise(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.Left, 0, width + 37, y, 0))
+            Invoke(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.None, 0, width - 3, y, 0))
+            Invoke(frame, "TrackCom_MouseDown", frame, New MouseEventArgs(MouseButtons.Left, 1, width - 3, y, 0))
+            Invoke(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.Left, 0, width + 37, y, 0))
             Assert.Equal(width + 40, frame.Width)
             Assert.Equal(frame.Width - 12, ctrl.Width)
             ' it never gets down to the 12-pixel margin
-            Raise(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.Left, 0, -500, y, 0))
+            Invoke(frame, "TrackCom_MouseMove", frame, New MouseEventArgs(MouseButtons.Left, 0, -500, y, 0))
             Assert.Equal(width + 40, frame.Width)
-            Raise(frame, "TrackCom_MouseUp", frame, New MouseEventArgs(MouseButtons.Left, 1, 0, y, 0))
+            Invoke(frame, "TrackCom_MouseUp", frame, New MouseEventArgs(MouseButtons.Left, 1, 0, y, 0))
         Finally
             frm.Close()
         End Try

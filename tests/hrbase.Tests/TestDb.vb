@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Reflection
 Imports Microsoft.ApplicationBlocks.Data
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -21,6 +22,28 @@ Friend Module TestDb
     Friend Sub LoginSa()
         Assert.Equal("", Login("sa", "sa"))
     End Sub
+
+    ''' <summary>Calls a private handler or routine of the program's form or class.</summary>
+    Friend Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    ''' <summary>A private field of a form; a WithEvents field is a property.</summary>
+    Friend Function Field(ByVal target As Object, ByVal name As String) As Object
+        Dim f As FieldInfo = target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        If f Is Nothing Then Return target.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target, Nothing)
+        Return f.GetValue(target)
+    End Function
+
+    ''' <summary>The tree node of a structure item: its text starts with the item's name.</summary>
+    Friend Function FindNode(ByVal nodes As TreeNodeCollection, ByVal prefix As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text.StartsWith(prefix & " ") Then Return n
+            Dim found As TreeNode = FindNode(n.Nodes, prefix)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
 
     Friend Function Scalar(ByVal sql As String, ByVal ParamArray ps() As SqlParameter) As Object
         Return SqlHelper.ExecuteScalar(mBase.ConnectionString, CommandType.Text, sql, ps)

@@ -1,10 +1,6 @@
 Imports System.Reflection
 
 Public Class UserTests
-    Private Shared Sub Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
-        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Sub
-
     Private Shared Sub Check(ByVal nodes As TreeNodeCollection, ByVal text As String)
         For Each n As TreeNode In nodes
             If n.Text = text OrElse n.Text.EndsWith(" " & text) Then n.Checked = True

@@ -2,10 +2,6 @@ Imports System.Reflection
 Imports System.Data.SqlClient
 
 Public Class ViewTests
-    Friend Shared Sub Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
-        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Sub
-
     ''' <summary>A view of A01 and A02 with all their fields, made in the wizard's multi-table mode.</summary>
     Friend Shared Function MultiTableViewXml() As String
         Dim w As New frmViewWizard
