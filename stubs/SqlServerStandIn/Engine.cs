@@ -308,13 +308,11 @@ create view syscomments as select id, 1 as colid, text from __objects where type
                 return;
             case "create":
                 if (t.Count > 1 && t[1].Is("table")) { CreateTable(t, f); return; }
-                if (t.Count > 1 && (t[1].Is("index") || t[1].Is("unique") || t[1].Is("clustered") || t[1].Is("nonclustered"))) { Plain(t, f, 0); return; }
                 break;
             case "alter":
                 if (t.Count > 1 && t[1].Is("table")) { AlterTable(t, f); return; }
                 break;
             case "drop": Drop(t, f); return;
-            case "truncate": Plain(new List<Token> { new(TK.Word, "delete", 0, 0), new(TK.Word, "from", 0, 0) }.Concat(t.Skip(2)).ToList(), f, 0xC4); return;
             case "select":
                 if (t.Count > 2 && t[1].Kind == TK.Var && t[2].IsOp("=")) { SelectAssign(t, f); return; }
                 Select(t, f); return;
@@ -323,12 +321,6 @@ create view syscomments as select id, 1 as colid, text from __objects where type
             case "delete": Dml(t, f, 0xC4); return;
         }
         throw new SqlError($"Incorrect syntax near '{t[0].Text}'.", 102);
-    }
-
-    void Plain(List<Token> t, Frame f, byte curcmd)
-    {
-        using var cmd = Command(Translate(t, f, out var vars), vars, f);
-        Wrap(() => cmd.ExecuteNonQuery());
     }
 
     static T Wrap<T>(Func<T> a)
@@ -378,7 +370,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
         foreach (var c in res.Columns) c.Identity = c.Decl == "INTEGER";
         res.Count = res.Rows.Count;
         cur.RowCount = res.Count;
-        if (depth == 0 || true) cur.Output.Add(res);
+        cur.Output.Add(res);
     }
 
     void SelectAssign(List<Token> t, Frame f)

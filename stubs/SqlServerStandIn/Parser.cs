@@ -18,7 +18,7 @@ sealed class Parser
 {
     static readonly HashSet<string> Starts = new(StringComparer.OrdinalIgnoreCase)
     { "select", "insert", "update", "delete", "create", "alter", "drop", "if", "begin", "end", "else", "return", "declare",
-      "set", "exec", "execute", "use", "grant", "revoke", "deny", "print", "while", "truncate", "commit", "rollback" };
+      "set", "exec", "execute", "use", "grant", "revoke", "deny", "print", "while", "commit", "rollback" };
 
     readonly List<Token> t;
     readonly string src;

@@ -76,13 +76,6 @@ sealed partial class Engine
                 cur.Output.Add(res);
                 return true;
             }
-            case "sp_executesql":
-            {
-                var f = new Frame();
-                foreach (var x in a.Skip(2)) if (x.Name != null) f.Vars[x.Name.ToLowerInvariant()] = x.Value;
-                ExecList(Parser.Parse(ArgS(a, 0, "@stmt") ?? ""), f);
-                return true;
-            }
         }
         return false;
     }

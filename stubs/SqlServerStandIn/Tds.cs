@@ -24,7 +24,6 @@ sealed class TdsConnection
             while (true)
             {
                 var (type, data) = ReadMessage();
-                if (Environment.GetEnvironmentVariable("STANDIN_TRACE") != null) Console.Error.WriteLine($"packet 0x{type:X2} {data?.Length}");
                 if (data == null) return;
                 switch (type)
                 {
@@ -37,7 +36,7 @@ sealed class TdsConnection
                 }
             }
         }
-        catch (IOException e) { if (Environment.GetEnvironmentVariable("STANDIN_TRACE") != null) Console.Error.WriteLine(e); }
+        catch (IOException) { }
         catch (ObjectDisposedException) { }
     }
 
