@@ -609,6 +609,7 @@ err_:
                     frmCM = Nothing
                 End With
             Case 23 '确定
+                mStatement = GetConditionXml()
                 IsFinish = True
                 Me.Close()
             Case 35 '取消
