@@ -16,6 +16,14 @@ Public Class OptionsTests
         Dim opt As New frmOptions
         opt.UpdateUdFunction()
         Assert.Equal(1, CInt(Scalar("select count(*) from formulas where collect=N'自定义函数' and fname='TWICE'")))
+
+        ' formula rows are edited and saved through their adapter, as 函数管理 saves them
+        Dim da = mdlDataAdapter.GetDataAdpterByTableName("formulas")
+        Dim dt As New DataTable
+        da.Fill(dt)
+        dt.Select("fname='abs'")(0)("fmemo") = "absolute value"
+        da.Update(dt)
+        Assert.Equal("absolute value", CStr(Scalar("select fmemo from formulas where fname='abs'")))
     End Sub
 
     <Fact>

@@ -58,6 +58,16 @@ Public Class ViewTests
             Assert.Empty(mb.Texts)
         End Using
         Assert.False(w.IsSingleView)
+
+        ' stopped, it leaves the list of views to choose from; then it is deleted
+        r("isstop") = True
+        da.Update(dt)
+        cBase.GetDataTable("views", True, False)
+        Dim list As New frmViewList
+        Assert.DoesNotContain("multi", list.tvViews.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) n.Text))
+        r.Delete()
+        da.Update(dt)
+        Assert.Equal(0, CInt(Scalar("select count(*) from views where name='multi'")))
     End Sub
 
     <Fact>
