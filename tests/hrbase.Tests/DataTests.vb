@@ -71,6 +71,40 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub LeftPanelFiltersByCodeWithItsSubLevelsAndByChoice()
+        LoginSa()
+        cBase.ExecuteNonQuery("delete A02")
+        cBase.ExecuteNonQuery("delete A01")
+        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0102, A0104) values (1, 'P1', '男', 4)")
+        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0102, A0104) values (1, 'P2', '女', 5)")
+        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0102, A0104) values (1, 'P3', '女', 4)")
+        Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml(True))
+        Try
+            Dim master As DataView = CType(Field(frm, "dvMaster"), DataView)
+            frm.cbFilterFields.SelectedIndex = frm.cbFilterFields.FindString("A0104")
+            frm.tvFilter.SelectedNode = FindNode(frm.tvFilter.Nodes, "01")
+            ' the company alone holds nobody; with its sub-levels it holds everyone
+            Assert.Equal(0, master.Count)
+            frm.chkIncludeSub.Checked = True
+            frm.tvFilter.SelectedNode = Nothing
+            frm.tvFilter.SelectedNode = FindNode(frm.tvFilter.Nodes, "01")
+            Assert.Equal(3, master.Count)
+            frm.chkIncludeSub.Checked = False
+            frm.tvFilter.SelectedNode.Expand()
+            frm.tvFilter.SelectedNode = FindNode(frm.tvFilter.Nodes, "0101")
+            Assert.Equal(2, master.Count)
+
+            frm.cbFilterFields.SelectedIndex = frm.cbFilterFields.FindString("A0102")
+            frm.lbFilter.SelectedIndex = frm.lbFilter.FindStringExact("女")
+            Assert.Equal(2, master.Count)
+            frm.lbFilter.SelectedIndex = 0
+            Assert.Equal(3, master.Count)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PictureIsStoredAndReadBack()
         LoginSa()
         cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Photo')")

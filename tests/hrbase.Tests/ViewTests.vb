@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 
 Public Class ViewTests
     ''' <summary>A view of A01 and A02 with all their fields, made in the wizard's multi-table mode.</summary>
-    Friend Shared Function MultiTableViewXml() As String
+    Friend Shared Function MultiTableViewXml(Optional ByVal withFilters As Boolean = False) As String
         Dim w As New frmViewWizard
         w.Statement = ""
         w.Show()
@@ -16,6 +16,11 @@ Public Class ViewTests
                 Next
             Next
             Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
+            If withFilters Then
+                For i As Integer = 0 To w.lbFilterFields.Items.Count - 1
+                    w.lbFilterFields.SetItemChecked(i, True)
+                Next
+            End If
             Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
             Assert.True(w.IsFinish)
             Return w.Statement
