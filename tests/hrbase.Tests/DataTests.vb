@@ -105,6 +105,28 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub ColumnSettingsHideAndShowColumns()
+        LoginSa()
+        Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
+        Try
+            Dim style As DataGridColumnStyle = frm.dgMasterData.TableStyles("A01").GridColumnStyles("A0101")
+            Dim cs As New frmColumnStyle
+            cs.SetDataGrid(frm.dgMasterData, "A01", False)
+            Dim node As TreeNode = cs.tv.Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "A01").Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "A0101")
+            node.Checked = False
+            Invoke(cs, "btnOk_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(0, style.Width)
+            cs = New frmColumnStyle
+            cs.SetDataGrid(frm.dgMasterData, "A01", False)
+            cs.tv.Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "A01").Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "A0101").Checked = True
+            Invoke(cs, "btnOk_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(80, style.Width)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PictureIsStoredAndReadBack()
         LoginSa()
         cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Photo')")
