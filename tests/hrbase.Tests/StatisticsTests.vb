@@ -61,6 +61,48 @@ Public Class StatisticsTests
         Assert.Equal(0, byFirm("Bolt"))
     End Sub
 
+    <Fact>
+    Public Sub TemplateIsSavedOpenedAndACancelledOpenOpensNothing()
+        LoginSa()
+        Dim body As String = mdlPublic.CalculationTemplate
+        Dim save As New frmCalculationM(1)
+        save.Text = "保存统计模板"
+        save.strXml = body
+        save.tv.SelectedNode = save.tv.Nodes(0)
+        save.txtName.Text = "by department"
+        Invoke(save, "bSave_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("by department", save.CalcuTemplateName)
+
+        ' one dialog serves every open, as in 简单统计
+        Dim open As New frmCalculationM(1)
+        open.Text = "打开统计模板"
+        WhileShown(open, "bOpen_Click")
+        Assert.Equal("by department", open.CalcuTemplateName)
+        Assert.Equal(body, open.strXml)
+
+        ' opened again and cancelled, it gives nothing to open
+        WhileShown(open, "bCancel_Click")
+        Assert.Equal("", open.CalcuTemplateName)
+        Assert.Equal("", open.strXml)
+    End Sub
+
+    ''' <summary>Shows the dialog, picks the template and presses the button while it is shown.</summary>
+    Private Shared Sub WhileShown(ByVal dlg As frmCalculationM, ByVal button As String)
+        Dim t As New Timer
+        t.Interval = 100
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               dlg.tv.SelectedNode = FindTemplate(dlg.tv.Nodes, "by department")
+                               Invoke(dlg, button, Nothing, EventArgs.Empty)
+                           End Sub
+        t.Start()
+        dlg.ShowDialog()
+    End Sub
+
+    Private Shared Function FindTemplate(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
+        Return nodes.Cast(Of TreeNode).SelectMany(Function(c) c.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = name)
+    End Function
+
     Private Shared Function Dept(ByVal id As Integer) As String
         Return "<conditions><condition><lbracket /><fname>A01.A0104</fname><operand>=</operand><val>" & id & "</val><rbracket /><combine>AND</combine><joinfield /><depict /></condition></conditions>"
     End Function
