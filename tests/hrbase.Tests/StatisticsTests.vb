@@ -99,6 +99,26 @@ Public Class StatisticsTests
         dlg.ShowDialog()
     End Sub
 
+    <Fact>
+    Public Sub ChartAndExportOfAResultTableGoToExcel()
+        Dim dt As New DataTable
+        dt.Columns.Add("cname") : dt.Columns.Add("calcudata", GetType(Double))
+        dt.Rows.Add("0101 人事部", 400) : dt.Rows.Add("0102 财务部", 50)
+        Dim before As New HashSet(Of String)(IO.Directory.GetFiles(IO.Path.GetTempPath(), "excel-*.txt"))
+        Using w As New MessageBoxWatcher
+            Dim ex As New clsExcel(dt)
+            ex.DisplayChart()
+            ex.Export2Excel_SingleTable()
+            Assert.Empty(w.Texts)
+        End Using
+        Dim written = IO.Directory.GetFiles(IO.Path.GetTempPath(), "excel-*.txt").Where(Function(f) Not before.Contains(f)).ToList()
+        Assert.Equal(2, written.Count)
+        For Each f As String In written
+            Assert.Equal(New String() {"cname" & vbTab & "calcudata", "0101 人事部" & vbTab & "400", "0102 财务部" & vbTab & "50"}, IO.File.ReadAllLines(f))
+            IO.File.Delete(f)
+        Next
+    End Sub
+
     Private Shared Function FindTemplate(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
         Return nodes.Cast(Of TreeNode).SelectMany(Function(c) c.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = name)
     End Function
