@@ -38,6 +38,8 @@ Public Class frmStatistic
 		Me.cbUnitType.ValueMember = "id"
 		Me.cbUnitType.DataSource = cBase.GetUnitTypeDataTable()
 		StatXmlString = ""
+		' Mono's grid fails when it loses the focus without a list, so it shows the empty frame.
+		dg.DataSource = dtFrame
 
 		mdlImageData.SetToolbarImage_frmStatistic(Me.ToolBar1)
 	End Sub
