@@ -179,11 +179,19 @@ namespace SQLDMO
         private readonly Database db;
         internal StoredProcedures(Database db) { this.db = db; }
 
+        private List<StoredProcedure> Load(string filter, params SqlParameter[] ps)
+        {
+            var list = new List<StoredProcedure>();
+            foreach (DataRow r in db.Query("select o.name, c.text from sysobjects o inner join syscomments c on c.id=o.id where o.type='P'" + filter + " order by o.name", ps).Rows)
+                list.Add(new StoredProcedure2 { db = db, Name = (string)r["name"], Text = (string)r["text"] });
+            return list;
+        }
+
         public StoredProcedure Item(object Index)
         {
-            var dt = db.Query("select o.name, c.text from sysobjects o inner join syscomments c on c.id=o.id where o.type='P' and o.name=@name", new SqlParameter("@name", Convert.ToString(Index)));
-            if (dt.Rows.Count == 0) throw new ArgumentException("The stored procedure " + Index + " does not exist in the database.");
-            return new StoredProcedure2 { db = db, Name = (string)dt.Rows[0]["name"], Text = (string)dt.Rows[0]["text"] };
+            var found = Load(" and o.name=@name", new SqlParameter("@name", Convert.ToString(Index)));
+            if (found.Count == 0) throw new ArgumentException("The stored procedure " + Index + " does not exist in the database.");
+            return found[0];
         }
 
         public void Add(StoredProcedure Object)
@@ -192,13 +200,7 @@ namespace SQLDMO
             Object.db = db;
         }
 
-        public IEnumerator GetEnumerator()
-        {
-            var list = new List<StoredProcedure>();
-            foreach (DataRow r in db.Query("select o.name, c.text from sysobjects o inner join syscomments c on c.id=o.id where o.type='P' order by o.name").Rows)
-                list.Add(new StoredProcedure2 { db = db, Name = (string)r["name"], Text = (string)r["text"] });
-            return list.GetEnumerator();
-        }
+        public IEnumerator GetEnumerator() { return Load("").GetEnumerator(); }
     }
 
     public class StoredProcedure

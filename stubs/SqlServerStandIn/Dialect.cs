@@ -250,8 +250,8 @@ sealed partial class Engine
         var nonIdPk = cols.Where(c => c.Pk && !c.Identity).Select(c => "[" + c.Name + "]").ToList();
         if (nonIdPk.Count > 0 && !cols.Any(c => c.Identity)) defs.Add("PRIMARY KEY (" + string.Join(",", nonIdPk) + ")");
         defs.AddRange(extra);
-        Exec(null, $"create table [{name}] ({string.Join(", ", defs)})");
-        Exec(null, "insert into __objects(name,type) values ($n,'U')", ("$n", name));
+        Exec($"create table [{name}] ({string.Join(", ", defs)})");
+        Exec("insert into __objects(name,type) values ($n,'U')", ("$n", name));
         long id = ObjectId(name);
         int colid = 0;
         foreach (var c in cols) AddCatalogColumn(id, c, ++colid);
@@ -260,7 +260,7 @@ sealed partial class Engine
     long ObjectId(string name) => Convert.ToInt64(Query("select id from __objects where name=$n", ("$n", name))[0][0]);
 
     void AddCatalogColumn(long id, ColDef c, int colid) =>
-        Exec(null, "insert into __cols values ($o,$n,$c,$t,$x,$l,$p,$s,$nl,$st,$pk)", ("$o", id), ("$n", c.Name), ("$c", colid), ("$t", c.Type),
+        Exec("insert into __cols values ($o,$n,$c,$t,$x,$l,$p,$s,$nl,$st,$pk)", ("$o", id), ("$n", c.Name), ("$c", colid), ("$t", c.Type),
             ("$x", XTypes.TryGetValue(c.Type, out var x) ? x : 231), ("$l", c.Length), ("$p", c.Prec), ("$s", c.Scale),
             ("$nl", c.Null && !c.Identity ? 1 : 0), ("$st", c.Identity ? 1 : 0), ("$pk", c.Pk || c.Identity ? 1 : 0));
 
@@ -278,7 +278,7 @@ sealed partial class Engine
             foreach (var part in SplitComma(t, i + 1, t.Count))
             {
                 var c = ParseColumn(part[0].Is("column") ? part.Skip(1).ToList() : part, f);
-                Exec(null, $"alter table [{name}] add column {c.Sql}");
+                Exec($"alter table [{name}] add column {c.Sql}");
                 var next = Convert.ToInt32(Query("select ifnull(max(colid),0)+1 from __cols where objid=$o", ("$o", id))[0][0]);
                 AddCatalogColumn(id, c, next);
             }
@@ -290,15 +290,15 @@ sealed partial class Engine
             foreach (var part in SplitComma(t, j, t.Count))
             {
                 var col = part[0].Name;
-                Exec(null, $"alter table [{name}] drop column [{col}]");
-                Exec(null, "delete from __cols where objid=$o and name=$n", ("$o", id), ("$n", col));
+                Exec($"alter table [{name}] drop column [{col}]");
+                Exec("delete from __cols where objid=$o and name=$n", ("$o", id), ("$n", col));
             }
         }
         else if (t[i].Is("alter") && t[i + 1].Is("column"))
         {
             // SQLite keeps its column; the catalog takes the new type, length and nullability.
             var c = ParseColumn(t.Skip(i + 2).ToList(), f);
-            Exec(null, "update __cols set type=$t, xtype=$x, length=$l, prec=$p, scale=$s, isnullable=$nl where objid=$o and name=$n",
+            Exec("update __cols set type=$t, xtype=$x, length=$l, prec=$p, scale=$s, isnullable=$nl where objid=$o and name=$n",
                 ("$t", c.Type), ("$x", XTypes.TryGetValue(c.Type, out var x) ? x : 231), ("$l", c.Length), ("$p", c.Prec), ("$s", c.Scale),
                 ("$nl", c.Null ? 1 : 0), ("$o", id), ("$n", c.Name));
         }
@@ -317,25 +317,25 @@ sealed partial class Engine
         long id = Convert.ToInt64(rows[0][0]);
         if (kind == "table")
         {
-            Exec(null, $"drop table [{name}]");
+            Exec($"drop table [{name}]");
             foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(name, StringComparison.OrdinalIgnoreCase)).ToList())
                 DropModule(m.Name);
         }
         else if (kind == "function") db.CreateFunction(name, (Func<object[], object>)null);
-        Exec(null, "delete from __cols where objid=$o", ("$o", id));
-        Exec(null, "delete from __objects where id=$o", ("$o", id));
+        Exec("delete from __cols where objid=$o", ("$o", id));
+        Exec("delete from __objects where id=$o", ("$o", id));
         if (kind != "table") DropModule(name);
     }
 
     void DropModule(string name)
     {
         if (!modules.Remove(name, out var m)) return;
-        Exec(null, "delete from __objects where name=$n", ("$n", name));
+        Exec("delete from __objects where name=$n", ("$n", name));
         if (m.Kind == "TR" && !modules.Values.Any(x => x.Kind == "TR" && x.Table.Equals(m.Table, StringComparison.OrdinalIgnoreCase)))
         {
-            Exec(null, $"drop trigger if exists [__log_{m.Table}_i]");
-            Exec(null, $"drop trigger if exists [__log_{m.Table}_u]");
-            Exec(null, $"drop trigger if exists [__log_{m.Table}_d]");
+            Exec($"drop trigger if exists [__log_{m.Table}_i]");
+            Exec($"drop trigger if exists [__log_{m.Table}_u]");
+            Exec($"drop trigger if exists [__log_{m.Table}_d]");
         }
     }
 
@@ -352,10 +352,10 @@ sealed partial class Engine
         // ALTER keeps the CREATE form of the text, as SQL Server shows it.
         var text = m.Alter ? "CREATE" + m.Text.Substring(5) : m.Text;
         var mod = Load(name, text);
-        if (exists) Exec(null, "update __objects set text=$t, parent=$p where name=$n", ("$t", text), ("$p", mod.Table), ("$n", name));
-        else Exec(null, "insert into __objects(name,type,parent,text) values ($n,$c,$p,$t)", ("$n", name), ("$c", code), ("$p", mod.Table), ("$t", text));
+        if (exists) Exec("update __objects set text=$t, parent=$p where name=$n", ("$t", text), ("$p", mod.Table), ("$n", name));
+        else Exec("insert into __objects(name,type,parent,text) values ($n,$c,$p,$t)", ("$n", name), ("$c", code), ("$p", mod.Table), ("$t", text));
         long id = ObjectId(name);
-        Exec(null, "delete from __cols where objid=$o", ("$o", id));
+        Exec("delete from __cols where objid=$o", ("$o", id));
         int colid = 0;
         foreach (var p in mod.Params)
         {
@@ -437,15 +437,15 @@ sealed partial class Engine
 
     void EnsureLogTriggers(string table)
     {
-        Exec(null, $"create trigger if not exists [__log_{table}_i] after insert on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
-        Exec(null, $"create trigger if not exists [__log_{table}_u] after update on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
-        Exec(null, $"create trigger if not exists [__log_{table}_d] after delete on [{table}] begin insert into __changes values ('{table}', null); end");
+        Exec($"create trigger if not exists [__log_{table}_i] after insert on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
+        Exec($"create trigger if not exists [__log_{table}_u] after update on [{table}] begin insert into __changes values ('{table}', new.rowid); end");
+        Exec($"create trigger if not exists [__log_{table}_d] after delete on [{table}] begin insert into __changes values ('{table}', null); end");
     }
 
     void FireTriggers(string table, string ev, HashSet<string> updated, long count)
     {
         var ids = Query("select distinct rid from __changes where tbl=$t and rid is not null", ("$t", table)).Select(r => Convert.ToInt64(r[0])).ToList();
-        Exec(null, "delete from __changes");
+        Exec("delete from __changes");
         // A trigger does not fire itself again, as with SQL Server's RECURSIVE_TRIGGERS OFF.
         foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(table, StringComparison.OrdinalIgnoreCase) && m.Events.Contains(ev) && !activeTriggers.Contains(m.Name)).ToList())
         {
@@ -455,8 +455,8 @@ sealed partial class Engine
             long savedCount = cur.RowCount;
             try
             {
-                Exec(null, "drop table if exists temp.inserted");
-                Exec(null, $"create temp table inserted as select * from main.[{table}] where rowid in ({string.Join(",", ids.DefaultIfEmpty(-1))})");
+                Exec("drop table if exists temp.inserted");
+                Exec($"create temp table inserted as select * from main.[{table}] where rowid in ({string.Join(",", ids.DefaultIfEmpty(-1))})");
                 trigFrame = new Frame { Updated = updated };
                 cur.RowCount = count;
                 ExecList(m.Body, trigFrame);

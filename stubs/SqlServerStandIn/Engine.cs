@@ -69,8 +69,8 @@ sealed partial class Engine
         RegisterFunctions();
         if (fresh)
         {
-            Exec(null, Catalog);
-            Exec(null, "insert into __logins(name,password,sysadmin,windows) values ($n,$p,1,0)", ("$n", firstLogin), ("$p", firstPassword));
+            Exec(Catalog);
+            Exec("insert into __logins(name,password,sysadmin,windows) values ($n,$p,1,0)", ("$n", firstLogin), ("$p", firstPassword));
             SeedTypes();
             if (schemaFile != null)
             {
@@ -103,7 +103,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
 
     void SeedTypes()
     {
-        foreach (var kv in XTypes) Exec(null, "insert into systypes values ($n,$x)", ("$n", kv.Key), ("$x", kv.Value));
+        foreach (var kv in XTypes) Exec("insert into systypes values ($n,$x)", ("$n", kv.Key), ("$x", kv.Value));
     }
 
     static readonly Dictionary<string, int> XTypes = new(StringComparer.OrdinalIgnoreCase)
@@ -304,7 +304,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
         {
             case "use": case "print": return;
             case "grant": case "revoke": case "deny":
-                Exec(null, "insert into __log(kind,a) values ($k,$a)", ("$k", k), ("$a", string.Join(" ", t)));
+                Exec("insert into __log(kind,a) values ($k,$a)", ("$k", k), ("$a", string.Join(" ", t)));
                 return;
             case "create":
                 if (t.Count > 1 && t[1].Is("table")) { CreateTable(t, f); return; }
@@ -401,7 +401,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
     {
         string table = TargetTable(t);
         bool hasTriggers = table != null && modules.Values.Any(m => m.Kind == "TR" && m.Table.Equals(table, StringComparison.OrdinalIgnoreCase));
-        if (hasTriggers) Exec(null, "delete from __changes");
+        if (hasTriggers) Exec("delete from __changes");
         var sql = Translate(t, f, out var vars);
         long n;
         using (var cmd = Command(sql, vars, f)) n = Wrap(() => cmd.ExecuteNonQuery());
@@ -435,7 +435,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
 
     // ---------------------------------------------------------------- helpers for the host
 
-    void Exec(Frame f, string sql, params (string, object)[] ps)
+    void Exec(string sql, params (string, object)[] ps)
     {
         using var cmd = db.CreateCommand();
         cmd.CommandText = sql;

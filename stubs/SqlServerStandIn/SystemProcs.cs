@@ -22,13 +22,13 @@ sealed partial class Engine
             {
                 var login = ArgS(a, 0, "@loginame");
                 if (Query("select 1 from __logins where name=$n", ("$n", login)).Count > 0) throw new SqlError($"The login '{login}' already exists.", 15025);
-                Exec(null, "insert into __logins values ($n,$p,0,0)", ("$n", login), ("$p", ArgS(a, 1, "@passwd") ?? ""));
+                Exec("insert into __logins values ($n,$p,0,0)", ("$n", login), ("$p", ArgS(a, 1, "@passwd") ?? ""));
                 return true;
             }
             case "sp_grantlogin":
             {
                 var login = ArgS(a, 0, "@loginame");
-                Exec(null, "insert or ignore into __logins values ($n,'',0,1)", ("$n", login));
+                Exec("insert or ignore into __logins values ($n,'',0,1)", ("$n", login));
                 Record(name, a);
                 return true;
             }
@@ -36,7 +36,7 @@ sealed partial class Engine
             {
                 var login = ArgS(a, 0, "@loginame");
                 if (Query("select 1 from __logins where name=$n", ("$n", login)).Count == 0) throw new SqlError($"'{login}' is not a valid login or you do not have permission.", 15007);
-                Exec(null, "delete from __logins where name=$n", ("$n", login));
+                Exec("delete from __logins where name=$n", ("$n", login));
                 Record(name, a);
                 return true;
             }
@@ -48,7 +48,7 @@ sealed partial class Engine
                 bool other = !login.Equals(cur.Login, StringComparison.OrdinalIgnoreCase);
                 if ((old == null || other) ? !IsAdmin() : (string)r[0][0] != old)
                     throw new SqlError("Old (current) password incorrect for user. The password was not changed.", 15211);
-                Exec(null, "update __logins set password=$p where name=$n", ("$p", nw), ("$n", login));
+                Exec("update __logins set password=$p where name=$n", ("$p", nw), ("$n", login));
                 return true;
             }
             case "sp_addsrvrolemember": case "sp_dropsrvrolemember":
@@ -56,7 +56,7 @@ sealed partial class Engine
                 var login = ArgS(a, 0, "@loginame"); var role = ArgS(a, 1, "@rolename");
                 if (!IsAdmin()) throw new SqlError("User does not have permission to perform this action.", 15247);
                 if (string.Equals(role, "sysadmin", StringComparison.OrdinalIgnoreCase))
-                    Exec(null, "update __logins set sysadmin=$s where name=$n", ("$s", name.StartsWith("sp_add", StringComparison.OrdinalIgnoreCase) ? 1 : 0), ("$n", login));
+                    Exec("update __logins set sysadmin=$s where name=$n", ("$s", name.StartsWith("sp_add", StringComparison.OrdinalIgnoreCase) ? 1 : 0), ("$n", login));
                 Record(name, a);
                 return true;
             }
@@ -81,5 +81,5 @@ sealed partial class Engine
     }
 
     void Record(string name, List<(string Name, object Value)> a) =>
-        Exec(null, "insert into __log values ($k,$a,$b,$c)", ("$k", name), ("$a", ArgS(a, 0, "@a")), ("$b", a.Count > 1 ? ArgS(a, 1, "@b") : null), ("$c", a.Count > 2 ? ArgS(a, 2, "@c") : null));
+        Exec("insert into __log values ($k,$a,$b,$c)", ("$k", name), ("$a", ArgS(a, 0, "@a")), ("$b", a.Count > 1 ? ArgS(a, 1, "@b") : null), ("$c", a.Count > 2 ? ArgS(a, 2, "@c") : null));
 }

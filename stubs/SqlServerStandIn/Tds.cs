@@ -13,7 +13,6 @@ sealed class TdsConnection
     readonly Engine engine;
     readonly Session session = new();
     byte packetId;
-    static readonly byte[] Collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 };
 
     public TdsConnection(TcpClient c, Engine e) { ns = c.GetStream(); engine = e; }
 
@@ -117,7 +116,7 @@ sealed class TdsConnection
         }
         session.Login = user;
         w.EnvChange(1, database == "" ? "master" : database, "master");
-        w.B(0xE3); w.U16(8); w.B(7); w.B(5); w.Bytes(Collation); w.B(0);
+        w.B(0xE3); w.U16(8); w.B(7); w.B(5); w.Bytes(TokenWriter.Collation); w.B(0);
         w.EnvChange(4, "4096", "4096");
         var prog = Encoding.Unicode.GetBytes("Microsoft SQL Server");
         w.B(0xAD); w.U16((ushort)(1 + 4 + 1 + prog.Length + 4)); w.B(1);
@@ -290,7 +289,7 @@ sealed class TdsReader
 sealed class TokenWriter
 {
     readonly MemoryStream ms = new();
-    static readonly byte[] Collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 };
+    internal static readonly byte[] Collation = { 0x09, 0x04, 0xD0, 0x00, 0x34 };
     public byte[] ToArray() => ms.ToArray();
     public void B(byte b) => ms.WriteByte(b);
     public void Bytes(byte[] b) => ms.Write(b);
