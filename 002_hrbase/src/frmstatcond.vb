@@ -185,6 +185,8 @@ Public Class frmStatCond
         Dim drv As DataRowView = CType(cm.Current, DataRowView)
         drv.Item("condxml") = btnCondition.Tag
         drv.Item("depict") = f.GetDepict()
+        ' Mono's binding does not see a change to the row being edited: show it here.
+        txtCondition.DataBindings("text").ReadValue()
     End Sub
 
     Private Sub frmStatCond_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
