@@ -1,16 +1,16 @@
 Public Class StatisticsTests
     ''' <summary>The figures of a simple statistic, as frmCalcuResult shows them, by item name.</summary>
     Private Shared Function Figures(ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal ParamArray cases() As Object) As Dictionary(Of String, Double)
-        Return Figures("A01.A0104", calcutype, includesub, where, cases)
+        Return Figures("A01.A0104", calcutype, includesub, where, cases, False)
     End Function
 
-    Private Shared Function Figures(ByVal groupby As String, ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal cases() As Object) As Dictionary(Of String, Double)
+    Private Shared Function Figures(ByVal groupby As String, ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal cases() As Object, ByVal history As Boolean) As Dictionary(Of String, Double)
         Dim ds As New DataSet
         ds.ReadXml(New IO.StringReader(mdlPublic.CalculationTemplate))
         ds.Tables("case").Clear()
         Dim p As DataRow = ds.Tables("param").Rows(0)
         p("unittype") = 904 : p("groupbyitem") = groupby : p("calcuitem") = "A02.A0204" : p("calcutype") = calcutype
-        p("includesub") = includesub.ToString : p("includehistory") = "False" : p("where") = where
+        p("includesub") = includesub.ToString : p("includehistory") = history.ToString : p("where") = where
         For Each c As Object In cases
             ds.Tables("case").Rows.Add(c.ToString, "")
         Next
@@ -54,9 +54,11 @@ Public Class StatisticsTests
         Assert.Equal(2, Figures("count", False, "", 4)("0101 人事部"))
         ' 包含下级数据 rolls the departments up into the company
         Assert.Equal(450, Figures("sum", True, "", 3)("01 总公司"))
+        ' 包含历史记录 counts the earlier records of a sub-table too
+        Assert.Equal(1399, Figures("A01.A0104", "sum", False, "", New Object() {4}, True)("0101 人事部"))
         ' a filter on the table of a sub-table grouping joins that table once
         Dim cond As String = "<conditions><condition><lbracket /><fname>A02.A0204</fname><operand>&gt;</operand><val>60</val><rbracket /><combine>and</combine><joinfield /><depict /></condition></conditions>"
-        Dim byFirm = Figures("A02.A0201", "count", False, cond, New Object() {"Acme", "Bolt"})
+        Dim byFirm = Figures("A02.A0201", "count", False, cond, New Object() {"Acme", "Bolt"}, False)
         Assert.Equal(2, byFirm("Acme"))
         Assert.Equal(0, byFirm("Bolt"))
     End Sub
@@ -136,23 +138,14 @@ Public Class StatisticsTests
         Person(4, 300)
         Person(5, 50)
 
-        Dim ds As New DataSet
-        ds.ReadXml(New IO.StringReader(mdlPublic.StatisticTemplate))
+        Dim ds As DataSet = CrossTemplate(1)
         Dim conds As DataTable = ds.Tables("cond")
-        conds.Clear()
-        ds.Tables("param").Rows(0)("unittype") = 904 : ds.Tables("param").Rows(0)("stattypeonrow") = 1 : ds.Tables("param").Rows(0)("where") = ""
         ' rows: the figures; columns: the departments
         conds.Rows.Add("0", "1", "", "人数", "", "", "", "0", "", "")
         conds.Rows.Add("1", "1", "", "工资合计", "", "", "", "1", "A02.A0204", "")
         conds.Rows.Add("0", "2", "", "人事部", "", "", Dept(4), "0", "", "")
         conds.Rows.Add("1", "2", "", "财务部", "", "", Dept(5), "0", "", "")
-        Dim sw As New IO.StringWriter
-        ds.WriteXml(sw)
-
-        Dim frm As New frmStatistic
-        frm.StatXmlString = sw.ToString
-        Invoke(frm, "StatisticByConds")
-        Dim table As DataTable = CType(frm.dg.DataSource, DataTable)
+        Dim table As DataTable = CrossTable(ds)
         Dim count As DataRow = table.Select("项目='人数'")(0)
         Dim pay As DataRow = table.Select("项目='工资合计'")(0)
         Assert.Equal(2, CInt(count("人事部")))
@@ -160,4 +153,48 @@ Public Class StatisticsTests
         Assert.Equal(400, CDbl(pay("人事部")))
         Assert.Equal(50, CDbl(pay("财务部")))
     End Sub
+
+    <Fact>
+    Public Sub WizardRowsWithSubLevelsRollTheDepartmentsUp()
+        LoginSa()
+        cBase.ExecuteNonQuery("delete A01")
+        Person(4)
+        Person(5)
+        Dim ds As DataSet = CrossTemplate(0)
+        Dim conds As DataTable = ds.Tables("cond")
+        conds.Rows.Add("0", "2", "", "人数", "", "", "", "0", "", "")
+
+        ' 向导 of the row conditions: 部门 at its first level, 包含下级数据
+        Dim wizard As New frmCalculation(904, False, conds, 1)
+        wizard.Show()
+        wizard.tvStructItem.SelectedNode = FindNode(wizard.tvStructItem.Nodes, "A0104")
+        wizard.chkincludesub.Checked = True
+        wizard.tvGroupbyItem.Nodes(0).Checked = True
+        Invoke(wizard, "ToolBar2_ButtonClick", wizard.ToolBar2, New ToolBarButtonClickEventArgs(wizard.ToolBar2.Buttons(0)))
+        wizard.Close()
+        Dim row As DataRow = conds.Select("condtype=1")(0)
+        Assert.Equal("部门 等于(包含下级) 总公司", CStr(row("depict")))
+        row("order") = 0
+
+        Assert.Equal(2, CInt(CrossTable(ds).Select("项目='总公司'")(0)("人数")))
+    End Sub
+
+    ''' <summary>An empty cross statistic of unit type A whose figures are defined on rows (1) or columns (0).</summary>
+    Private Shared Function CrossTemplate(ByVal stattypeonrow As Integer) As DataSet
+        Dim ds As New DataSet
+        ds.ReadXml(New IO.StringReader(mdlPublic.StatisticTemplate))
+        ds.Tables("cond").Clear()
+        ds.Tables("param").Rows(0)("unittype") = 904 : ds.Tables("param").Rows(0)("stattypeonrow") = stattypeonrow : ds.Tables("param").Rows(0)("where") = ""
+        Return ds
+    End Function
+
+    ''' <summary>The table 综合统计 fills from a statistic's definition.</summary>
+    Private Shared Function CrossTable(ByVal ds As DataSet) As DataTable
+        Dim sw As New IO.StringWriter
+        ds.WriteXml(sw)
+        Dim frm As New frmStatistic
+        frm.StatXmlString = sw.ToString
+        Invoke(frm, "StatisticByConds")
+        Return CType(frm.dg.DataSource, DataTable)
+    End Function
 End Class
