@@ -145,6 +145,8 @@ Public Class MyDataGrid
             For i = 0 To alteredIndex - 2
                 If Me(i, 0) <> currid Then
                     Me(i, 1) = Me(i, 1) - 1
+                    ' Under Mono the value stays a pending edit of the row until it is ended.
+                    myTview(i).EndEdit()
                 End If
             Next
             Me.CurrentRowIndex = i
@@ -162,6 +164,7 @@ Public Class MyDataGrid
         For i = alteredIndex - 1 To 0 Step -1
             ' Numbers rows so the last is 1, e.g. 3 rows get -1, 0, 1.
             Me(i, 1) = i + 2 - alteredIndex
+            myTview(i).EndEdit()
         Next
     End Sub
     ''' <summary>
@@ -221,7 +224,8 @@ Public Class MyDataGrid
 
         UnSelect(fromRow)
         Me.Select(toRow)
-        MyBase.Update()
+        ' Repaints every row: Mono's grid does not repaint rows on the view's new sort.
+        MyBase.Refresh()
     End Sub
 
 

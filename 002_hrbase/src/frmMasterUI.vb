@@ -591,6 +591,8 @@ Public Class frmMasterUI
     Private Sub mnuDiscardAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDiscardAll.Click
         If ViewName = "" Then Exit Sub
         dsData.RejectChanges()
+        ' Mono's grid repaints only the current row after the rejected changes.
+        dgMasterData.Refresh()
     End Sub
 
     Private Sub mnuRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRefresh.Click

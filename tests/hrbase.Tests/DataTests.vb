@@ -164,4 +164,46 @@ Public Class DataTests
             cBase.ExecuteNonQuery("delete A01 where A0101 like 'N%'")
         End Try
     End Sub
+
+    ''' <summary>The sub-table rows the grid shows, in its order, as name:status, the status as it will be saved.</summary>
+    Private Shared Function Order(ByVal dv As DataView) As String
+        Return String.Join(" ", dv.Cast(Of DataRowView).Select(Function(r) CStr(r("A0201")) & ":" & CStr(r.Row("status", DataRowVersion.Current))))
+    End Function
+
+    <Fact>
+    Public Sub SubRowsAreRenumberedWhenAddedDraggedAndDeleted()
+        LoginSa()
+        cBase.ExecuteNonQuery("delete A02")
+        cBase.ExecuteNonQuery("delete A01")
+        cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Owner')")
+        Dim id As Integer = CInt(Scalar("select max(id) from A01"))
+        cBase.ExecuteNonQuery("insert A02 (pid, status, A0201) values (" & id & ", -1, 'A'), (" & id & ", 0, 'B'), (" & id & ", 1, 'C')")
+        Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
+        Try
+            ' the edit form's second tab shows the sub-table in the grid
+            Dim tabs As New TabControl
+            tabs.TabPages.Add("A01") : tabs.TabPages.Add("A02")
+            tabs.SelectedIndex = 1
+            Invoke(frm, "TC_SelectedIndexChanged", tabs, EventArgs.Empty)
+            Dim dv As DataView = CType(frm.dgMasterData.DataSource, DataView)
+            Assert.Equal("A:-1 B:0 C:1", Order(dv))
+
+            ' a new row is the current one, last; the others move up one
+            Dim r As DataRowView = dv.AddNew
+            r("A0201") = "D"
+            r.EndEdit()
+            Assert.Equal(id, CInt(r("pid")))
+            Assert.Equal("A:-2 B:-1 C:0 D:1", Order(dv))
+
+            ' dragged from the last row to the first
+            Invoke(frm.dgMasterData, "MoveRowFromTo", 3, 0)
+            Assert.Equal("D:-2 A:-1 B:0 C:1", Order(dv))
+
+            ' a deleted row leaves the others numbered up to 1
+            dv(1).Delete()
+            Assert.Equal("D:-1 B:0 C:1", Order(dv))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
 End Class
