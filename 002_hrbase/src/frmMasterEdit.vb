@@ -33,6 +33,8 @@ Partial Public Class frmMasterEdit
             tabview = New TabPage(GetStructItemName(tablename, "fcname"))
             tabview.Dock = DockStyle.Fill
             TabControl1.TabPages.Add(tabview)
+            ' Mono sizes a new page only at its next layout; the fields anchored right need its size now.
+            tabview.Size = TabControl1.DisplayRectangle.Size
 
 
             '为TabPage增加控件
