@@ -73,14 +73,18 @@ Public Class BlobFileBox
             Dim filetype As Byte = CByte(buffer(completeCount - 2))
             Dim mAssembly As AssemblyInfo = New AssemblyInfo()
             'get the path of the current application
-            Dim tempFilePath As String = System.Windows.Forms.Application.StartupPath & "\" & "temp." & GetFileExtendName(filetype)
+            Dim tempFilePath As String = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "temp." & GetFileExtendName(filetype))
             Dim fs As FileStream = New FileStream(tempFilePath, FileMode.Create)
             'write to disk
             fs.Write(buffer, 0, completeCount - 2)
             'close file stream
             fs.Close()
             Dim cmd As String = "C:\Program Files\Internet Explorer\IEXPLORE.EXE "
-            Shell(cmd & tempFilePath, AppWinStyle.NormalFocus)
+            Try
+                Shell(cmd & tempFilePath, AppWinStyle.NormalFocus)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            End Try
             Return True
         End If
         Return False

@@ -139,14 +139,13 @@ Public Class cBase
         ' and only its first row is read.
         warrantrow = warrantdataset.Tables("warrant").Rows(0)
 
-        Warrant_MenuList = warrantrow("menulist")
-
         ' viewlist and departlist end with one separator, which is cut off here. For example
-        ' "3;5;" becomes "3,5" for the IN list below. An empty value throws, because Left gets a
-        ' negative length.
-        viewlist = Left(warrantrow("viewlist"), Len(warrantrow("viewlist")) - 1)
+        ' "3;5;" becomes "3,5" for the IN list below. An empty list means no view and no department.
+        viewlist = Left(warrantrow("viewlist"), Math.Max(Len(warrantrow("viewlist")) - 1, 0))
         viewlist = viewlist.Replace(";", ",")
-        departlist = Left(warrantrow("departlist"), Len(warrantrow("departlist")) - 1)
+        If viewlist = "" Then viewlist = "NULL"
+        departlist = Left(warrantrow("departlist"), Math.Max(Len(warrantrow("departlist")) - 1, 0))
+        Warrant_MenuList = warrantrow("menulist")
         ' strSQL is rebuilt on every load because Collection.Add throws on a key that is already
         ' present.
         strSQL = New Collection

@@ -145,7 +145,11 @@ Focus:          '设置焦点
     Private Sub mnuHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
         ' The relative path is resolved against the current working directory, not the program
         ' folder.
-        Shell("hh.exe .\hlp.chm", AppWinStyle.NormalFocus)
+        Try
+            Shell("hh.exe .\hlp.chm", AppWinStyle.NormalFocus)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        End Try
     End Sub
 
     '----------------------------------------------------------------------------------------------
@@ -173,7 +177,11 @@ Focus:          '设置焦点
     Private Sub mnuNet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNet.Click
         Dim cmdFile As String
         cmdFile = "C:\Program Files\Internet Explorer\IEXPLORE.EXE www.product-home.example"
-        Shell(cmdFile, AppWinStyle.NormalFocus)
+        Try
+            Shell(cmdFile, AppWinStyle.NormalFocus)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        End Try
     End Sub
 
     '------------------------------------------------------------------------------------------------------

@@ -77,7 +77,7 @@ Module mBase
             ict = cryp.CreateEncryptor(Key, Iv)
             bres = ict.TransformFinalBlock(b, 0, b.Length)
 
-            encrypt = System.Text.Encoding.Unicode.GetString(bres)
+            encrypt = Convert.ToBase64String(bres)
         Catch
             Return ""
         End Try
@@ -86,7 +86,7 @@ Module mBase
     Public Function decrypt(ByVal data As String) As String
         Dim b As Byte(), bres As Byte(), Key As Byte(), Iv As Byte()
         Try
-            b = System.Text.Encoding.Unicode.GetBytes(data)
+            b = Convert.FromBase64String(data)
 
             Dim cryp As New System.Security.Cryptography.DESCryptoServiceProvider()
             Dim ict As System.Security.Cryptography.ICryptoTransform

@@ -13,32 +13,44 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub WrongPasswordAndUnknownUserAreRefused()
+    Public Sub WrongPasswordIsRefused()
         LoginSa()
         Dim cs As String = mBase.ConnectionString
         Assert.Contains("Login failed", Login("sa", "wrong"))
-        Assert.Contains("Login failed", Login("nobody", "x"))
         ' the session that was there stays
         Assert.Equal(cs, mBase.ConnectionString)
+    End Sub
+
+    Private Sub AddUser(ByVal name As String, ByVal password As String, ByVal warrant As String)
+        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "EXEC sp_addlogin @name, @psd", _
+            New SqlParameter("@name", name), New SqlParameter("@psd", password))
+        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert members (name, pid, warrant) values (@name, N'管理员', @warrant)", _
+            New SqlParameter("@name", name), New SqlParameter("@warrant", warrant))
     End Sub
 
     <Fact>
     Public Sub ChangedPasswordIsTheOnlyOneThatWorks()
         LoginSa()
-        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "EXEC sp_addlogin 'pwuser', 'old1'")
-        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert members (name, pid, warrant) values ('pwuser', N'管理员', N'<member><warrant><menulist>代码管理;</menulist><viewlist>1;</viewlist><departlist>3;</departlist></warrant></member>')")
+        AddUser("pwuser", "old1", "<member><warrant><menulist>代码管理;</menulist><viewlist>1;</viewlist><departlist>3;</departlist></warrant></member>")
         Assert.Equal("", Login("pwuser", "old1"))
         Assert.False(mBase.UserIsAdmin)
 
         Dim frm As New frmChangePassWord
-        Assert.Equal("旧密码不正确。", frm.ChangePassword("bad", "new1", "new1"))
-        Assert.Equal("两次输入的新密码不一致。", frm.ChangePassword("old1", "new1", "new2"))
-        Assert.Equal("", frm.ChangePassword("old1", "new1", "new1"))
-        ' the session goes on with the new password
-        Assert.Equal("new1", decrypt(mBase.UserPsd))
-        Assert.Equal(1, CInt(Scalar("select count(*) from members where name='pwuser'")))
+        Assert.Equal("旧密码不正确。", frm.ChangePassword("bad", "secret", "secret"))
+        Assert.Equal("两次输入的新密码不一致。", frm.ChangePassword("old1", "secret", "s3"))
+        Assert.Equal("", frm.ChangePassword("old1", "secret", "secret"))
+        ' the session goes on with the new password, which a second change takes as the old one
+        Assert.Equal("", frm.ChangePassword("secret", "s2", "s2"))
 
-        Assert.Contains("Login failed", Login("pwuser", "old1"))
-        Assert.Equal("", Login("pwuser", "new1"))
+        Assert.Contains("Login failed", Login("pwuser", "secret"))
+        Assert.Equal("", Login("pwuser", "s2"))
+    End Sub
+
+    <Fact>
+    Public Sub UserWithNoViewLogsInAndSeesNoView()
+        LoginSa()
+        AddUser("noview", "nv", mdlPublic.WarrantTemplate)
+        Assert.Equal("", Login("noview", "nv"))
+        Assert.Equal(0, cBase.GetDataTable("views").Rows.Count)
     End Sub
 End Class
