@@ -816,7 +816,8 @@ INSERT INTO conditionopera (opera, cname, strtype, corder) VALUES (' BETWEEN ', 
 GO
 INSERT INTO pconfig (configxml, codeitemstructchanged) VALUES (N'<root><typelist><formulatypelist>字符函数
 数字函数
-日期函数</formulatypelist><ViewTypeList>人员视图
+日期函数
+自定义函数</formulatypelist><ViewTypeList>人员视图
 其他视图</ViewTypeList><ConditionTypeList>常用条件
 其他条件</ConditionTypeList><CalcuTypeList>人员统计
 其他统计</CalcuTypeList></typelist><param><maxfilesize>1024</maxfilesize><maximagesize>200</maximagesize><showmodelform>False</showmodelform><fldnameeditable>False</fldnameeditable><condformonlyshowviewfields>False</condformonlyshowviewfields></param></root>', 0)
@@ -824,8 +825,8 @@ GO
 INSERT INTO members (name, pid, warrant) VALUES (N'管理员', '-1', N'<member><warrant><menulist>代码类定义;代码管理;系统结构;视图及参数设置;用户管理;预警设置;数据管理;简单统计;综合统计;导出数据;预警信息;</menulist><viewlist>1;</viewlist><departlist>3;</departlist></warrant></member>')
 INSERT INTO members (name, pid, warrant) VALUES ('sa', N'管理员', N'<member><warrant><menulist>代码类定义;代码管理;系统结构;视图及参数设置;用户管理;预警设置;数据管理;简单统计;综合统计;导出数据;预警信息;</menulist><viewlist>1;</viewlist><departlist>3;</departlist></warrant></member>')
 GO
-INSERT INTO formulas (collect, fname, fmemo, returntype, body) VALUES (N'字符函数', 'left', N'左边的n个字符', N'字符', 'left( , )')
-INSERT INTO formulas (collect, fname, fmemo, returntype, body) VALUES (N'数字函数', 'abs', N'绝对值', N'数字', 'abs( )')
+INSERT INTO formulas (collect, fname, fmemo, returntype, body) VALUES (N'字符函数', 'left', N'左边的n个字符', N'字符', 'left(,)')
+INSERT INTO formulas (collect, fname, fmemo, returntype, body) VALUES (N'数字函数', 'abs', N'绝对值', N'数字', 'abs()')
 GO
 -- procedures -----------------------------------------------------------------------------------
 CREATE PROCEDURE b_getprocedureparam

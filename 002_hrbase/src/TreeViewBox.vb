@@ -119,9 +119,9 @@ Public Class TreeViewBox
         End Get
         Set(ByVal value As Boolean)
             mSizeable = value
-            ' Setting this property is what creates the popup. Until then frmPop is Nothing, and
-            ' the button, typing and HideTreeview do nothing.
-            If Not Sizeable Then
+            ' Setting this property is what creates the popup, once. Until then frmPop is Nothing,
+            ' and the button, typing and HideTreeview do nothing.
+            If Not Sizeable AndAlso frmPop Is Nothing Then
                 frmPop = New Panel
                 With frmPop
                     .BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle

@@ -111,6 +111,7 @@ Public Class frmCodeCollect
 
         Dim bListItem As Binding = New Binding("text", dv, "listitem")
         AddHandler bListItem.Format, AddressOf Null2String
+        AddHandler bListItem.Parse, AddressOf LfToCrLf
         AddHandler bListItem.Parse, AddressOf String2Null
         cListItem.DataBindings.Add(bListItem)
 

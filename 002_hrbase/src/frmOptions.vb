@@ -147,6 +147,9 @@ Partial Public Class frmOptions
                         txtViewType.DataBindings.Add(New Binding("text", dsConfigXml, "typelist.viewtypelist"))
                         txtConditionType.DataBindings.Add(New Binding("text", dsConfigXml, "typelist.conditiontypelist"))
                         txtCalcuType.DataBindings.Add(New Binding("text", dsConfigXml, "typelist.calcutypelist"))
+                        For Each txt As TextBox In New TextBox() {txtFunctionType, txtViewType, txtConditionType, txtCalcuType}
+                            AddHandler txt.DataBindings(0).Parse, AddressOf LfToCrLf
+                        Next
                         txtMaxImageSize.DataBindings.Add(New Binding("text", dsConfigXml, "param.maximagesize"))
                         txtMaxFileSize.DataBindings.Add(New Binding("text", dsConfigXml, "param.maxfilesize"))
                         chkFldnameEditable.DataBindings.Add(New Binding("checked", dsConfigXml, "param.fldnameeditable"))

@@ -50,6 +50,14 @@ Module mdlConvert
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Parse handler of a multi-line box whose lines are read split on vbCrLf: Mono's text box
+    ''' breaks a typed line with vbLf alone.
+    ''' </summary>
+    Public Sub LfToCrLf(ByVal sender As Object, ByVal e As ConvertEventArgs)
+        If TypeOf e.Value Is String Then e.Value = CStr(e.Value).Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+    End Sub
+
     Public Sub String2Null(ByVal sender As Object, ByVal e As ConvertEventArgs)
         If e.Value.ToString = "" Or e.Value.ToString.Trim.Length = 0 Then
             Try

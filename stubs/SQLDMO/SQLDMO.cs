@@ -209,11 +209,10 @@ namespace SQLDMO
         public string Name { get; set; }
         public string Text { get; set; }
 
-        /// <summary>Replaces the procedure with the given creation text.</summary>
+        /// <summary>Replaces the procedure with the given creation text; a text the server refuses leaves the old one.</summary>
         public void Alter(string NewText)
         {
-            db.Execute("DROP PROCEDURE [" + Name + "]");
-            db.Execute(NewText);
+            db.Execute("ALTER" + NewText.Substring("CREATE".Length));
             Text = NewText;
         }
     }

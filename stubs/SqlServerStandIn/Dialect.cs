@@ -351,7 +351,7 @@ sealed partial class Engine
         if (!m.Alter && exists) throw new SqlError($"There is already an object named '{name}' in the database.", 2714);
         // ALTER keeps the CREATE form of the text, as SQL Server shows it.
         var text = m.Alter ? "CREATE" + m.Text.Substring(5) : m.Text;
-        var mod = Load(name, text);
+        var mod = Load(name, text, true);
         if (exists) Exec("update __objects set text=$t, parent=$p where name=$n", ("$t", text), ("$p", mod.Table), ("$n", name));
         else Exec("insert into __objects(name,type,parent,text) values ($n,$c,$p,$t)", ("$n", name), ("$c", code), ("$p", mod.Table), ("$t", text));
         long id = ObjectId(name);
@@ -373,7 +373,11 @@ sealed partial class Engine
         return t[i].Name;
     }
 
-    Module Load(string name, string text)
+    /// <summary>
+    /// Parses a module; with check, its statements are compiled first, as SQL Server does when the
+    /// module is created, so a statement it can't run is refused then and the old module stays.
+    /// </summary>
+    Module Load(string name, string text, bool check = false)
     {
         var t = Lexer.Tokenize(text);
         var m = new Module { Name = name, Text = text };
@@ -418,10 +422,44 @@ sealed partial class Engine
             else while (i < t.Count && !t[i].Is("as")) i++;
             if (i < t.Count && t[i].Is("as")) i++;
             m.Body = Parser.Parse(text, t, i);
-            if (m.Kind == "FN") RegisterUdf(m);
         }
+        if (check) CheckModule(m);
+        if (m.Kind == "FN") RegisterUdf(m);
         modules[name] = m;
         return m;
+    }
+
+    void CheckModule(Module m)
+    {
+        // A trigger's statements read inserted, which has the shape of its table.
+        if (m.Kind == "TR")
+        {
+            Exec("drop table if exists temp.inserted");
+            Exec($"create temp table inserted as select * from main.[{m.Table}] where 0");
+        }
+        foreach (var st in m.Body) Check(st);
+    }
+
+    void Check(Stmt st)
+    {
+        switch (st)
+        {
+            case BlockStmt b: foreach (var x in b.Body) Check(x); return;
+            case IfStmt i: Compile("select " + Translate(i.Cond, null, out _)); Check(i.Then); if (i.Else != null) Check(i.Else); return;
+            case WhileStmt w: Compile("select " + Translate(w.Cond, null, out _)); Check(w.Body); return;
+            case SqlStmt q:
+                if (q.T[0].Is("select") || q.T[0].Is("insert") || q.T[0].Is("update") || q.T[0].Is("delete")) Compile(Translate(q.T, null, out _));
+                else if (!q.T[0].Is("create") && !q.T[0].Is("alter") && !q.T[0].Is("drop") && !q.T[0].Is("grant") && !q.T[0].Is("use"))
+                    throw new SqlError($"Incorrect syntax near '{q.T[0].Text}'.", 102);
+                return;
+        }
+    }
+
+    void Compile(string sql)
+    {
+        using var cmd = db.CreateCommand();
+        cmd.CommandText = sql;
+        Wrap(() => { cmd.Prepare(); return 0; });
     }
 
     void RegisterUdf(Module m)

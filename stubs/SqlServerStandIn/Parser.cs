@@ -32,14 +32,10 @@ sealed class Parser
     List<Stmt> ParseAll()
     {
         var list = new List<Stmt>();
-        bool first = true;
         while (p < t.Count)
         {
             if (t[p].IsOp(";")) { p++; continue; }
-            // A batch may start with a procedure name alone: "sp_addlogin 'u', 'p'".
-            if (first && t[p].IsName && !Starts.Contains(t[p].Text) && t[p].Kind == TK.Word) list.Add(ParseExecBody());
-            else list.Add(ParseStatement());
-            first = false;
+            list.Add(ParseStatement());
         }
         return list;
     }
@@ -58,6 +54,7 @@ sealed class Parser
             if (At("tran") || At("transaction")) { p++; SkipName(); return new NoopStmt(); }
             var b = new BlockStmt();
             while (Cur != null && !At("end")) { if (Cur.IsOp(";")) { p++; continue; } b.Body.Add(ParseStatement()); }
+            if (Cur == null) throw new SqlError($"Incorrect syntax near '{t[^1].Text}'.", 102);
             p++;
             return b;
         }

@@ -32,6 +32,29 @@ Public Class CodeAndStructureTests
     End Sub
 
     <Fact>
+    Public Sub ChoicesTypedOnLinesAreSavedOneALine()
+        LoginSa()
+        Dim frm As New frmCodeCollect
+        frm.Show()
+        Try
+            frm.tv.SelectedNode = FindNode(frm.tv.Nodes, "XB")
+            Invoke(frm, "mnuNewField_Click", Nothing, EventArgs.Empty)
+            frm.cbCode.Text = "xbpost"
+            frm.cName.Text = "Post"
+            frm.cbFieldType.SelectedIndex = frm.cbFieldType.FindStringExact("选项")
+            ' Mono's multi-line box breaks the typed lines with vbLf
+            frm.cListItem.Text = "mgr" & vbLf & "tech"
+            For Each c As Control In New Control() {frm.cbCode, frm.cName, frm.cListItem}
+                c.DataBindings(0).WriteValue()
+            Next
+            Invoke(frm, "ToolBar1_ButtonClick", frm.ToolBar1, New ToolBarButtonClickEventArgs(frm.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = 2)))
+            Assert.Equal("mgr" & vbCrLf & "tech", CStr(Scalar("select listitem from codecollect where code='xbpost'")))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UnusedColumnsAndTheRefusedDeleteOfAClassInUse()
         LoginSa()
         Dim cb As New ComboBox

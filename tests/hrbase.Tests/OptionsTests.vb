@@ -36,14 +36,16 @@ Public Class OptionsTests
         Dim cfg As DataSet = CType(Field(opt, "dsConfigXml"), DataSet)
         ' the lists keep their line breaks through the form
         Assert.Contains(vbCrLf, CStr(cfg.Tables("typelist").Rows(0)("formulatypelist")))
-        cfg.Tables("typelist").Rows(0)("ViewTypeList") = "甲视图" & vbCrLf & "乙视图"
+        ' a line added in the box, which Mono breaks with vbLf
+        opt.txtViewType.Text = "甲视图" & vbCrLf & "乙视图" & vbLf & "丙视图"
+        opt.txtViewType.DataBindings(0).WriteValue()
         cfg.Tables("param").Rows(0)("maxfilesize") = "64"
         Using w As New MessageBoxWatcher
             Invoke(opt, "SaveParams")
         End Using
         LoginSa()
-        Assert.Equal("甲视图" & vbCrLf & "乙视图", mdlPublic.ViewTypeList)
-        Assert.Equal(3, Split(mdlPublic.FormulaTypeList, vbCrLf).Length)
+        Assert.Equal("甲视图" & vbCrLf & "乙视图" & vbCrLf & "丙视图", mdlPublic.ViewTypeList)
+        Assert.Equal(4, Split(mdlPublic.FormulaTypeList, vbCrLf).Length)
         Assert.Equal(64 * 1024, mdlPublic.MaxFileSize)
         cBase.ExecuteNonQuery("update pconfig set configxml=N'" & saved.Replace("'", "''") & "'")
         opt.Close()
@@ -73,6 +75,36 @@ Public Class OptionsTests
             Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
             Assert.Equal(0, CInt(Scalar("select count(*) from relate")))
         Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RelationWhoseFormulaTheServerRefusesIsNotRecorded()
+        LoginSa()
+        Dim frm As New frmRelate
+        frm.Show()
+        ' the formula form, shown modal, gets a formula with a slip and its 确定
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As frmFormula In Application.OpenForms.OfType(Of frmFormula)().ToList()
+                                     f.Statement = "abs inserted.A0204"
+                                     Invoke(f, "linkOk_LinkClicked", Nothing, Nothing)
+                                 Next
+                             End Sub
+        Try
+            frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0105")
+            frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0204")
+            frm.tinner.Pushed = True
+            tmr.Start()
+            Using boxes As New MessageBoxWatcher
+                Invoke(frm, "create_relate", Nothing, EventArgs.Empty)
+                Assert.Contains("建立关联字段失败！", boxes.Texts)
+            End Using
+            Assert.Equal(0, CInt(Scalar("select count(*) from relate")))
+            Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0204_update_A0105'")))
+        Finally
+            tmr.Dispose()
             frm.Close()
         End Try
     End Sub

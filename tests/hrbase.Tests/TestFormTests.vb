@@ -11,7 +11,12 @@ Public Class TestFormTests
         Dim before As String = ProcText("zg_calculations_insert")
         GenerateProcedure("calculations")
         Assert.Equal(before, ProcText("zg_calculations_insert"))
-        GenerateProcedure("_all")
+        Using boxes As New MessageBoxWatcher
+            GenerateProcedure("_all")
+            ' b_fieldtype has no identity column: its update procedure has an empty WHERE, which the server refuses
+            Assert.Equal(1, boxes.Texts.Count)
+            Assert.StartsWith("Failed", boxes.Texts(0))
+        End Using
         Assert.Equal(before, ProcText("zg_calculations_insert"))
         ' a data table gets its procedures too
         Assert.Contains("@A0105" & vbTab & "numeric(18,2)", ProcText("zg_A01_insert"))
