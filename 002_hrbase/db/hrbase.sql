@@ -704,6 +704,8 @@ CREATE TABLE [dbo].[A01] (
 	[A0108] image NULL,
 	[A0109] ntext NULL,
 	[A0110] bit NULL,
+	[e0342] image NULL,
+	[e0343] image NULL,
 	CONSTRAINT [pk_A01] PRIMARY KEY  CLUSTERED ([id])  ON [PRIMARY]
 ) ON [PRIMARY]
 GO

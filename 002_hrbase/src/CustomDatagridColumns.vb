@@ -415,6 +415,8 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
     Private OldVal As String = String.Empty
     ' used to determine whether the form is in edit mode
     Private InEdit As Boolean = False
+    ' the row whose cell is being edited
+    Private EditRowNum As Integer = -1
 
     Private Sub OnBeforeEdit(ByVal sender As Object, ByVal e As EventArgs)
         Me.ColumnStartedEditing(CType(sender, System.Windows.Forms.Control))
@@ -455,8 +457,8 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
     Protected Overrides Function Commit(ByVal DataSource As CurrencyManager, ByVal RowNum As Integer) As Boolean
         ' Hide the TextBox
         HidePopFormBox()
-        ' Don't do anything if edit wasn't initiated by this column
-        If Not InEdit Then
+        ' Don't do anything if edit wasn't initiated by this column for this row
+        If Not InEdit OrElse RowNum <> EditRowNum Then
             ' True would also be OK.
             Return True
         End If
@@ -533,6 +535,7 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
             DataGridTableStyle.DataGrid.Invalidate(beginBounds)
         End If
         InEdit = True
+        EditRowNum = Rownum
     End Sub
 
     ' gets the height that the column requires for editing

@@ -57,6 +57,8 @@ Public Class DataGridComboBoxColumn
                 newValue = Convert.DBNull
             End If
 
+            ' Mono's grid commits a cell of the row being added before it adds that row to the source.
+            If RowNum = DataSource.Count Then DataSource.AddNew()
             Me.SetColumnValueAtRow(DataSource, RowNum, newValue)
         Catch ex As Exception
 

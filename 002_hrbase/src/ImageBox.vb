@@ -184,6 +184,10 @@ Public Class ImageBox
         ' measured.
         Picture1.SizeMode = PictureBoxSizeMode.AutoSize
         Dim size2 As Size = Picture1.Size
+        ' Mono draws a 24-bit image (bmp, jpg) in a box no larger than the image not at all, so
+        ' the box is one pixel larger than the measured size.
+        Picture1.SizeMode = PictureBoxSizeMode.Normal
+        Picture1.Size = size2 + New Size(1, 1)
         mtimes = 1
         If size2.Height > size1.Height Or size2.Width > size1.Width Then
             ' Each pass halves both sides, which quarters the area, so mtimes grows by 4. For a

@@ -483,6 +483,7 @@ Partial Public Class frmViewWizard
         'linkNext
         '
         Me.linkNext.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.linkNext.AutoSize = True
         Me.linkNext.BackColor = System.Drawing.SystemColors.Control
         Me.linkNext.Font = New System.Drawing.Font("SimSun", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.linkNext.Location = New System.Drawing.Point(600, 455)

@@ -103,4 +103,39 @@ Public Class ViewTests
             w.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ViewSavedAfterAnotherKeepsTheOthersBody()
+        LoginSa()
+        Dim bodyA As String = MultiTableViewXml()
+        Dim bodyB As String = MultiTableViewXml(True)
+        Dim opt As New frmOptions
+        opt.Show()
+        Try
+            Dim dt As DataTable = CType(Field(opt, "dtViewManager"), DataTable)
+            Dim a As DataRow = dt.NewRow
+            a("name") = "ViewA" : a("collect") = "人员视图" : a("isstop") = False : a("body") = bodyA
+            dt.Rows.Add(a)
+            Invoke(opt, "SaveViews")
+            Dim b As DataRow = dt.NewRow
+            b("name") = "ViewB" : b("collect") = "人员视图" : b("isstop") = False : b("body") = bodyB
+            dt.Rows.Add(b)
+            ' the new view's body cell is edited, then 保存设置 clears and refills the grid
+            Dim rowB As Integer = dt.Rows.IndexOf(b)
+            Dim col As DataGridColumnStyle = opt.dgViewM.TableStyles(0).GridColumnStyles("body")
+            opt.dgViewM.CurrentCell = New DataGridCell(rowB, opt.dgViewM.TableStyles(0).GridColumnStyles.IndexOf(col))
+            opt.dgViewM.BeginEdit(col, rowB)
+            Invoke(opt, "SaveViews")
+            ' Mono's grid then commits the body cell of the first row
+            Dim cm As CurrencyManager = CType(opt.BindingContext(dt), CurrencyManager)
+            col.GetType().GetMethod("Commit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(col, New Object() {cm, 0})
+            Using boxes As New MessageBoxWatcher
+                Invoke(opt, "SaveViews")
+            End Using
+            Assert.Equal(bodyA, CStr(Scalar("select body from views where name='ViewA'")))
+            Assert.Equal(bodyA, CStr(dt.Select("name='ViewA'")(0)("body")))
+        Finally
+            opt.Close()
+        End Try
+    End Sub
 End Class
