@@ -704,7 +704,8 @@ Public Class DataGridNotNullBoolColumn    ' rapper.........غلف رقاىق
 
         ' Painting writes FalseValue into any DBNull cell, so just showing a row changes the
         ' data source. After this the base class never draws the null state for this column.
-        If GetColumnValueAtRow(source, rowNum).Equals(DBNull.Value) Then SetColumnValueAtRow(source, rowNum, FalseValue)
+        ' Mono's grid also paints row numbers past a filtered source's rows: those are left alone.
+        If rowNum < source.Count AndAlso GetColumnValueAtRow(source, rowNum).Equals(DBNull.Value) Then SetColumnValueAtRow(source, rowNum, FalseValue)
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
 
     End Sub

@@ -69,7 +69,10 @@ Partial Public Class frmMasterEdit
                         Case EditType.StringTextBox, EditType.NumericTextBox, EditType.IntegerTextBox
                             ctrl = New myTextBox()
                             CType(ctrl, myTextBox).DType = myEdittype
-                            ctrl.DataBindings.Add(New Binding("text", dvMaster, tname))
+                            ' An empty box is stored as null: under Mono "" parses to no number.
+                            Dim bText As New Binding("text", dvMaster, tname)
+                            AddHandler bText.Parse, AddressOf String2Null
+                            ctrl.DataBindings.Add(bText)
                         Case EditType.MemoTextBox
                             ctrl = New MemoTextbox()
                             ctrl.DataBindings.Add(New Binding("text", dvMaster, tname))
@@ -78,7 +81,10 @@ Partial Public Class frmMasterEdit
                             ctrl.DataBindings.Add(New Binding("text", dvMaster, tname))
                         Case EditType.myDTPicker
                             ctrl = New myDateTimePicker()
-                            ctrl.DataBindings.Add(New Binding("text", dvMaster, tname))
+                            ' An empty date is stored as null, not as DateTime.MinValue.
+                            Dim bDate As New Binding("text", dvMaster, tname)
+                            AddHandler bDate.Parse, AddressOf String2Null
+                            ctrl.DataBindings.Add(bDate)
                         Case EditType.TreeViewBox
                             ctrl = New TreeViewBox
                             cBase.InitTreeViewBox(ctrl, CInt(mdlStructItem.GetStructItemData(tname, "collectid")), "code;name", "code;name")

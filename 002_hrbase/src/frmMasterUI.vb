@@ -502,6 +502,8 @@ Public Class frmMasterUI
         Dim freltbl As Integer = CType(GetStructItemData(dvTables(0)("name"), "id"), Integer)
         Dim frmCondition As New frmCondition(dvFields, strCondXml, unittype, freltbl, highclass, onlyshowviewflds)
         frmCondition.ShowDialog(Me)
+        ' 取消 leaves the grid as it was.
+        If Not frmCondition.IsFinish Then Exit Sub
         ConditionXml = frmCondition.GetConditionXml
         If onlyshowviewflds Then
             dsCondition = frmCondition.GetConditionDataSet

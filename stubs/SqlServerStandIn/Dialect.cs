@@ -152,6 +152,10 @@ sealed partial class Engine
             var r = Query("select sysadmin from __logins where name=$n", ("$n", cur?.Login ?? ""));
             return r.Count > 0 ? Convert.ToInt64(r[0][0]) : 0L;
         });
+        // A datetime column takes the dates SQL Server's datetime holds, 1753 to 9999.
+        db.CreateFunction("tsql_datetime", (object v) =>
+            v is null || !DateTime.TryParse(Str(v), CultureInfo.InvariantCulture, DateTimeStyles.None, out var d) || d.Year >= 1753 ? 1L
+            : throw new SqlError("The conversion of a nvarchar data type to a datetime data type resulted in an out-of-range value.", 242), true);
         db.CreateFunction("tsql_updated", (string col) => trigFrame?.Updated == null || trigFrame.Updated.Contains(col) ? 1L : 0L);
     }
 
@@ -220,7 +224,8 @@ sealed partial class Engine
         bool chars = d.Type.Contains("char") || d.Type.Contains("text");
         string typeText = d.Type + (d.Type is "numeric" or "decimal" ? $"({d.Prec},{d.Scale})" : d.Type.Contains("char") || d.Type.Contains("binary") ? $"({(d.Length < 0 ? "max" : d.Length.ToString())})" : "");
         d.Sql = d.Identity ? $"[{d.Name}] INTEGER PRIMARY KEY AUTOINCREMENT"
-            : $"[{d.Name}] {typeText}{(chars ? " COLLATE NOCASE" : "")}{(d.Null ? "" : " NOT NULL")}{(def != null ? " DEFAULT (" + def + ")" : "")}{(unique ? " UNIQUE" : "")}";
+            : $"[{d.Name}] {typeText}{(chars ? " COLLATE NOCASE" : "")}{(d.Null ? "" : " NOT NULL")}{(def != null ? " DEFAULT (" + def + ")" : "")}{(unique ? " UNIQUE" : "")}"
+              + (d.Type == "datetime" ? $" CHECK (tsql_datetime([{d.Name}]))" : "");
         return d;
     }
 

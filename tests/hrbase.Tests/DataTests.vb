@@ -1,13 +1,83 @@
-Imports System.Reflection
-
 Public Class DataTests
+    ''' <summary>Saves the view as 视图管理 does and opens it through 视图's list.</summary>
     Private Shared Function OpenView(ByVal xml As String) As frmMasterUI
+        Dim name As String = "data" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim da As SqlClient.SqlDataAdapter = mdlDataAdapter.GetDataAdpterByTableName("views")
+        Dim dt As New DataTable
+        da.Fill(dt)
+        Dim r As DataRow = dt.NewRow
+        r("name") = name : r("collect") = "人员视图" : r("isstop") = False : r("body") = xml
+        dt.Rows.Add(r)
+        da.Update(dt)
+        cBase.GetDataTable("views", True, False)
         Dim frm As New frmMasterUI
         frm.Show()
-        frm.GetType().GetField("ViewName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, "multi")
-        frm.ViewString = xml
+        Using tmr As New Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub()
+                                     For Each list As frmViewList In Application.OpenForms.OfType(Of frmViewList)().ToList()
+                                         list.tvViews.SelectedNode = list.tvViews.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = name)
+                                         Invoke(list, "btnOK_Click", Nothing, EventArgs.Empty)
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Invoke(frm, "ToolBar1_ButtonClick", frm.ToolBar1, New ToolBarButtonClickEventArgs(frm.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = 17)))
+        End Using
         Return frm
     End Function
+
+    ''' <summary>
+    ''' Opens 编辑 as the program does; act runs in the modal form, which 关闭 then closes. False
+    ''' when 关闭 left the form open (it is then disposed, so the test goes on).
+    ''' </summary>
+    Private Shared Function Edit(ByVal frm As frmMasterUI, ByVal act As Action(Of frmMasterEdit)) As Boolean
+        Dim closed As Boolean = True, done As Boolean = False
+        Using tmr As New Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As frmMasterEdit In Application.OpenForms.OfType(Of frmMasterEdit)().Where(Function(x) x.Visible).ToList()
+                                         If done Then
+                                             closed = False
+                                             f.Dispose()
+                                         Else
+                                             done = True
+                                             act(f)
+                                             Invoke(f, "btnClose_Click", Nothing, EventArgs.Empty)
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Invoke(frm, "mnuEdit_Click", Nothing, EventArgs.Empty)
+        End Using
+        Return closed
+    End Function
+
+    ''' <summary>The edit form's control bound to a field.</summary>
+    Private Shared Function FieldBox(ByVal f As frmMasterEdit, ByVal name As String) As Control
+        Return f.TabControl1.TabPages(0).Controls.Cast(Of Control).First(Function(c) c.DataBindings.Count > 0 AndAlso c.DataBindings(0).BindingMemberInfo.BindingField = name)
+    End Function
+
+    <Fact>
+    Public Sub EmptyNumbersAndDateAreSavedAsNull()
+        LoginSa()
+        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0103, A0105, A0106) values (1, 'Blank', '2001-02-03', 10.5, 3)")
+        Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
+        Try
+            Dim master As DataView = CType(Field(frm, "dvMaster"), DataView)
+            Dim row As Integer = master.Cast(Of DataRowView).ToList().FindIndex(Function(r) GetText(r("A0101")) = "Blank")
+            CType(frm.BindingContext(master), CurrencyManager).Position = row
+            Assert.True(Edit(frm, Sub(f)
+                                      For Each name As String In New String() {"A0103", "A0105", "A0106"}
+                                          FieldBox(f, name).Text = ""
+                                      Next
+                                  End Sub))
+            Using w As New MessageBoxWatcher
+                frm.SaveData()
+                Assert.StartsWith("保存成功", w.Texts(0))
+            End Using
+            Assert.Equal(1, CInt(Scalar("select count(*) from A01 where A0101='Blank' and A0103 is null and A0105 is null and A0106 is null")))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
 
     <Fact>
     Public Sub MasterAndSubRowsAreSavedAndReloaded()
@@ -81,6 +151,8 @@ Public Class DataTests
         Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml(True))
         Try
             Dim master As DataView = CType(Field(frm, "dvMaster"), DataView)
+            ' wide enough for the grid to show its check box column
+            frm.Width = 1260
             frm.cbFilterFields.SelectedIndex = frm.cbFilterFields.FindString("A0104")
             frm.tvFilter.SelectedNode = FindNode(frm.tvFilter.Nodes, "01")
             ' the company alone holds nobody; with its sub-levels it holds everyone
@@ -93,6 +165,13 @@ Public Class DataTests
             frm.tvFilter.SelectedNode.Expand()
             frm.tvFilter.SelectedNode = FindNode(frm.tvFilter.Nodes, "0101")
             Assert.Equal(2, master.Count)
+            ' the grid paints its rows, the check box column too, also once a filter has fewer rows
+            frm.dgMasterData.Refresh()
+            frm.tvFilter.SelectedNode = FindNode(frm.tvFilter.Nodes, "0102")
+            Assert.Equal(1, master.Count)
+            frm.dgMasterData.Refresh()
+            ' Mono hides a control whose painting fails
+            Assert.True(frm.dgMasterData.Visible)
 
             frm.cbFilterFields.SelectedIndex = frm.cbFilterFields.FindString("A0102")
             frm.lbFilter.SelectedIndex = frm.lbFilter.FindStringExact("女")
@@ -181,10 +260,7 @@ Public Class DataTests
         Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
         Try
             ' the edit form's second tab shows the sub-table in the grid
-            Dim tabs As New TabControl
-            tabs.TabPages.Add("A01") : tabs.TabPages.Add("A02")
-            tabs.SelectedIndex = 1
-            Invoke(frm, "TC_SelectedIndexChanged", tabs, EventArgs.Empty)
+            Assert.True(Edit(frm, Sub(f) f.TabControl1.SelectedIndex = 1))
             Dim dv As DataView = CType(frm.dgMasterData.DataSource, DataView)
             Assert.Equal("A:-1 B:0 C:1", Order(dv))
 
