@@ -67,8 +67,15 @@ Public Class clsExcel
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The chart of a simple statistic: its sheet holds what frmCalcuResult shows, the names, then
+    ''' the figures, under the grid's captions.
+    ''' </summary>
     Public Sub DisplayChart()
         Try
+            mTable = mTable.DefaultView.ToTable(False, "cname", "calcudata")
+            mTable.Columns("cname").ColumnName = "项目"
+            mTable.Columns("calcudata").ColumnName = "统计数据"
             Dim xl As Object = WriteSheet()
             xl.ActiveWorkbook.Charts.Add()
             xl.Visible = True

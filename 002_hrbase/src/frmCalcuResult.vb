@@ -35,8 +35,9 @@ Public Class frmCalcuResult
                 dtnew.Rows.Add(drcalcu)
             ElseIf drparam("includesub") = "True" Then
                 Dim cvalue As Double
+                ' A group without an id (an empty code field) gets no path and so no code's figures.
                 For Each dr In dt.Rows
-                    dr("fullpath") = GetFullPath(dr("id"))
+                    If Not IsDBNull(dr("id")) Then dr("fullpath") = GetFullPath(dr("id"))
                 Next
                 Dim drs() As DataRow
                 For Each dr In dtcase.Rows
@@ -54,11 +55,12 @@ Public Class frmCalcuResult
                             Next
 
                         Case "avg"
+                            ' The average over the items' values: their sums over their counts.
                             Dim divf As Integer = 0
                             For Each r As DataRow In drs
                                 If Not r("calcudata") Is System.DBNull.Value Then
-                                    cvalue += r("calcudata")
-                                    divf += 1
+                                    cvalue += r("calcusum")
+                                    divf += r("calcucount")
                                 End If
                             Next
                             If divf > 0 Then
@@ -170,6 +172,8 @@ Public Class frmCalcuResult
             String.Format("count(distinct {0}.id) as calcudata", mastertable)
         Else
             selectid += drparam("calcutype") + AddBracket(calcufiled) + " as calcudata"
+            ' An average rolled up over sub-levels needs each item's sum and count.
+            If calculationType = "avg" Then selectid &= ",sum" & AddBracket(calcufiled) & " as calcusum,count" & AddBracket(calcufiled) & " as calcucount"
             Dim s As String = Split(calcufiled, ".")(0)
             If myjoinlist.IndexOf(s) = -1 Then
                 sql &= myusingjoin & AddSpace(s) & String.Format("on {0}.id={1}.pid ", mastertable, s)

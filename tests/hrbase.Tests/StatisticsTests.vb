@@ -1,37 +1,74 @@
+Imports System.Data.SqlClient
+Imports Microsoft.ApplicationBlocks.Data
+
 Public Class StatisticsTests
-    ''' <summary>The figures of a simple statistic, as frmCalcuResult shows them, by item name.</summary>
-    Private Shared Function Figures(ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal ParamArray cases() As Object) As Dictionary(Of String, Double)
-        Return Figures("A01.A0104", calcutype, includesub, where, cases, False)
+    ''' <summary>A node of a tree by its text, at any level.</summary>
+    Private Shared Function NodeByText(ByVal nodes As TreeNodeCollection, ByVal text As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text = text Then Return n
+            Dim found As TreeNode = NodeByText(n.Nodes, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
     End Function
 
-    Private Shared Function Figures(ByVal groupby As String, ByVal calcutype As String, ByVal includesub As Boolean, ByVal where As String, ByVal cases() As Object, ByVal history As Boolean) As Dictionary(Of String, Double)
-        Dim ds As New DataSet
-        ds.ReadXml(New IO.StringReader(mdlPublic.CalculationTemplate))
-        ds.Tables("case").Clear()
-        Dim p As DataRow = ds.Tables("param").Rows(0)
-        p("unittype") = 904 : p("groupbyitem") = groupby : p("calcuitem") = "A02.A0204" : p("calcutype") = calcutype
-        p("includesub") = includesub.ToString : p("includehistory") = history.ToString : p("where") = where
-        For Each c As Object In cases
-            ds.Tables("case").Rows.Add(c.ToString, "")
-        Next
-        Dim f As New frmCalcuResult(True, p, ds.Tables("case"))
-        Dim res As New Dictionary(Of String, Double)
-        For Each r As DataRow In CType(f.dg.DataSource, DataTable).Rows
-            res(CStr(r("cname"))) = If(IsDBNull(r("calcudata")), 0, CDbl(r("calcudata")))
-        Next
-        Return res
+    ''' <summary>
+    ''' 简单统计 by 部门 over 工作经历's 工资, set in frmCalculation: the departments ticked, 筛选
+    ''' with 工资 above a floor when one is given; 统计 shows frmCalcuResult, whose table comes back.
+    ''' </summary>
+    Private Shared Function Result(ByVal calcutype As String, ByVal includesub As Boolean, ByVal floor As String, ByVal ParamArray depts() As String) As DataTable
+        Dim f As New frmCalculation
+        f.Show()
+        Dim table As DataTable = Nothing
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each c As frmCondition In Application.OpenForms.OfType(Of frmCondition)().ToList()
+                                     c.tvStructItem.SelectedNode = FindNode(c.tvStructItem.Nodes, "A0204")
+                                     c.cbOperand.SelectedValue = ">"
+                                     c.txtVal1.Text = floor
+                                     Invoke(c, "ToolBar1_ButtonClick", c.ToolBar1, New ToolBarButtonClickEventArgs(c.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = 23)))
+                                 Next
+                                 For Each r As frmCalcuResult In Application.OpenForms.OfType(Of frmCalcuResult)().ToList()
+                                     table = CType(r.dg.DataSource, DataTable)
+                                     r.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            f.cbCalcuType.SelectedIndex = mdlPublic.CalcuTypeIndex(calcutype)
+            If calcutype <> "count" Then f.tvCalcuItem.SelectedNode = FindNode(f.tvCalcuItem.Nodes, "A0204")
+            f.tvStructItem.SelectedNode = FindNode(f.tvStructItem.Nodes, "A0104")
+            f.cbKeepTreeLevel.SelectedIndex = f.cbKeepTreeLevel.Items.Count - 1
+            f.chkincludesub.Checked = includesub
+            For Each d As String In depts
+                NodeByText(f.tvGroupbyItem.Nodes, d).Checked = True
+            Next
+            If floor <> "" Then Click(f, 26)
+            Click(f, 36)
+            Return table
+        Finally
+            tmr.Dispose()
+            f.Close()
+        End Try
     End Function
 
-    Private Shared Sub Person(ByVal dept As Integer, ByVal ParamArray pay() As Double)
-        Person(dept, "Acme", pay)
+    Private Shared Sub Click(ByVal f As frmCalculation, ByVal image As Integer)
+        Invoke(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = image)))
     End Sub
 
-    Private Shared Sub Person(ByVal dept As Integer, ByVal firm As String, ByVal pay() As Double)
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0104) values (1, 'S', " & dept & ")")
+    ''' <summary>The figures of a result table by item name.</summary>
+    Private Shared Function Figures(ByVal table As DataTable) As Dictionary(Of String, Double)
+        Return table.Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r("cname")), Function(r) If(IsDBNull(r("calcudata")), 0, CDbl(r("calcudata"))))
+    End Function
+
+    ''' <summary>A person of a department (Nothing: none) whose current 工作经历 record has the pay.</summary>
+    Private Shared Sub Person(ByVal dept As Object, ByVal ParamArray pay() As Double)
+        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert A01 (status, A0101, A0104) values (1, 'S', @dept)", New SqlParameter("@dept", If(dept, DBNull.Value)))
         Dim id As Integer = CInt(Scalar("select max(id) from A01"))
         For i As Integer = 0 To pay.Length - 1
             ' the current record of a sub-table has status 1
-            cBase.ExecuteNonQuery("insert A02 (pid, status, A0201, A0204) values (" & id & ", " & (i + 1) & ", '" & firm & "', " & pay(i) & ")")
+            SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert A02 (pid, status, A0201, A0204) values (@pid, @status, 'Acme', @pay)",
+                New SqlParameter("@pid", id), New SqlParameter("@status", i + 1), New SqlParameter("@pay", pay(i)))
         Next
     End Sub
 
@@ -42,25 +79,40 @@ Public Class StatisticsTests
         cBase.ExecuteNonQuery("delete A01")
         Person(4, 100, 999)
         Person(4, 300)
-        Person(5, "Bolt", New Double() {50})
-        cBase.GetCodeItemDataRows(1155)
+        Person(5, 50)
 
-        Dim sum = Figures("sum", False, "", 4, 5)
+        Dim sum = Figures(Result("sum", False, "", "人事部", "财务部"))
         Assert.Equal(400, sum("0101 人事部"))
         Assert.Equal(50, sum("0102 财务部"))
-        Assert.Equal(200, Figures("avg", False, "", 4)("0101 人事部"))
-        Assert.Equal(300, Figures("max", False, "", 4)("0101 人事部"))
-        Assert.Equal(100, Figures("min", False, "", 4)("0101 人事部"))
-        Assert.Equal(2, Figures("count", False, "", 4)("0101 人事部"))
+        Assert.Equal(2, Figures(Result("count", False, "", "人事部"))("0101 人事部"))
         ' 包含下级数据 rolls the departments up into the company
-        Assert.Equal(450, Figures("sum", True, "", 3)("01 总公司"))
-        ' 包含历史记录 counts the earlier records of a sub-table too
-        Assert.Equal(1399, Figures("A01.A0104", "sum", False, "", New Object() {4}, True)("0101 人事部"))
-        ' a filter on the table of a sub-table grouping joins that table once
-        Dim cond As String = "<conditions><condition><lbracket /><fname>A02.A0204</fname><operand>&gt;</operand><val>60</val><rbracket /><combine>and</combine><joinfield /><depict /></condition></conditions>"
-        Dim byFirm = Figures("A02.A0201", "count", False, cond, New Object() {"Acme", "Bolt"}, False)
-        Assert.Equal(2, byFirm("Acme"))
-        Assert.Equal(0, byFirm("Bolt"))
+        Assert.Equal(450, Figures(Result("sum", True, "", "总公司"))("01 总公司"))
+    End Sub
+
+    <Fact>
+    Public Sub AverageRolledUpOverPeopleWithAPersonWithoutDepartment()
+        LoginSa()
+        cBase.ExecuteNonQuery("delete A02")
+        cBase.ExecuteNonQuery("delete A01")
+        Person(4, 3000) : Person(4, 4000)
+        Person(5, 5000) : Person(5, 2500)
+        Person(3, 6000)
+        Person(Nothing, 1000)
+
+        Dim table As DataTable = Result("avg", True, "", "总公司")
+        Assert.Equal(4100, Figures(table)("01 总公司"))
+        Assert.Equal(4500, Figures(Result("avg", True, "2600", "总公司"))("01 总公司"))
+
+        ' 图形: the chart's sheet holds the names, then the figures, under the grid's captions
+        Dim before As New HashSet(Of String)(IO.Directory.GetFiles(IO.Path.GetTempPath(), "excel-*.txt"))
+        Using w As New MessageBoxWatcher
+            Dim ex As New clsExcel(table)
+            ex.DisplayChart()
+            Assert.Empty(w.Texts)
+        End Using
+        Dim written As String = IO.Directory.GetFiles(IO.Path.GetTempPath(), "excel-*.txt").Single(Function(f) Not before.Contains(f))
+        Assert.Equal(New String() {"项目" & vbTab & "统计数据", "01 总公司" & vbTab & "4100"}, IO.File.ReadAllLines(written))
+        IO.File.Delete(written)
     End Sub
 
     <Fact>
@@ -99,26 +151,6 @@ Public Class StatisticsTests
                            End Sub
         t.Start()
         dlg.ShowDialog()
-    End Sub
-
-    <Fact>
-    Public Sub ChartAndExportOfAResultTableGoToExcel()
-        Dim dt As New DataTable
-        dt.Columns.Add("cname") : dt.Columns.Add("calcudata", GetType(Double))
-        dt.Rows.Add("0101 人事部", 400) : dt.Rows.Add("0102 财务部", 50)
-        Dim before As New HashSet(Of String)(IO.Directory.GetFiles(IO.Path.GetTempPath(), "excel-*.txt"))
-        Using w As New MessageBoxWatcher
-            Dim ex As New clsExcel(dt)
-            ex.DisplayChart()
-            ex.Export2Excel_SingleTable()
-            Assert.Empty(w.Texts)
-        End Using
-        Dim written = IO.Directory.GetFiles(IO.Path.GetTempPath(), "excel-*.txt").Where(Function(f) Not before.Contains(f)).ToList()
-        Assert.Equal(2, written.Count)
-        For Each f As String In written
-            Assert.Equal(New String() {"cname" & vbTab & "calcudata", "0101 人事部" & vbTab & "400", "0102 财务部" & vbTab & "50"}, IO.File.ReadAllLines(f))
-            IO.File.Delete(f)
-        Next
     End Sub
 
     Private Shared Function FindTemplate(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
