@@ -76,21 +76,6 @@ CREATE TABLE [dbo].[codeitem] (
 	CONSTRAINT [PK_codeitem] PRIMARY KEY CLUSTERED ([id]) ON [PRIMARY]
 ) ON [PRIMARY]
 GO
-CREATE PROCEDURE [zg_codeitem_select]
-	@id	int
-AS
-SELECT
-	[id],
-	[pid],
-	[collectid],
-	[code],
-	[name],
-	[cptr],
-	[fullpath],
-	[flag]
-FROM 	[codeitem]
-WHERE		[id] = @id
-GO
 CREATE PROCEDURE [zg_codeitem_selectall]
 
 AS
@@ -189,30 +174,6 @@ CREATE TABLE [dbo].[structitem] (
 	CONSTRAINT [PK_structitem] PRIMARY KEY CLUSTERED ([id]) ON [PRIMARY],
 	CONSTRAINT [IX_structitem_fname] UNIQUE ([fname])
 ) ON [PRIMARY]
-GO
-CREATE PROCEDURE [zg_structitem_select]
-	@id	int
-AS
-SELECT
-	[id],
-	[pid],
-	[fname],
-	[fcname],
-	[ftype],
-	[flen],
-	[fdec],
-	[collectid],
-	[dispmember],
-	[data],
-	[checkrule],
-	[formula],
-	[defaultval],
-	[nullable],
-	[funique],
-	[isstop],
-	[memo]
-FROM 	[structitem]
-WHERE		[id] = @id
 GO
 CREATE PROCEDURE [zg_structitem_selectall]
 
@@ -364,18 +325,6 @@ CREATE TABLE [dbo].[views] (
 	CONSTRAINT [IX_views_name] UNIQUE ([name])
 ) ON [PRIMARY]
 GO
-CREATE PROCEDURE [zg_views_select]
-	@id	int
-AS
-SELECT
-	[id],
-	[name],
-	[collect],
-	[isstop],
-	[body]
-FROM 	[views]
-WHERE		[id] = @id
-GO
 CREATE PROCEDURE [zg_views_selectall]
 
 AS
@@ -441,19 +390,6 @@ CREATE TABLE [dbo].[formulas] (
 	[body] ntext NULL,
 	CONSTRAINT [PK_formulas] PRIMARY KEY CLUSTERED ([id]) ON [PRIMARY]
 ) ON [PRIMARY]
-GO
-CREATE PROCEDURE [zg_formulas_select]
-	@id	int
-AS
-SELECT
-	[id],
-	[collect],
-	[fname],
-	[fmemo],
-	[returntype],
-	[body]
-FROM 	[formulas]
-WHERE		[id] = @id
 GO
 CREATE PROCEDURE [zg_formulas_selectall]
 
@@ -528,19 +464,6 @@ CREATE TABLE [dbo].[conditions] (
 	CONSTRAINT [PK_conditions] PRIMARY KEY CLUSTERED ([id]) ON [PRIMARY]
 ) ON [PRIMARY]
 GO
-CREATE PROCEDURE [zg_conditions_select]
-	@id	int
-AS
-SELECT
-	[id],
-	[name],
-	[collect],
-	[body],
-	[isstop],
-	[unittype]
-FROM 	[conditions]
-WHERE		[id] = @id
-GO
 CREATE PROCEDURE [zg_conditions_selectall]
 
 AS
@@ -614,19 +537,6 @@ CREATE TABLE [dbo].[calculations] (
 	CONSTRAINT [PK_calculations] PRIMARY KEY CLUSTERED ([id]) ON [PRIMARY],
 	CONSTRAINT [IX_calculations_name] UNIQUE ([name])
 ) ON [PRIMARY]
-GO
-CREATE PROCEDURE [zg_calculations_select]
-	@id	int
-AS
-SELECT
-	[id],
-	[name],
-	[collect],
-	[body],
-	[isstop],
-	[simple]
-FROM 	[calculations]
-WHERE		[id] = @id
 GO
 CREATE PROCEDURE [zg_calculations_selectall]
 

@@ -18,13 +18,10 @@ namespace ExcelStandIn
         public Workbook ActiveWorkbook { get { return books.LastOrDefault(); } }
         internal Workbook Add() { var b = new Workbook(); books.Add(b); return b; }
 
-        private bool visible;
         public bool Visible
         {
-            get { return visible; }
             set
             {
-                visible = value;
                 if (value && ActiveWorkbook != null)
                 {
                     var path = Path.Combine(Path.GetTempPath(), "excel-" + Guid.NewGuid().ToString("N") + ".txt");
@@ -92,7 +89,6 @@ namespace ExcelStandIn
 
         public object Value
         {
-            get { return sheet.Values.TryGetValue((row, col), out var v) ? v : null; }
             set { sheet.Values[(row, col)] = value; }
         }
     }

@@ -9,10 +9,7 @@ sealed partial class Engine
 {
     static readonly Dictionary<string, string> Funcs = new(StringComparer.OrdinalIgnoreCase)
     {
-        ["len"] = "tsql_len", ["left"] = "tsql_left", ["right"] = "tsql_right", ["getdate"] = "tsql_getdate",
-        ["isnull"] = "ifnull", ["substring"] = "substr", ["charindex"] = "tsql_charindex", ["newid"] = "tsql_newid",
-        ["is_srvrolemember"] = "tsql_srvrole", ["datalength"] = "length", ["year"] = "tsql_year", ["month"] = "tsql_month",
-        ["day"] = "tsql_day", ["str"] = "tsql_str",
+        ["left"] = "tsql_left", ["isnull"] = "ifnull", ["is_srvrolemember"] = "tsql_srvrole",
     };
 
     /// <summary>
@@ -24,7 +21,6 @@ sealed partial class Engine
         var sb = new StringBuilder();
         var closeExtra = new Stack<int>();   // paren depths that close an object_id lookup
         int depth = 0;
-        string limit = null;
         Token prevTok = null;
         void Emit(string s, bool tight = false)
         {
@@ -44,7 +40,6 @@ sealed partial class Engine
                 case TK.Global:
                     var g = k.Text.ToLowerInvariant();
                     if (g == "@@identity" || g == "@@rowcount") { var v = g == "@@identity" ? "@__identity" : "@__rowcount"; vars.Add(v); Emit(v); }
-                    else if (g == "@@servername") Emit("'standin'");
                     else Emit("0");
                     break;
                 case TK.Var:
@@ -74,25 +69,22 @@ sealed partial class Engine
                     }
                     if (k.Is("insert") && next != null && !next.Is("into")) { Emit("insert into"); break; }
                     if (k.Is("delete") && next != null && !next.Is("from")) { Emit("delete from"); break; }
-                    if (k.Is("top") && next != null && next.Kind == TK.Num && depth == 0) { limit = next.Text; i++; prevTok = next; continue; }
-                    if (k.Is("top") && next != null && next.IsOp("(") && depth == 0 && i + 3 < t.Count) { limit = t[i + 2].Text; i += 3; prevTok = t[i]; continue; }
                     Emit(k.Text);
                     break;
                 default:
-                    Emit(k.Kind == TK.Quoted ? "[" + k.Name + "]" : k.Text);
+                    Emit(k.Text);
                     break;
             }
             prevTok = k;
         }
-        if (limit != null) sb.Append(" limit ").Append(limit);
         return sb.ToString();
     }
 
     static readonly HashSet<string> ChainStops = new(StringComparer.OrdinalIgnoreCase)
     { "select", "from", "where", "and", "or", "set", "then", "else", "when", "end", "as", "on", "values", "into", "case", "not",
-      "is", "like", "in", "order", "group", "by", "having", "union", "return", "if", "begin", "between", "exists" };
+      "is", "like", "in", "order", "group", "by", "having", "return", "if", "begin", "between", "exists" };
     static readonly HashSet<string> StringFuncs = new(StringComparer.OrdinalIgnoreCase)
-    { "left", "right", "substring", "ltrim", "rtrim", "upper", "lower", "replace", "str", "char", "nchar", "space" };
+    { "left", "ltrim", "rtrim", "upper", "lower", "replace", "char", "nchar", "space" };
 
     /// <summary>
     /// T-SQL's + joins strings when one of its operands is a string: a literal, a CAST or CONVERT
@@ -106,7 +98,7 @@ sealed partial class Engine
             while (i >= 0 && i < t.Count)
             {
                 var k = t[i];
-                if (k.IsOp(",") || k.IsOp("=") || k.IsOp("<") || k.IsOp(">") || k.IsOp("<>") || k.IsOp("<=") || k.IsOp(">=") || k.IsOp("!=") || k.IsOp(";")) return false;
+                if (k.IsOp(",") || k.IsOp("=") || k.IsOp("<") || k.IsOp(">") || k.IsOp("<>") || k.IsOp("<=") || k.IsOp(">=") || k.IsOp(";")) return false;
                 if (k.Kind == TK.Word && ChainStops.Contains(k.Text)) return false;
                 if (k.Kind == TK.Str) return true;
                 if (k.IsOp(step > 0 ? "(" : ")"))
@@ -136,16 +128,7 @@ sealed partial class Engine
 
     void RegisterFunctions()
     {
-        db.CreateFunction("tsql_len", (string s) => s == null ? (long?)null : s.TrimEnd(' ').Length);
         db.CreateFunction("tsql_left", (object s, long n) => s is DBNull || s == null ? null : Str(s).Substring(0, (int)Math.Min(Math.Max(n, 0), Str(s).Length)));
-        db.CreateFunction("tsql_right", (object s, long n) => { if (s is DBNull || s == null) return null; var x = Str(s); return x.Substring(x.Length - (int)Math.Min(Math.Max(n, 0), x.Length)); });
-        db.CreateFunction("tsql_getdate", () => DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
-        db.CreateFunction("tsql_charindex", (string a, string b) => b == null || a == null ? 0 : b.IndexOf(a, StringComparison.OrdinalIgnoreCase) + 1);
-        db.CreateFunction("tsql_newid", () => Guid.NewGuid().ToString().ToUpperInvariant());
-        db.CreateFunction("tsql_str", (object v) => v is DBNull || v == null ? null : Convert.ToDouble(v, CultureInfo.InvariantCulture).ToString("0", CultureInfo.InvariantCulture).PadLeft(10));
-        db.CreateFunction("tsql_year", (string d) => DateTime.TryParse(d, CultureInfo.InvariantCulture, DateTimeStyles.None, out var x) ? x.Year : (long?)null);
-        db.CreateFunction("tsql_month", (string d) => DateTime.TryParse(d, CultureInfo.InvariantCulture, DateTimeStyles.None, out var x) ? x.Month : (long?)null);
-        db.CreateFunction("tsql_day", (string d) => DateTime.TryParse(d, CultureInfo.InvariantCulture, DateTimeStyles.None, out var x) ? x.Day : (long?)null);
         db.CreateFunction("tsql_srvrole", (string role) =>
         {
             if (!string.Equals(role, "sysadmin", StringComparison.OrdinalIgnoreCase)) return 0L;
@@ -192,13 +175,13 @@ sealed partial class Engine
         if (i < c.Count && c[i].IsOp("("))
         {
             int e = Close(c, i);
-            var nums = c.GetRange(i + 1, e - i - 1).Where(x => x.Kind == TK.Num || x.Is("max")).Select(x => x.Is("max") ? -1 : int.Parse(x.Text)).ToList();
-            if (d.Type is "numeric" or "decimal") { d.Prec = nums.ElementAtOrDefault(0); d.Scale = nums.ElementAtOrDefault(1); }
+            var nums = c.GetRange(i + 1, e - i - 1).Where(x => x.Kind == TK.Num).Select(x => int.Parse(x.Text)).ToList();
+            if (d.Type == "numeric") { d.Prec = nums.ElementAtOrDefault(0); d.Scale = nums.ElementAtOrDefault(1); }
             else d.Length = nums.ElementAtOrDefault(0);
             i = e + 1;
         }
-        if (d.Type is "int" or "bit" or "datetime" or "image" or "text" or "ntext" or "money" or "float" or "smallint" or "bigint" or "tinyint" or "real")
-            d.Length = d.Type switch { "int" => 4, "bit" => 1, "datetime" => 8, "smallint" => 2, "bigint" => 8, "tinyint" => 1, "float" => 8, "real" => 4, "money" => 8, _ => 16 };
+        if (d.Type is "int" or "bit" or "datetime" or "image" or "ntext")
+            d.Length = d.Type switch { "int" => 4, "bit" => 1, "datetime" => 8, _ => 16 };
         if (d.Type == "int") d.Prec = 10;
         string def = null; bool unique = false;
         for (; i < c.Count; i++)
@@ -222,7 +205,7 @@ sealed partial class Engine
             }
         }
         bool chars = d.Type.Contains("char") || d.Type.Contains("text");
-        string typeText = d.Type + (d.Type is "numeric" or "decimal" ? $"({d.Prec},{d.Scale})" : d.Type.Contains("char") || d.Type.Contains("binary") ? $"({(d.Length < 0 ? "max" : d.Length.ToString())})" : "");
+        string typeText = d.Type + (d.Type == "numeric" ? $"({d.Prec},{d.Scale})" : d.Type.Contains("char") ? $"({d.Length})" : "");
         d.Sql = d.Identity ? $"[{d.Name}] INTEGER PRIMARY KEY AUTOINCREMENT"
             : $"[{d.Name}] {typeText}{(chars ? " COLLATE NOCASE" : "")}{(d.Null ? "" : " NOT NULL")}{(def != null ? " DEFAULT (" + def + ")" : "")}{(unique ? " UNIQUE" : "")}"
               + (d.Type == "datetime" ? $" CHECK (tsql_datetime([{d.Name}]))" : "");
@@ -247,7 +230,6 @@ sealed partial class Engine
                 if (part[j].Is("primary")) pk.AddRange(keys); else extra.Add("UNIQUE (" + string.Join(",", keys.Select(k => "[" + k + "]")) + ")");
                 continue;
             }
-            if (part[j].Is("foreign") || part[j].Is("check")) continue;
             cols.Add(ParseColumn(part, f));
         }
         foreach (var c in cols) if (pk.Contains(c.Name, StringComparer.OrdinalIgnoreCase)) c.Pk = true;
@@ -320,16 +302,9 @@ sealed partial class Engine
         if (rows.Count == 0)
             throw new SqlError($"Cannot drop the {kind} '{name}', because it does not exist or you do not have permission.", 3701);
         long id = Convert.ToInt64(rows[0][0]);
-        if (kind == "table")
-        {
-            Exec($"drop table [{name}]");
-            foreach (var m in modules.Values.Where(m => m.Kind == "TR" && m.Table.Equals(name, StringComparison.OrdinalIgnoreCase)).ToList())
-                DropModule(m.Name);
-        }
-        else if (kind == "function") db.CreateFunction(name, (Func<object[], object>)null);
         Exec("delete from __cols where objid=$o", ("$o", id));
         Exec("delete from __objects where id=$o", ("$o", id));
-        if (kind != "table") DropModule(name);
+        DropModule(name);
     }
 
     void DropModule(string name)
@@ -349,8 +324,7 @@ sealed partial class Engine
     void CreateModule(ModuleStmt m)
     {
         var name = ModuleName(m.T);
-        var code = m.Kind switch { "procedure" => "P", "function" => "FN", "trigger" => "TR", _ => "V" };
-        if (code == "V") throw new SqlError("Views are not supported by this server.", 50000);
+        var code = m.Kind switch { "procedure" => "P", "function" => "FN", _ => "TR" };
         var exists = Query("select id from __objects where name=$n", ("$n", name)).Count > 0;
         if (m.Alter && !exists) throw new SqlError($"Invalid object name '{name}'.", 208);
         if (!m.Alter && exists) throw new SqlError($"There is already an object named '{name}' in the database.", 2714);
@@ -385,7 +359,7 @@ sealed partial class Engine
     Module Load(string name, string text, bool check = false)
     {
         var t = Lexer.Tokenize(text);
-        var m = new Module { Name = name, Text = text };
+        var m = new Module { Name = name };
         var kind = t[1].Text.ToLowerInvariant();
         int i = 2;
         if (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
@@ -415,9 +389,7 @@ sealed partial class Engine
                 if (part[j].Is("as")) j++;
                 var type = part[j].Text; j++;
                 if (j < part.Count && part[j].IsOp("(")) { int e = Close(part, j); type += string.Concat(part.GetRange(j, e - j + 1).Select(x => x.Text)); j = e + 1; }
-                List<Token> def = null;
-                if (j < part.Count && part[j].IsOp("=")) def = part.Skip(j + 1).Where(x => !x.Is("output") && !x.Is("out")).ToList();
-                m.Params.Add((part[0].Text, type, def));
+                m.Params.Add((part[0].Text, type));
             }
             i = paren ? end + 1 : end;
             if (m.Kind == "FN")

@@ -46,8 +46,8 @@ sealed class Frame
 
 sealed class Module
 {
-    public string Name, Kind, Text, Table;    // Table: a trigger's table
-    public List<(string Name, string Type, List<Token> Default)> Params = new();
+    public string Name, Kind, Table;          // Table: a trigger's table
+    public List<(string Name, string Type)> Params = new();
     public List<Stmt> Body;
     public List<string> Events = new();
 }
@@ -58,7 +58,6 @@ sealed partial class Engine
     readonly object gate = new();
     readonly Dictionary<string, Module> modules = new(StringComparer.OrdinalIgnoreCase);
     Session cur;
-    Frame curFrame;
     int depth;
 
     public Engine(string file, string schemaFile, string firstLogin, string firstPassword)
@@ -91,7 +90,6 @@ sealed partial class Engine
 
     const string Catalog = @"
 create table __logins(name text collate nocase primary key, password text, sysadmin int, windows int);
-create table __log(kind text, a text, b text, c text);
 create table __objects(id integer primary key autoincrement, name text collate nocase unique, type text, parent text collate nocase, text text);
 create table __cols(objid int, name text collate nocase, colid int, type text, xtype int, length int, prec int, scale int, isnullable int, colstat int, ispk int);
 create table __changes(tbl text collate nocase, rid int);
@@ -108,10 +106,8 @@ create view syscomments as select id, 1 as colid, text from __objects where type
 
     static readonly Dictionary<string, int> XTypes = new(StringComparer.OrdinalIgnoreCase)
     {
-        ["image"] = 34, ["text"] = 35, ["uniqueidentifier"] = 36, ["tinyint"] = 48, ["smallint"] = 52, ["int"] = 56,
-        ["smalldatetime"] = 58, ["real"] = 59, ["money"] = 60, ["datetime"] = 61, ["float"] = 62, ["ntext"] = 99,
-        ["bit"] = 104, ["decimal"] = 106, ["numeric"] = 108, ["bigint"] = 127, ["varbinary"] = 165, ["varchar"] = 167,
-        ["binary"] = 173, ["char"] = 175, ["nvarchar"] = 231, ["nchar"] = 239,
+        ["image"] = 34, ["int"] = 56, ["datetime"] = 61, ["ntext"] = 99, ["bit"] = 104, ["numeric"] = 108, ["varchar"] = 167,
+        ["nvarchar"] = 231,
     };
 
     public static IEnumerable<string> SplitGo(string script)
@@ -210,8 +206,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
             return;
         }
         var args = e.Args.Select(a => (a.Name, Eval(a.Expr, f))).ToList();
-        int status = CallProc(e.Proc, args);
-        if (e.RetVar != null) f.Vars[e.RetVar] = status;
+        CallProc(e.Proc, args);
     }
 
     int CallProc(string name, List<(string Name, object Value)> args)
@@ -227,7 +222,6 @@ create view syscomments as select id, 1 as colid, text from __objects where type
             foreach (var a in args)
                 if (a.Name != null && a.Name.Equals(pm.Name, StringComparison.OrdinalIgnoreCase)) { v = a.Value; given = true; }
             if (!given && i < args.Count && args[i].Name == null) { v = args[i].Value; given = true; }
-            if (!given && pm.Default != null) v = Eval(pm.Default, f);
             f.Vars[pm.Name.ToLowerInvariant()] = Coerce(v, pm.Type);
         }
         if (++depth > 32) throw new SqlError("Maximum stored procedure nesting level exceeded (limit 32).", 217);
@@ -242,9 +236,9 @@ create view syscomments as select id, 1 as colid, text from __objects where type
         var t = type.ToLowerInvariant();
         try
         {
-            if (t.StartsWith("int") || t == "bit" || t == "smallint" || t == "bigint" || t == "tinyint")
+            if (t.StartsWith("int") || t == "bit")
                 return v is string s0 && s0.Trim() == "" ? DBNull.Value : Convert.ToInt64(v is bool b ? (b ? 1 : 0) : v, CultureInfo.InvariantCulture);
-            if (t.StartsWith("numeric") || t.StartsWith("decimal") || t == "float" || t == "real" || t == "money")
+            if (t.StartsWith("numeric"))
                 return v is string s1 && s1.Trim() == "" ? DBNull.Value : Convert.ToDouble(v, CultureInfo.InvariantCulture);
             if (t.Contains("char") || t.Contains("text")) return v is byte[] ? v : Convert.ToString(v, CultureInfo.InvariantCulture);
         }
@@ -302,10 +296,7 @@ create view syscomments as select id, 1 as colid, text from __objects where type
         var k = t[0].Text.ToLowerInvariant();
         switch (k)
         {
-            case "use": case "print": return;
-            case "grant": case "revoke": case "deny":
-                Exec("insert into __log(kind,a) values ($k,$a)", ("$k", k), ("$a", string.Join(" ", t)));
-                return;
+            case "use": case "grant": return;
             case "create":
                 if (t.Count > 1 && t[1].Is("table")) { CreateTable(t, f); return; }
                 break;
@@ -345,12 +336,12 @@ create view syscomments as select id, 1 as colid, text from __objects where type
             }
             // The declared type comes without its precision and scale; a numeric column takes
             // them from the catalog.
-            if (res.Columns.Any(c => c.Decl is "numeric" or "decimal"))
+            if (res.Columns.Any(c => c.Decl == "numeric"))
             {
                 var schema = r.GetSchemaTable();
                 for (int i = 0; i < res.Columns.Count; i++)
                 {
-                    if (res.Columns[i].Decl is not ("numeric" or "decimal")) continue;
+                    if (res.Columns[i].Decl != "numeric") continue;
                     var row = schema.Rows[i];
                     var ps = Query("select c.prec, c.scale from __cols c inner join __objects o on o.id=c.objid where o.name=$t and c.name=$c",
                         ("$t", Convert.ToString(row["BaseTableName"])), ("$c", Convert.ToString(row["BaseColumnName"])));

@@ -10,7 +10,7 @@ sealed class BlockStmt : Stmt { public List<Stmt> Body = new(); }
 sealed class ReturnStmt : Stmt { public List<Token> Expr; }
 sealed class DeclareStmt : Stmt { public List<(string Var, List<Token> Init)> Vars = new(); }
 sealed class SetStmt : Stmt { public string Var; public List<Token> Expr; public List<Token> Option; }
-sealed class ExecStmt : Stmt { public string RetVar, Proc; public List<(string Name, List<Token> Expr)> Args = new(); public List<Token> Dynamic; }
+sealed class ExecStmt : Stmt { public string Proc; public List<(string Name, List<Token> Expr)> Args = new(); public List<Token> Dynamic; }
 sealed class ModuleStmt : Stmt { public bool Alter; public string Kind; public List<Token> T; public string Text; }
 sealed class NoopStmt : Stmt { }
 
@@ -18,7 +18,7 @@ sealed class Parser
 {
     static readonly HashSet<string> Starts = new(StringComparer.OrdinalIgnoreCase)
     { "select", "insert", "update", "delete", "create", "alter", "drop", "if", "begin", "end", "else", "return", "declare",
-      "set", "exec", "execute", "use", "grant", "revoke", "deny", "print", "while", "commit", "rollback" };
+      "set", "exec", "execute", "use", "grant", "while" };
 
     readonly List<Token> t;
     readonly string src;
@@ -51,14 +51,12 @@ sealed class Parser
         if (c.Is("begin"))
         {
             p++;
-            if (At("tran") || At("transaction")) { p++; SkipName(); return new NoopStmt(); }
             var b = new BlockStmt();
             while (Cur != null && !At("end")) { if (Cur.IsOp(";")) { p++; continue; } b.Body.Add(ParseStatement()); }
             if (Cur == null) throw new SqlError($"Incorrect syntax near '{t[^1].Text}'.", 102);
             p++;
             return b;
         }
-        if (c.Is("commit") || c.Is("rollback")) { p++; if (At("tran") || At("transaction")) { p++; SkipName(); } return new NoopStmt(); }
         if (c.Is("if") || c.Is("while"))
         {
             p++;
@@ -110,7 +108,7 @@ sealed class Parser
         }
         if (c.Is("exec") || c.Is("execute")) { p++; return ParseExecBody(); }
         if ((c.Is("create") || c.Is("alter")) && p + 1 < t.Count &&
-            (t[p + 1].Is("proc") || t[p + 1].Is("procedure") || t[p + 1].Is("function") || t[p + 1].Is("trigger") || t[p + 1].Is("view")))
+            (t[p + 1].Is("proc") || t[p + 1].Is("procedure") || t[p + 1].Is("function") || t[p + 1].Is("trigger")))
         {
             var m = new ModuleStmt { Alter = c.Is("alter"), Kind = t[p + 1].Text.ToLowerInvariant(), T = t.GetRange(p, t.Count - p) };
             m.Text = src != null && t.Count > 0 && t[^1].Stop <= src.Length ? src.Substring(t[p].Start, t[^1].Stop - t[p].Start) : string.Join(" ", m.T);
@@ -124,8 +122,6 @@ sealed class Parser
         body.AddRange(Collect(first.Text.ToLowerInvariant()));
         return new SqlStmt { T = body };
     }
-
-    void SkipName() { if (Cur != null && Cur.IsName && !Starts.Contains(Cur.Text)) p++; }
 
     void SkipParens()
     {
@@ -145,7 +141,6 @@ sealed class Parser
             p++;
             return e;
         }
-        if (Cur != null && Cur.Kind == TK.Var && p + 1 < t.Count && t[p + 1].IsOp("=")) { e.RetVar = Cur.Text.ToLowerInvariant(); p += 2; }
         // the name, without owner and database parts
         var name = Cur.Name; p++;
         while (Cur != null && Cur.IsOp(".")) { p++; if (Cur != null && Cur.IsName) { name = Cur.Name; p++; } }
@@ -154,9 +149,7 @@ sealed class Parser
         {
             string pname = null;
             if (Cur.Kind == TK.Var && p + 1 < t.Count && t[p + 1].IsOp("=")) { pname = Cur.Text.ToLowerInvariant(); p += 2; }
-            var ex = CollectUntilComma();
-            if (ex.Count > 0 && (ex[^1].Is("output") || ex[^1].Is("out"))) ex.RemoveAt(ex.Count - 1);
-            e.Args.Add((pname, ex));
+            e.Args.Add((pname, CollectUntilComma()));
             if (Cur != null && Cur.IsOp(",")) p++; else break;
         }
         return e;
@@ -197,13 +190,11 @@ sealed class Parser
                     if (Starts.Contains(c.Text) && cases == 0)
                     {
                         bool cont = false;
-                        var prev = res.Count > 0 ? res[^1] : null;
                         if (c.Is("select") && kind == "insert" && !seenValues) cont = true;
-                        if (c.Is("select") && prev != null && (prev.Is("union") || prev.Is("all") || prev.Is("except") || prev.Is("intersect"))) cont = true;
                         if (c.Is("update") && p + 1 < t.Count && t[p + 1].IsOp("(")) cont = true;
                         if (c.Is("set") && kind == "update" && !seenSet) { cont = true; seenSet = true; }
                         if ((c.Is("drop") || c.Is("alter")) && kind == "alter") cont = true;
-                        if (kind == "grant" || kind == "revoke" || kind == "deny") cont = !c.Is("if") && !c.Is("end") && !c.Is("else") && !c.Is("begin");
+                        if (kind == "grant") cont = !c.Is("if") && !c.Is("end") && !c.Is("else") && !c.Is("begin");
                         if (kind == "if" && res.Count == 0) cont = c.Is("update") || c.Is("select");
                         if (!cont) break;
                     }

@@ -29,40 +29,35 @@ sealed partial class Engine
             {
                 var login = ArgS(a, 0, "@loginame");
                 Exec("insert or ignore into __logins values ($n,'',0,1)", ("$n", login));
-                Record(name, a);
                 return true;
             }
-            case "sp_droplogin": case "sp_revokelogin": case "sp_denylogin":
+            case "sp_droplogin": case "sp_revokelogin":
             {
                 var login = ArgS(a, 0, "@loginame");
                 if (Query("select 1 from __logins where name=$n", ("$n", login)).Count == 0) throw new SqlError($"'{login}' is not a valid login or you do not have permission.", 15007);
                 Exec("delete from __logins where name=$n", ("$n", login));
-                Record(name, a);
                 return true;
             }
             case "sp_password":
             {
-                var old = ArgS(a, 0, "@old"); var nw = ArgS(a, 1, "@new") ?? ""; var login = ArgS(a, 2, "@loginame") ?? cur.Login;
-                var r = Query("select password from __logins where name=$n and windows=0", ("$n", login));
-                if (r.Count == 0) throw new SqlError($"'{login}' is not a valid login or you do not have permission.", 15007);
-                bool other = !login.Equals(cur.Login, StringComparison.OrdinalIgnoreCase);
-                if ((old == null || other) ? !IsAdmin() : (string)r[0][0] != old)
+                var old = ArgS(a, 0, "@old"); var nw = ArgS(a, 1, "@new") ?? "";
+                var r = Query("select password from __logins where name=$n and windows=0", ("$n", cur.Login));
+                if (r.Count == 0) throw new SqlError($"'{cur.Login}' is not a valid login or you do not have permission.", 15007);
+                if ((string)r[0][0] != old)
                     throw new SqlError("Old (current) password incorrect for user. The password was not changed.", 15211);
-                Exec("update __logins set password=$p where name=$n", ("$p", nw), ("$n", login));
+                Exec("update __logins set password=$p where name=$n", ("$p", nw), ("$n", cur.Login));
                 return true;
             }
-            case "sp_addsrvrolemember": case "sp_dropsrvrolemember":
+            case "sp_addsrvrolemember":
             {
                 var login = ArgS(a, 0, "@loginame"); var role = ArgS(a, 1, "@rolename");
                 if (!IsAdmin()) throw new SqlError("User does not have permission to perform this action.", 15247);
                 if (string.Equals(role, "sysadmin", StringComparison.OrdinalIgnoreCase))
-                    Exec("update __logins set sysadmin=$s where name=$n", ("$s", name.StartsWith("sp_add", StringComparison.OrdinalIgnoreCase) ? 1 : 0), ("$n", login));
-                Record(name, a);
+                    Exec("update __logins set sysadmin=1 where name=$n", ("$n", login));
                 return true;
             }
             case "sp_grantdbaccess": case "sp_revokedbaccess": case "sp_adduser": case "sp_dropuser":
-            case "sp_addrolemember": case "sp_droprolemember": case "sp_addrole": case "sp_droprole":
-                Record(name, a);
+            case "sp_addrolemember": case "sp_droprolemember":
                 return true;
             case "sp_pkeys":
             {
@@ -79,7 +74,4 @@ sealed partial class Engine
         }
         return false;
     }
-
-    void Record(string name, List<(string Name, object Value)> a) =>
-        Exec("insert into __log values ($k,$a,$b,$c)", ("$k", name), ("$a", ArgS(a, 0, "@a")), ("$b", a.Count > 1 ? ArgS(a, 1, "@b") : null), ("$c", a.Count > 2 ? ArgS(a, 2, "@c") : null));
 }

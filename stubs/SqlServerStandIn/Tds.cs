@@ -203,6 +203,7 @@ sealed class TdsReader
     public string UStr(int chars) { var s = Encoding.Unicode.GetString(d, Pos, chars * 2); Pos += chars * 2; return s; }
     byte[] Take(int n) { var b = new byte[n]; Array.Copy(d, Pos, b, 0, n); Pos += n; return b; }
 
+    /// <summary>A value sent in chunks (nvarchar(max)).</summary>
     byte[] Plp()
     {
         ulong total = BitConverter.ToUInt64(d, Pos); Pos += 8;
@@ -212,13 +213,13 @@ sealed class TdsReader
         return ms.ToArray();
     }
 
-    /// <summary>One parameter: its TYPE_INFO, then its value.</summary>
+    /// <summary>One parameter: its TYPE_INFO, then its value, for the types SqlClient sends for the program's values.</summary>
     public object Value()
     {
         byte t = B();
         switch (t)
         {
-            case 0x26: case 0x68: case 0x6D: case 0x6E: case 0x6F: case 0x24:
+            case 0x26: case 0x68: case 0x6D:
             {
                 B(); int n = B();
                 if (n == 0) return DBNull.Value;
@@ -227,14 +228,10 @@ sealed class TdsReader
                 {
                     0x26 => n switch { 1 => (object)(long)b[0], 2 => (long)BitConverter.ToInt16(b), 4 => (long)BitConverter.ToInt32(b), _ => BitConverter.ToInt64(b) },
                     0x68 => b[0] != 0,
-                    0x6D => n == 4 ? BitConverter.ToSingle(b) : BitConverter.ToDouble(b),
-                    0x6E => n == 4 ? BitConverter.ToInt32(b) / 10000m : (((long)BitConverter.ToInt32(b, 0) << 32) | BitConverter.ToUInt32(b, 4)) / 10000m,
-                    0x6F => n == 4 ? new DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(b)).AddMinutes(BitConverter.ToUInt16(b, 2))
-                                   : new DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(b, 4) * 10 / 3.0)),
-                    _ => new Guid(b)
+                    _ => n == 4 ? BitConverter.ToSingle(b) : BitConverter.ToDouble(b)
                 };
             }
-            case 0x6A: case 0x6C:
+            case 0x6C:
             {
                 B(); B(); int scale = B(); int n = B();
                 if (n == 0) return DBNull.Value;
@@ -243,44 +240,23 @@ sealed class TdsReader
                 var v = (decimal)mag / (decimal)BigInteger.Pow(10, scale);
                 return b[0] == 1 ? v : -v;
             }
-            case 0x28: { int n = B(); if (n == 0) return DBNull.Value; var b = Take(3); return new DateTime(1, 1, 1).AddDays(b[0] | b[1] << 8 | b[2] << 16); }
-            case 0x2A:
+            case 0xE7:
             {
-                int scale = B(); int n = B();
-                if (n == 0) return DBNull.Value;
-                var b = Take(n);
-                long ticks = 0; for (int i = n - 4; i >= 0; i--) ticks = (ticks << 8) | b[i];
-                int days = b[n - 3] | b[n - 2] << 8 | b[n - 1] << 16;
-                return new DateTime(1, 1, 1).AddDays(days).AddTicks(ticks * (long)Math.Pow(10, 7 - scale));
-            }
-            case 0xA7: case 0xAF: case 0xE7: case 0xEF: case 0xA5: case 0xAD:
-            {
-                int max = U16();
-                bool text = t != 0xA5 && t != 0xAD;
-                if (text) Pos += 5;
+                int max = U16(); Pos += 5;
                 byte[] b;
                 if (max == 0xFFFF) b = Plp();
                 else { int n = U16(); b = n == 0xFFFF ? null : Take(n); }
-                if (b == null) return DBNull.Value;
-                if (!text) return b;
-                return t == 0xE7 || t == 0xEF ? Encoding.Unicode.GetString(b) : Encoding.Latin1.GetString(b);
+                return b == null ? DBNull.Value : Encoding.Unicode.GetString(b);
             }
-            case 0x23: case 0x63: case 0x22:
+            case 0x63: case 0x22:
             {
                 I32();
                 if (t != 0x22) Pos += 5;
                 int n = I32();
                 if (n == -1) return DBNull.Value;
                 var b = Take(n);
-                return t == 0x22 ? b : t == 0x63 ? Encoding.Unicode.GetString(b) : Encoding.Latin1.GetString(b);
+                return t == 0x22 ? b : Encoding.Unicode.GetString(b);
             }
-            case 0x38: return (long)I32();
-            case 0x30: return (long)B();
-            case 0x34: return (long)(short)U16();
-            case 0x7F: { var v = BitConverter.ToInt64(d, Pos); Pos += 8; return v; }
-            case 0x32: return B() != 0;
-            case 0x3E: { var v = BitConverter.ToDouble(d, Pos); Pos += 8; return v; }
-            case 0x3D: { var b = Take(8); return new DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(b)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(b, 4) * 10 / 3.0)); }
         }
         throw new SqlError($"The parameter type 0x{t:X2} is not supported by this server.");
     }
@@ -323,20 +299,17 @@ sealed class TokenWriter
         var decl = (c.Decl ?? "").ToLowerInvariant();
         var vals = rows.Select(r => r[i]).Where(v => v != null && v is not DBNull).ToList();
         bool longText = vals.Any(v => v is string s && s.Length > 4000);
-        if (decl.StartsWith("numeric") || decl.StartsWith("decimal"))
+        if (decl.StartsWith("numeric"))
         {
             var m = System.Text.RegularExpressions.Regex.Match(decl, @"\((\d+)\s*,\s*(\d+)\)");
             if (m.Success) { prec = byte.Parse(m.Groups[1].Value); scale = byte.Parse(m.Groups[2].Value); }
             return Kind.Decimal;
         }
-        if (decl == "money") { prec = 19; scale = 4; return Kind.Decimal; }
         if (decl == "bit") return Kind.Bit;
-        if (decl is "int" or "smallint" or "tinyint") return Kind.Int;
-        if (decl == "bigint") return Kind.BigInt;
-        if (decl is "float" or "real") return Kind.Float;
+        if (decl == "int") return Kind.Int;
         if (decl.Contains("datetime")) return Kind.DateTime;
-        if (decl is "image" || decl.Contains("binary")) return Kind.Image;
-        if (decl is "ntext" or "text" && decl != "TEXT") return Kind.NText;
+        if (decl == "image") return Kind.Image;
+        if (decl == "ntext") return Kind.NText;
         if (decl.Contains("char")) return longText ? Kind.NText : Kind.NVarChar;
         // expressions and identity columns: by their values
         if (vals.Any(v => v is byte[])) return Kind.Image;

@@ -3,7 +3,7 @@ using System.Text;
 
 namespace SqlServerStandIn;
 
-enum TK { Word, Bracket, Quoted, Str, Num, Var, Global, Op, End }
+enum TK { Word, Bracket, Str, Num, Var, Global, Op, End }
 
 sealed class Token
 {
@@ -11,10 +11,10 @@ sealed class Token
     public string Text;   // as written (strings with their quotes)
     public int Start, Stop;
     public Token(TK k, string t, int s, int e) { Kind = k; Text = t; Start = s; Stop = e; }
-    public string Name => Kind == TK.Bracket || Kind == TK.Quoted ? Text.Substring(1, Text.Length - 2) : Text;
+    public string Name => Kind == TK.Bracket ? Text.Substring(1, Text.Length - 2) : Text;
     public bool Is(string w) => (Kind == TK.Word) && string.Equals(Text, w, StringComparison.OrdinalIgnoreCase);
     public bool IsOp(string o) => Kind == TK.Op && Text == o;
-    public bool IsName => Kind == TK.Word || Kind == TK.Bracket || Kind == TK.Quoted;
+    public bool IsName => Kind == TK.Word || Kind == TK.Bracket;
     /// <summary>The value of a string literal.</summary>
     public string StrValue
     {
@@ -38,11 +38,6 @@ static class Lexer
             char c = s[i];
             if (char.IsWhiteSpace(c)) { i++; continue; }
             if (c == '-' && i + 1 < n && s[i + 1] == '-') { while (i < n && s[i] != '\n') i++; continue; }
-            if (c == '/' && i + 1 < n && s[i + 1] == '*')
-            {
-                int e = s.IndexOf("*/", i + 2, StringComparison.Ordinal);
-                i = e < 0 ? n : e + 2; continue;
-            }
             int st = i;
             if (c == '\'' || ((c == 'N' || c == 'n') && i + 1 < n && s[i + 1] == '\''))
             {
@@ -57,12 +52,6 @@ static class Lexer
                 i = e < 0 ? n : e + 1;
                 list.Add(new Token(TK.Bracket, s.Substring(st, i - st), st, i)); continue;
             }
-            if (c == '"')
-            {
-                int e = s.IndexOf('"', i + 1);
-                i = e < 0 ? n : e + 1;
-                list.Add(new Token(TK.Quoted, s.Substring(st, i - st), st, i)); continue;
-            }
             if (c == '@')
             {
                 bool g = i + 1 < n && s[i + 1] == '@';
@@ -73,8 +62,6 @@ static class Lexer
             if (char.IsDigit(c) || (c == '.' && i + 1 < n && char.IsDigit(s[i + 1])))
             {
                 while (i < n && (char.IsDigit(s[i]) || s[i] == '.')) i++;
-                if (i < n && (s[i] == 'e' || s[i] == 'E') && i + 1 < n && (char.IsDigit(s[i + 1]) || s[i + 1] == '-' || s[i + 1] == '+'))
-                { i += 2; while (i < n && char.IsDigit(s[i])) i++; }
                 list.Add(new Token(TK.Num, s.Substring(st, i - st), st, i)); continue;
             }
             if (char.IsLetter(c) || c == '_' || c == '#')
@@ -83,7 +70,7 @@ static class Lexer
                 list.Add(new Token(TK.Word, s.Substring(st, i - st), st, i)); continue;
             }
             string two = i + 1 < n ? s.Substring(i, 2) : "";
-            if (two == "<>" || two == "!=" || two == ">=" || two == "<=" || two == "||" || two == "!<" || two == "!>") { i += 2; list.Add(new Token(TK.Op, two, st, i)); continue; }
+            if (two == "<>" || two == ">=" || two == "<=") { i += 2; list.Add(new Token(TK.Op, two, st, i)); continue; }
             i++;
             list.Add(new Token(TK.Op, c.ToString(), st, i));
         }

@@ -10,24 +10,24 @@ Public Class CodeAndStructureTests
         cls("id") = xCollect.GetMaxID : cls("pid") = -1 : cls("code") = "TC" : cls("name") = "Test class" : cls("istree") = True
         dt.Rows.Add(cls)
         Assert.True(xCollect.Update())
-        Dim clsId As Integer = CInt(Scalar("select id from codecollect where code='TC' and pid=-1"))
+        Dim clsId As Integer = CInt(Scalar("select id from codecollect where code=@p0 and pid=-1", "TC"))
 
         Dim fld As DataRow = dt.NewRow
         fld("id") = xCollect.GetMaxID : fld("pid") = clsId : fld("code") = "tcol" : fld("name") = "T" : fld("fieldtype") = "整数"
         fld("colorder") = 1 : fld("nullable") = True
         dt.Rows.Add(fld)
         Assert.True(xCollect.Update())
-        Assert.Equal(1, CInt(Scalar("select count(*) from syscolumns where id=object_id('codeitem') and name='tcol'")))
+        Assert.Equal(1, CInt(Scalar("select count(*) from syscolumns where id=object_id(@p0) and name=@p1", "codeitem", "tcol")))
         Assert.True(cBase.GetStructChanged("codeitem"))
 
         GenerateProcedure("codeitem")
         Assert.False(cBase.GetStructChanged("codeitem"))
-        Assert.Contains("@tcol", CStr(Scalar("select text from syscomments where id=object_id('zg_codeitem_insert')")))
+        Assert.Contains("@tcol", CStr(Scalar("select text from syscomments where id=object_id(@p0)", "zg_codeitem_insert")))
 
         ' deleting the field drops its column
         dt.Select("code='tcol'")(0).Delete()
         Assert.True(xCollect.Update())
-        Assert.Equal(0, CInt(Scalar("select count(*) from syscolumns where id=object_id('codeitem') and name='tcol'")))
+        Assert.Equal(0, CInt(Scalar("select count(*) from syscolumns where id=object_id(@p0) and name=@p1", "codeitem", "tcol")))
         GenerateProcedure("codeitem")
     End Sub
 
@@ -48,7 +48,7 @@ Public Class CodeAndStructureTests
                 c.DataBindings(0).WriteValue()
             Next
             Invoke(frm, "ToolBar1_ButtonClick", frm.ToolBar1, New ToolBarButtonClickEventArgs(frm.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = 2)))
-            Assert.Equal("mgr" & vbCrLf & "tech", CStr(Scalar("select listitem from codecollect where code='xbpost'")))
+            Assert.Equal("mgr" & vbCrLf & "tech", CStr(Scalar("select listitem from codecollect where code=@p0", "xbpost")))
         Finally
             frm.Close()
         End Try
@@ -98,10 +98,10 @@ Public Class CodeAndStructureTests
             cBase.GetCodeItemDataRows(1155)
             Invoke(frm, "ToolBar1_ButtonClick", frm.ToolBar1, New ToolBarButtonClickEventArgs(frm.ToolBar1.Buttons(0)))
 
-            Dim childId As Integer = CInt(Scalar("select id from codeitem where name='Desk'"))
-            Assert.Equal("0201", CStr(Scalar("select code from codeitem where id=" & childId)))
-            Assert.Equal(topId & "-" & childId & "-", CStr(Scalar("select fullpath from codeitem where id=" & childId)))
-            Assert.True(CBool(Scalar("select cptr from codeitem where id=" & topId)))
+            Dim childId As Integer = CInt(Scalar("select id from codeitem where name=@p0", "Desk"))
+            Assert.Equal("0201", CStr(Scalar("select code from codeitem where id=@p0", childId)))
+            Assert.Equal(topId & "-" & childId & "-", CStr(Scalar("select fullpath from codeitem where id=@p0", childId)))
+            Assert.True(CBool(Scalar("select cptr from codeitem where id=@p0", topId)))
             Assert.Equal(CInt(Scalar("select count(*) from codeitem where collectid=1155")), cBase.GetCodeItemDataRows(1155).Length)
             ' the items below a code, as 包含下级数据 reads them
             Assert.Equal(topId & "," & childId, mdlCodeItem.GetSubLevelIDList(topId))

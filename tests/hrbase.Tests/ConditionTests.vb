@@ -1,27 +1,22 @@
-Imports System.Reflection
-
 Public Class ConditionTests
     <Fact>
     Public Sub ConditionIsBuiltSavedByNameAndFilters()
         LoginSa()
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0106) values (1, 'Cond', 7)")
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0106) values (1, 'Other', 2)")
-        Dim frm As New frmCondition("", 904, 836, True)
-        frm.Show()
+        Exec("insert A01 (status, A0101, A0106) values (1, @p0, @p1), (1, @p2, @p3)", "Cond", 7, "Other", 2)
+        Dim frm As frmMasterUI = DataTests.OpenView(ViewTests.MultiTableViewXml())
         Try
-            ' 工龄 > 5
-            frm.tvStructItem.SelectedNode = FindNode(frm.tvStructItem.Nodes, "A0106")
-            frm.cbOperand.SelectedValue = ">"
-            frm.txtVal1.Text = "5"
-            Dim xml As String = frm.GetConditionXml()
-            Dim cond As DataRow = frm.GetConditionDataSet().Tables("condition").Rows(0)
-            Assert.Equal("A01.A0106", CStr(cond("fname")))
-            Assert.Equal("5", CStr(cond("val")))
-            ' the filter 数据管理 builds from it
-            Dim filter As String = Split(CStr(cond("fname")), ".")(1) & cond("operand") & cond("val")
-            Dim dt As DataTable = cBase.GetDataset("select * from A01 where A0101 in ('Cond','Other')").Tables(0)
-            Assert.Equal("Cond", CStr(dt.Select(filter)(0)("A0101")))
-            Assert.Single(dt.Select(filter))
+            ' 查询 › 简单查询: 工龄 > 5
+            Dialogs(Sub() Invoke(frm, "mnuSearch1_Click", Nothing, EventArgs.Empty),
+                    [On](Of frmCondition)(Sub(c)
+                                              c.tvStructItem.SelectedNode = FindNode(c.tvStructItem.Nodes, "A0106")
+                                              c.cbOperand.SelectedValue = ">"
+                                              c.txtVal1.Text = "5"
+                                              Press(c, c.ToolBar1, 23)
+                                          End Sub))
+            Dim names = CType(Field(frm, "dvMaster"), DataView).Cast(Of DataRowView).Select(Function(r) GetText(r("A0101"))).ToList()
+            Assert.Contains("Cond", names)
+            Assert.DoesNotContain("Other", names)
+            Dim xml As String = CStr(Field(frm, "ConditionXml"))
 
             ' saved under a name: the name comes back, so 保存 again saves in place
             Dim cm As New frmConditionM(904)
@@ -31,7 +26,7 @@ Public Class ConditionTests
             cm.txtName.Text = "seniors"
             Invoke(cm, "bSave_Click", Nothing, EventArgs.Empty)
             Assert.Equal("seniors", cm.ConditionName)
-            Assert.Equal(xml, CStr(Scalar("select body from conditions where name='seniors'")))
+            Assert.Equal(xml, CStr(Scalar("select body from conditions where name=@p0", "seniors")))
 
             ' reopened, it fills the form again
             Dim again As New frmCondition(xml, 904, 836, True)

@@ -1,6 +1,6 @@
 Public Class DataTests
     ''' <summary>Saves the view as 视图管理 does and opens it through 视图's list.</summary>
-    Private Shared Function OpenView(ByVal xml As String) As frmMasterUI
+    Friend Shared Function OpenView(ByVal xml As String) As frmMasterUI
         Dim name As String = "data" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim da As SqlClient.SqlDataAdapter = mdlDataAdapter.GetDataAdpterByTableName("views")
         Dim dt As New DataTable
@@ -12,16 +12,10 @@ Public Class DataTests
         cBase.GetDataTable("views", True, False)
         Dim frm As New frmMasterUI
         frm.Show()
-        Using tmr As New Timer With {.Interval = 100}
-            AddHandler tmr.Tick, Sub()
-                                     For Each list As frmViewList In Application.OpenForms.OfType(Of frmViewList)().ToList()
-                                         list.tvViews.SelectedNode = list.tvViews.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = name)
-                                         Invoke(list, "btnOK_Click", Nothing, EventArgs.Empty)
-                                     Next
-                                 End Sub
-            tmr.Start()
-            Invoke(frm, "ToolBar1_ButtonClick", frm.ToolBar1, New ToolBarButtonClickEventArgs(frm.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = 17)))
-        End Using
+        Dialogs(Sub() Press(frm, frm.ToolBar1, 17), [On](Of frmViewList)(Sub(list)
+                                                                           list.tvViews.SelectedNode = list.tvViews.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = name)
+                                                                           Invoke(list, "btnOK_Click", Nothing, EventArgs.Empty)
+                                                                       End Sub))
         Return frm
     End Function
 
@@ -58,7 +52,7 @@ Public Class DataTests
     <Fact>
     Public Sub EmptyNumbersAndDateAreSavedAsNull()
         LoginSa()
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0103, A0105, A0106) values (1, 'Blank', '2001-02-03', 10.5, 3)")
+        Exec("insert A01 (status, A0101, A0103, A0105, A0106) values (1, @p0, @p1, @p2, @p3)", "Blank", "2001-02-03", 10.5, 3)
         Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
         Try
             Dim master As DataView = CType(Field(frm, "dvMaster"), DataView)
@@ -73,7 +67,7 @@ Public Class DataTests
                 frm.SaveData()
                 Assert.StartsWith("保存成功", w.Texts(0))
             End Using
-            Assert.Equal(1, CInt(Scalar("select count(*) from A01 where A0101='Blank' and A0103 is null and A0105 is null and A0106 is null")))
+            Assert.Equal(1, CInt(Scalar("select count(*) from A01 where A0101=@p0 and A0103 is null and A0105 is null and A0106 is null", "Blank")))
         Finally
             frm.Close()
         End Try
@@ -96,7 +90,7 @@ Public Class DataTests
                 Assert.StartsWith("保存成功", w.Texts(0))
             End Using
             Dim id As Integer = CInt(master("id"))
-            Assert.Equal("Wang", CStr(Scalar("select A0101 from A01 where id=" & id)))
+            Assert.Equal("Wang", CStr(Scalar("select A0101 from A01 where id=@p0", id)))
 
             Invoke(frm, "FillDataSet", "A02", False)
             Dim subRow As DataRow = ds.Tables("A02").NewRow
@@ -105,7 +99,7 @@ Public Class DataTests
             Using w As New MessageBoxWatcher
                 frm.SaveData()
             End Using
-            Assert.Equal(id, CInt(Scalar("select pid from A02 where A0201='Saved sub-row'")))
+            Assert.Equal(id, CInt(Scalar("select pid from A02 where A0201=@p0", "Saved sub-row")))
 
             ' 刷新: the rows come back as saved
             frm.ViewString = xml
@@ -122,7 +116,7 @@ Public Class DataTests
     Public Sub ExportHoldsTheVisibleColumnsUnderTheirCaptionsAndCodeNames()
         LoginSa()
         Dim xml As String = ViewTests.MultiTableViewXml()
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0104) values (1, 'Export', 4)")
+        Exec("insert A01 (status, A0101, A0104) values (1, @p0, @p1)", "Export", 4)
         Dim frm As frmMasterUI = OpenView(xml)
         Dim file As String = IO.Path.GetTempFileName()
         Try
@@ -145,9 +139,7 @@ Public Class DataTests
         LoginSa()
         cBase.ExecuteNonQuery("delete A02")
         cBase.ExecuteNonQuery("delete A01")
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0102, A0104) values (1, 'P1', '男', 4)")
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0102, A0104) values (1, 'P2', '女', 5)")
-        cBase.ExecuteNonQuery("insert A01 (status, A0101, A0102, A0104) values (1, 'P3', '女', 4)")
+        Exec("insert A01 (status, A0101, A0102, A0104) values (1, @p0, @p1, 4), (1, @p2, @p3, 5), (1, @p4, @p3, 4)", "P1", "男", "P2", "女", "P3")
         Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml(True))
         Try
             Dim master As DataView = CType(Field(frm, "dvMaster"), DataView)
@@ -208,7 +200,7 @@ Public Class DataTests
     <Fact>
     Public Sub PictureIsStoredAndReadBack()
         LoginSa()
-        cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Photo')")
+        Exec("insert A01 (status, A0101) values (1, @p0)", "Photo")
         Dim id As Integer = CInt(Scalar("select max(id) from A01"))
         Dim bmp As New Bitmap(12, 7)
         bmp.SetPixel(3, 4, Color.Red)
@@ -219,7 +211,7 @@ Public Class DataTests
         Dim pic As PictureBox = CType(Field(box, "Picture1"), PictureBox)
         pic.Image = Image.FromStream(New IO.MemoryStream(ms.ToArray()))
         Invoke(box, "SavePicture")
-        Assert.False(IsDBNull(Scalar("select A0107 from A01 where id=" & id)))
+        Assert.False(IsDBNull(Scalar("select A0107 from A01 where id=@p0", id)))
 
         pic.Image = Nothing
         Invoke(box, "DisplayPicture")
@@ -232,7 +224,7 @@ Public Class DataTests
         LoginSa()
         Dim xml As String = ViewTests.MultiTableViewXml()
         For i As Integer = CInt(Scalar("select count(*) from A01")) To 200
-            cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'N" & i & "')")
+            Exec("insert A01 (status, A0101) values (1, @p0)", "N" & i)
         Next
         Assert.False(mBase.IsRegister)
         Dim frm As frmMasterUI = OpenView(xml)
@@ -254,9 +246,9 @@ Public Class DataTests
         LoginSa()
         cBase.ExecuteNonQuery("delete A02")
         cBase.ExecuteNonQuery("delete A01")
-        cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Owner')")
+        Exec("insert A01 (status, A0101) values (1, @p0)", "Owner")
         Dim id As Integer = CInt(Scalar("select max(id) from A01"))
-        cBase.ExecuteNonQuery("insert A02 (pid, status, A0201) values (" & id & ", -1, 'A'), (" & id & ", 0, 'B'), (" & id & ", 1, 'C')")
+        Exec("insert A02 (pid, status, A0201) values (@p0, -1, 'A'), (@p0, 0, 'B'), (@p0, 1, 'C')", id)
         Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
         Try
             ' the edit form's second tab shows the sub-table in the grid

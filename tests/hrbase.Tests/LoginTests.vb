@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports Microsoft.ApplicationBlocks.Data
-
 Public Class LoginTests
     <Fact>
     Public Sub SaLogsInAndTheSessionIsSet()
@@ -22,10 +19,8 @@ Public Class LoginTests
     End Sub
 
     Private Sub AddUser(ByVal name As String, ByVal password As String, ByVal warrant As String)
-        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "EXEC sp_addlogin @name, @psd", _
-            New SqlParameter("@name", name), New SqlParameter("@psd", password))
-        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert members (name, pid, warrant) values (@name, N'管理员', @warrant)", _
-            New SqlParameter("@name", name), New SqlParameter("@warrant", warrant))
+        Exec("EXEC sp_addlogin @p0, @p1", name, password)
+        Exec("insert members (name, pid, warrant) values (@p0, @p1, @p2)", name, "管理员", warrant)
     End Sub
 
     <Fact>

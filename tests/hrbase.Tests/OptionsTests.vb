@@ -15,7 +15,7 @@ Public Class OptionsTests
 
         Dim opt As New frmOptions
         opt.UpdateUdFunction()
-        Assert.Equal(1, CInt(Scalar("select count(*) from formulas where collect=N'自定义函数' and fname='TWICE'")))
+        Assert.Equal(1, CInt(Scalar("select count(*) from formulas where collect=@p0 and fname=@p1", "自定义函数", "TWICE")))
 
         ' formula rows are edited and saved through their adapter, as 函数管理 saves them
         Dim da = mdlDataAdapter.GetDataAdpterByTableName("formulas")
@@ -23,7 +23,7 @@ Public Class OptionsTests
         da.Fill(dt)
         dt.Select("fname='abs'")(0)("fmemo") = "absolute value"
         da.Update(dt)
-        Assert.Equal("absolute value", CStr(Scalar("select fmemo from formulas where fname='abs'")))
+        Assert.Equal("absolute value", CStr(Scalar("select fmemo from formulas where fname=@p0", "abs")))
     End Sub
 
     <Fact>
@@ -47,7 +47,7 @@ Public Class OptionsTests
         Assert.Equal("甲视图" & vbCrLf & "乙视图" & vbCrLf & "丙视图", mdlPublic.ViewTypeList)
         Assert.Equal(4, Split(mdlPublic.FormulaTypeList, vbCrLf).Length)
         Assert.Equal(64 * 1024, mdlPublic.MaxFileSize)
-        cBase.ExecuteNonQuery("update pconfig set configxml=N'" & saved.Replace("'", "''") & "'")
+        Exec("update pconfig set configxml=@p0", saved)
         opt.Close()
     End Sub
 
@@ -60,19 +60,19 @@ Public Class OptionsTests
             frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0101")
             frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0203")
             Invoke(frm, "create_relate", Nothing, EventArgs.Empty)
-            Assert.Equal(1, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
+            Assert.Equal(1, CInt(Scalar("select count(*) from sysobjects where type='TR' and name=@p0", "A02_A0203_update_A0101")))
 
-            cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'before')")
+            Exec("insert A01 (status, A0101) values (1, @p0)", "before")
             Dim id As Integer = CInt(Scalar("select max(id) from A01"))
-            cBase.ExecuteNonQuery("insert A02 (pid, status, A0203) values (" & id & ", 2, 'old post')")
-            Assert.Equal("before", CStr(Scalar("select A0101 from A01 where id=" & id)))
-            cBase.ExecuteNonQuery("insert A02 (pid, status, A0203) values (" & id & ", 1, 'manager')")
-            Assert.Equal("manager", CStr(Scalar("select A0101 from A01 where id=" & id)))
+            Exec("insert A02 (pid, status, A0203) values (@p0, 2, @p1)", id, "old post")
+            Assert.Equal("before", CStr(Scalar("select A0101 from A01 where id=@p0", id)))
+            Exec("insert A02 (pid, status, A0203) values (@p0, 1, @p1)", id, "manager")
+            Assert.Equal("manager", CStr(Scalar("select A0101 from A01 where id=@p0", id)))
 
             ' 取消关联
             frm.lbRelateFlds.SelectedIndex = 0
             Invoke(frm, "delete_relate", Nothing, EventArgs.Empty)
-            Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0203_update_A0101'")))
+            Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name=@p0", "A02_A0203_update_A0101")))
             Assert.Equal(0, CInt(Scalar("select count(*) from relate")))
         Finally
             frm.Close()
@@ -84,27 +84,21 @@ Public Class OptionsTests
         LoginSa()
         Dim frm As New frmRelate
         frm.Show()
-        ' the formula form, shown modal, gets a formula with a slip and its 确定
-        Dim tmr As New Timer With {.Interval = 100}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As frmFormula In Application.OpenForms.OfType(Of frmFormula)().ToList()
-                                     f.Statement = "abs inserted.A0204"
-                                     Invoke(f, "linkOk_LinkClicked", Nothing, Nothing)
-                                 Next
-                             End Sub
         Try
             frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0105")
             frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0204")
             frm.tinner.Pushed = True
-            tmr.Start()
+            ' the formula form, shown modal, gets a formula with a slip and its 确定
             Using boxes As New MessageBoxWatcher
-                Invoke(frm, "create_relate", Nothing, EventArgs.Empty)
+                Dialogs(Sub() Invoke(frm, "create_relate", Nothing, EventArgs.Empty), [On](Of frmFormula)(Sub(f)
+                                                                                                            f.Statement = "abs inserted.A0204"
+                                                                                                            Invoke(f, "linkOk_LinkClicked", Nothing, Nothing)
+                                                                                                        End Sub))
                 Assert.Contains("建立关联字段失败！", boxes.Texts)
             End Using
             Assert.Equal(0, CInt(Scalar("select count(*) from relate")))
-            Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name='A02_A0204_update_A0105'")))
+            Assert.Equal(0, CInt(Scalar("select count(*) from sysobjects where type='TR' and name=@p0", "A02_A0204_update_A0105")))
         Finally
-            tmr.Dispose()
             frm.Close()
         End Try
     End Sub

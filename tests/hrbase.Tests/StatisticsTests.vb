@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports Microsoft.ApplicationBlocks.Data
-
 Public Class StatisticsTests
     ''' <summary>A node of a tree by its text, at any level.</summary>
     Private Shared Function NodeByText(ByVal nodes As TreeNodeCollection, ByVal text As String) As TreeNode
@@ -19,21 +16,6 @@ Public Class StatisticsTests
     Private Shared Function Result(ByVal calcutype As String, ByVal includesub As Boolean, ByVal floor As String, ByVal ParamArray depts() As String) As DataTable
         Dim f As New frmCalculation
         f.Show()
-        Dim table As DataTable = Nothing
-        Dim tmr As New Timer With {.Interval = 100}
-        AddHandler tmr.Tick, Sub()
-                                 For Each c As frmCondition In Application.OpenForms.OfType(Of frmCondition)().ToList()
-                                     c.tvStructItem.SelectedNode = FindNode(c.tvStructItem.Nodes, "A0204")
-                                     c.cbOperand.SelectedValue = ">"
-                                     c.txtVal1.Text = floor
-                                     Invoke(c, "ToolBar1_ButtonClick", c.ToolBar1, New ToolBarButtonClickEventArgs(c.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = 23)))
-                                 Next
-                                 For Each r As frmCalcuResult In Application.OpenForms.OfType(Of frmCalcuResult)().ToList()
-                                     table = CType(r.dg.DataSource, DataTable)
-                                     r.Close()
-                                 Next
-                             End Sub
-        tmr.Start()
         Try
             f.cbCalcuType.SelectedIndex = mdlPublic.CalcuTypeIndex(calcutype)
             If calcutype <> "count" Then f.tvCalcuItem.SelectedNode = FindNode(f.tvCalcuItem.Nodes, "A0204")
@@ -43,18 +25,24 @@ Public Class StatisticsTests
             For Each d As String In depts
                 NodeByText(f.tvGroupbyItem.Nodes, d).Checked = True
             Next
-            If floor <> "" Then Click(f, 26)
-            Click(f, 36)
+            If floor <> "" Then
+                Dialogs(Sub() Press(f, f.ToolBar1, 26), [On](Of frmCondition)(Sub(c)
+                                                                                c.tvStructItem.SelectedNode = FindNode(c.tvStructItem.Nodes, "A0204")
+                                                                                c.cbOperand.SelectedValue = ">"
+                                                                                c.txtVal1.Text = floor
+                                                                                Press(c, c.ToolBar1, 23)
+                                                                            End Sub))
+            End If
+            Dim table As DataTable = Nothing
+            Dialogs(Sub() Press(f, f.ToolBar1, 36), [On](Of frmCalcuResult)(Sub(r)
+                                                                              table = CType(r.dg.DataSource, DataTable)
+                                                                              r.Close()
+                                                                          End Sub))
             Return table
         Finally
-            tmr.Dispose()
             f.Close()
         End Try
     End Function
-
-    Private Shared Sub Click(ByVal f As frmCalculation, ByVal image As Integer)
-        Invoke(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = image)))
-    End Sub
 
     ''' <summary>The figures of a result table by item name.</summary>
     Private Shared Function Figures(ByVal table As DataTable) As Dictionary(Of String, Double)
@@ -63,12 +51,11 @@ Public Class StatisticsTests
 
     ''' <summary>A person of a department (Nothing: none) whose current 工作经历 record has the pay.</summary>
     Private Shared Sub Person(ByVal dept As Object, ByVal ParamArray pay() As Double)
-        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert A01 (status, A0101, A0104) values (1, 'S', @dept)", New SqlParameter("@dept", If(dept, DBNull.Value)))
+        Exec("insert A01 (status, A0101, A0104) values (1, 'S', @p0)", dept)
         Dim id As Integer = CInt(Scalar("select max(id) from A01"))
         For i As Integer = 0 To pay.Length - 1
             ' the current record of a sub-table has status 1
-            SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, "insert A02 (pid, status, A0201, A0204) values (@pid, @status, 'Acme', @pay)",
-                New SqlParameter("@pid", id), New SqlParameter("@status", i + 1), New SqlParameter("@pay", pay(i)))
+            Exec("insert A02 (pid, status, A0201, A0204) values (@p0, @p1, 'Acme', @p2)", id, i + 1, pay(i))
         Next
     End Sub
 
@@ -142,23 +129,53 @@ Public Class StatisticsTests
 
     ''' <summary>Shows the dialog, picks the template and presses the button while it is shown.</summary>
     Private Shared Sub WhileShown(ByVal dlg As frmCalculationM, ByVal button As String)
-        Dim t As New Timer
-        t.Interval = 100
-        AddHandler t.Tick, Sub()
-                               t.Stop()
-                               dlg.tv.SelectedNode = FindTemplate(dlg.tv.Nodes, "by department")
-                               Invoke(dlg, button, Nothing, EventArgs.Empty)
-                           End Sub
-        t.Start()
-        dlg.ShowDialog()
+        Dialogs(Sub() dlg.ShowDialog(), [On](Of frmCalculationM)(Sub(d)
+                                                                    d.tv.SelectedNode = FindTemplate(d.tv.Nodes, "by department")
+                                                                    Invoke(d, button, Nothing, EventArgs.Empty)
+                                                                End Sub))
     End Sub
 
     Private Shared Function FindTemplate(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
         Return nodes.Cast(Of TreeNode).SelectMany(Function(c) c.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = name)
     End Function
 
-    Private Shared Function Dept(ByVal id As Integer) As String
-        Return "<conditions><condition><lbracket /><fname>A01.A0104</fname><operand>=</operand><val>" & id & "</val><rbracket /><combine>AND</combine><joinfield /><depict /></condition></conditions>"
+    ''' <summary>
+    ''' 行定义 (37) or 列定义 (38) of 综合统计, answered in frmStatCond: each item is 新增 with its
+    ''' name and figure (0 count, 1 sum over 工资) and, given a department, the condition 部门 =
+    ''' that department (its code) built in frmCondition; then 确定.
+    ''' </summary>
+    Private Shared Sub Define(ByVal stat As frmStatistic, ByVal button As Integer, ByVal ParamArray items As Object()())
+        Dim steps As New List(Of Tuple(Of Type, Action(Of Form)))
+        For Each item As Object() In items
+            Dim name As String = CStr(item(0)), stattype As Integer = CInt(item(1)), dept As String = CStr(item(2))
+            steps.Add([On](Of frmStatCond)(Sub(s)
+                                               Press(s, s.ToolBar1, 0)
+                                               s.txtcname.Text = name
+                                               s.txtcname.DataBindings(0).WriteValue()
+                                               s.cbStatType.SelectedIndex = stattype
+                                               s.cbStatType.DataBindings(0).WriteValue()
+                                               If stattype > 0 Then
+                                                   s.tvStatItem.SelectedNode = FindNode(s.tvStatItem.Nodes, "A0204")
+                                                   s.tvStatItem.DataBindings(0).WriteValue()
+                                               End If
+                                               If dept <> "" Then s.btnCondition.PerformClick()
+                                           End Sub))
+            If dept <> "" Then steps.Add([On](Of frmCondition)(Sub(c)
+                                                                   c.tvStructItem.SelectedNode = FindNode(c.tvStructItem.Nodes, "A0104")
+                                                                   c.cbOperand.SelectedValue = "="
+                                                                   c.tvbVal.tv.ExpandAll()
+                                                                   Invoke(c.tvbVal, "SetTextBoxValue", FindNode(c.tvbVal.tv.Nodes, dept))
+                                                                   Press(c, c.ToolBar1, 23)
+                                                               End Sub))
+        Next
+        steps.Add([On](Of frmStatCond)(Sub(s) Press(s, s.ToolBar1, 23)))
+        Dialogs(Sub() Press(stat, stat.ToolBar1, button), steps.ToArray())
+    End Sub
+
+    ''' <summary>The table 统计 fills in frmStatistic.</summary>
+    Private Shared Function CrossTable(ByVal stat As frmStatistic) As DataTable
+        Press(stat, stat.ToolBar1, 36)
+        Return CType(stat.dg.DataSource, DataTable)
     End Function
 
     <Fact>
@@ -170,14 +187,14 @@ Public Class StatisticsTests
         Person(4, 300)
         Person(5, 50)
 
-        Dim ds As DataSet = CrossTemplate(1)
-        Dim conds As DataTable = ds.Tables("cond")
         ' rows: the figures; columns: the departments
-        conds.Rows.Add("0", "1", "", "人数", "", "", "", "0", "", "")
-        conds.Rows.Add("1", "1", "", "工资合计", "", "", "", "1", "A02.A0204", "")
-        conds.Rows.Add("0", "2", "", "人事部", "", "", Dept(4), "0", "", "")
-        conds.Rows.Add("1", "2", "", "财务部", "", "", Dept(5), "0", "", "")
-        Dim table As DataTable = CrossTable(ds)
+        Dim stat As New frmStatistic
+        stat.Show()
+        stat.rbStatTypeOnRow.Checked = True
+        Define(stat, 37, New Object() {"人数", 0, ""}, New Object() {"工资合计", 1, ""})
+        Define(stat, 38, New Object() {"人事部", 0, "0101"}, New Object() {"财务部", 0, "0102"})
+        Dim table As DataTable = CrossTable(stat)
+        stat.Close()
         Dim count As DataRow = table.Select("项目='人数'")(0)
         Dim pay As DataRow = table.Select("项目='工资合计'")(0)
         Assert.Equal(2, CInt(count("人事部")))
@@ -189,44 +206,30 @@ Public Class StatisticsTests
     <Fact>
     Public Sub WizardRowsWithSubLevelsRollTheDepartmentsUp()
         LoginSa()
+        cBase.ExecuteNonQuery("delete A02")
         cBase.ExecuteNonQuery("delete A01")
         Person(4)
         Person(5)
-        Dim ds As DataSet = CrossTemplate(0)
-        Dim conds As DataTable = ds.Tables("cond")
-        conds.Rows.Add("0", "2", "", "人数", "", "", "", "0", "", "")
-
+        Dim stat As New frmStatistic
+        stat.Show()
+        stat.rbStatTypeOnCol.Checked = True
         ' 向导 of the row conditions: 部门 at its first level, 包含下级数据
-        Dim wizard As New frmCalculation(904, False, conds, 1)
-        wizard.Show()
-        wizard.tvStructItem.SelectedNode = FindNode(wizard.tvStructItem.Nodes, "A0104")
-        wizard.chkincludesub.Checked = True
-        wizard.tvGroupbyItem.Nodes(0).Checked = True
-        Invoke(wizard, "ToolBar2_ButtonClick", wizard.ToolBar2, New ToolBarButtonClickEventArgs(wizard.ToolBar2.Buttons(0)))
-        wizard.Close()
-        Dim row As DataRow = conds.Select("condtype=1")(0)
-        Assert.Equal("部门 等于(包含下级) 总公司", CStr(row("depict")))
-        row("order") = 0
-
-        Assert.Equal(2, CInt(CrossTable(ds).Select("项目='总公司'")(0)("人数")))
+        Dialogs(Sub() Press(stat, stat.ToolBar1, 37),
+                [On](Of frmStatCond)(Sub(s) Press(s, s.ToolBar1, 40)),
+                [On](Of frmCalculation)(Sub(w)
+                                            w.tvStructItem.SelectedNode = FindNode(w.tvStructItem.Nodes, "A0104")
+                                            w.chkincludesub.Checked = True
+                                            w.tvGroupbyItem.Nodes(0).Checked = True
+                                            Press(w, w.ToolBar2, 23)
+                                            Press(w, w.ToolBar2, 35)
+                                        End Sub),
+                [On](Of frmStatCond)(Sub(s)
+                                         Assert.Equal("部门 等于(包含下级) 总公司", s.txtCondition.Text)
+                                         Press(s, s.ToolBar1, 23)
+                                     End Sub))
+        Define(stat, 38, New Object() {"人数", 0, ""})
+        Dim table As DataTable = CrossTable(stat)
+        stat.Close()
+        Assert.Equal(2, CInt(table.Select("项目='总公司'")(0)("人数")))
     End Sub
-
-    ''' <summary>An empty cross statistic of unit type A whose figures are defined on rows (1) or columns (0).</summary>
-    Private Shared Function CrossTemplate(ByVal stattypeonrow As Integer) As DataSet
-        Dim ds As New DataSet
-        ds.ReadXml(New IO.StringReader(mdlPublic.StatisticTemplate))
-        ds.Tables("cond").Clear()
-        ds.Tables("param").Rows(0)("unittype") = 904 : ds.Tables("param").Rows(0)("stattypeonrow") = stattypeonrow : ds.Tables("param").Rows(0)("where") = ""
-        Return ds
-    End Function
-
-    ''' <summary>The table 综合统计 fills from a statistic's definition.</summary>
-    Private Shared Function CrossTable(ByVal ds As DataSet) As DataTable
-        Dim sw As New IO.StringWriter
-        ds.WriteXml(sw)
-        Dim frm As New frmStatistic
-        frm.StatXmlString = sw.ToString
-        Invoke(frm, "StatisticByConds")
-        Return CType(frm.dg.DataSource, DataTable)
-    End Function
 End Class

@@ -45,9 +45,69 @@ Friend Module TestDb
         Return Nothing
     End Function
 
-    Friend Function Scalar(ByVal sql As String, ByVal ParamArray ps() As SqlParameter) As Object
-        Return SqlHelper.ExecuteScalar(mBase.ConnectionString, CommandType.Text, sql, ps)
+    ''' <summary>The values as parameters @p0, @p1, …; a SqlParameter is passed as it is.</summary>
+    Private Function Params(ByVal values() As Object) As SqlParameter()
+        Return values.Select(Function(v, i) If(TypeOf v Is SqlParameter, CType(v, SqlParameter), New SqlParameter("@p" & i, If(v, DBNull.Value)))).ToArray()
     End Function
+
+    Friend Function Scalar(ByVal sql As String, ByVal ParamArray values() As Object) As Object
+        Return SqlHelper.ExecuteScalar(mBase.ConnectionString, CommandType.Text, sql, Params(values))
+    End Function
+
+    Friend Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
+        SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.Text, sql, Params(values))
+    End Sub
+
+    ''' <summary>Presses the toolbar button that has the image, as the program dispatches on it.</summary>
+    Friend Sub Press(ByVal form As Form, ByVal bar As ToolBar, ByVal image As Integer)
+        Invoke(form, bar.Name & "_ButtonClick", bar, New ToolBarButtonClickEventArgs(bar.Buttons.Cast(Of ToolBarButton).First(Function(b) b.ImageIndex = image)))
+    End Sub
+
+    ''' <summary>A step of Dialogs: what to do once a form of the type is shown.</summary>
+    Friend Function [On](Of T As Form)(ByVal act As Action(Of T)) As Tuple(Of Type, Action(Of Form))
+        Return Tuple.Create(GetType(T), New Action(Of Form)(Sub(f) act(CType(f, T))))
+    End Function
+
+    ''' <summary>
+    ''' Runs start, which shows modal forms, and answers them as a user does: each step, in order,
+    ''' once a form of its type is shown. Every step must have run.
+    ''' </summary>
+    Friend Sub Dialogs(ByVal start As Action, ByVal ParamArray steps() As Tuple(Of Type, Action(Of Form)))
+        Dim queue As New Queue(Of Tuple(Of Type, Action(Of Form)))(steps)
+        ' a step that shows a dialog goes on after the dialog's step; its own form's next step waits for it
+        Dim running As New HashSet(Of Type)
+        Dim failure As Exception = Nothing
+        Dim clock As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        Using tmr As New Timer With {.Interval = 100}
+            AddHandler tmr.Tick, Sub()
+                                     ' a dialog nobody answers is closed after a while, so the test fails instead of hanging
+                                     If clock.Elapsed.TotalSeconds > 20 Then
+                                         For Each m As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                             m.Close()
+                                         Next
+                                     End If
+                                     If queue.Count = 0 OrElse running.Contains(queue.Peek().Item1) Then Return
+                                     Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.GetType() Is queue.Peek().Item1)
+                                     If f Is Nothing Then Return
+                                     Dim s As Tuple(Of Type, Action(Of Form)) = queue.Dequeue()
+                                     running.Add(s.Item1)
+                                     ' run from the message loop, so this timer goes on while the step shows a dialog
+                                     f.BeginInvoke(New Action(Sub()
+                                                                  Try
+                                                                      s.Item2.Invoke(f)
+                                                                  Catch ex As Exception
+                                                                      If failure Is Nothing Then failure = ex
+                                                                  Finally
+                                                                      running.Remove(s.Item1)
+                                                                  End Try
+                                                              End Sub))
+                                 End Sub
+            tmr.Start()
+            start()
+        End Using
+        If failure IsNot Nothing Then Throw failure
+        Assert.Empty(queue)
+    End Sub
 End Module
 
 ''' <summary>

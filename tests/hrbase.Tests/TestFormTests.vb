@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 
 Public Class TestFormTests
     Private Function ProcText(ByVal name As String) As String
-        Return CStr(Scalar("select text from syscomments where id=object_id(@n)", New SqlParameter("@n", name)))
+        Return CStr(Scalar("select text from syscomments where id=object_id(@p0)", name))
     End Function
 
     <Fact>
@@ -29,7 +29,7 @@ Public Class TestFormTests
         dt.Rows.Add(r)
         da.Update(dt)
         Assert.True(CInt(r("id")) > 0)
-        Assert.Equal("gen-test", CStr(Scalar("select name from calculations where id=" & r("id"))))
+        Assert.Equal("gen-test", CStr(Scalar("select name from calculations where id=@p0", r("id"))))
     End Sub
 
     <Fact>
@@ -47,7 +47,7 @@ Public Class TestFormTests
             dt.Rows.Add(r)
         Next
         xs.Update()
-        Dim e01 As Integer = CInt(Scalar("select id from structitem where fname='E01'"))
+        Dim e01 As Integer = CInt(Scalar("select id from structitem where fname=@p0", "E01"))
         For Each f As String() In New String()() {New String() {"E0101", "单行文字"}, New String() {"E0102", "小数"}, New String() {"E0103", "日期"}}
             Dim r As DataRow = dt.NewRow
             r("id") = xs.GetMaxID : r("pid") = e01 : r("fname") = f(0) : r("fcname") = f(0) : r("ftype") = f(1) : r("flen") = 50 : r("fdec") = 2
@@ -59,10 +59,10 @@ Public Class TestFormTests
         UpdateAllTableByStructItem()
         Assert.Equal("id,status,E0101,E0102,E0103", ColumnList("E01"))
         Assert.Equal("id,pid,status", ColumnList("E02"))
-        Assert.Equal("numeric", CStr(Scalar("select t.name from syscolumns c inner join systypes t on c.xtype=t.xtype where c.id=object_id('E01') and c.name='E0102'")))
+        Assert.Equal("numeric", CStr(Scalar("select t.name from syscolumns c inner join systypes t on c.xtype=t.xtype where c.id=object_id(@p0) and c.name=@p1", "E01", "E0102")))
 
         ' a field taken out of the structure loses its column
-        cBase.ExecuteNonQuery("delete structitem where fname='E0102'")
+        Exec("delete structitem where fname=@p0", "E0102")
         cBase.GetDataTable("structitem", True, False)
         UpdateAllTableByStructItem()
         Assert.Equal("id,status,E0101,E0103", ColumnList("E01"))
@@ -81,7 +81,7 @@ Public Class TestFormTests
         LoginSa()
         Dim before As Integer = CInt(Scalar("select isnull(max(id), 0) from A01"))
         For i As Integer = 1 To 3
-            cBase.ExecuteNonQuery("insert A01 (status, A0101) values (1, 'Z" & i & "')")
+            Exec("insert A01 (status, A0101) values (1, @p0)", "Z" & i)
         Next
         generaterandvalue("A01.A0104", EditType.TreeViewBox)
         generaterandvalue("A01.A0102", EditType.myComboBox)
@@ -90,7 +90,7 @@ Public Class TestFormTests
         generaterandvalue("A01.A0109", EditType.MemoTextBox)
         genarate_a0101()
         For Each r As DataRow In cBase.GetDataset("select * from A01 where id > " & before).Tables(0).Rows
-            Assert.Equal(1155, CInt(Scalar("select collectid from codeitem where id=" & r("A0104"))))
+            Assert.Equal(1155, CInt(Scalar("select collectid from codeitem where id=@p0", r("A0104"))))
             Assert.Contains(CStr(r("A0102")), New String() {"男", "女"})
             Assert.InRange(CDate(r("A0103")), Now.AddDays(-8001), Now)
             Assert.True(CInt(r("A0106")) >= 0)
@@ -100,6 +100,6 @@ Public Class TestFormTests
 
         AddNewSubRecord("A02")
         ' one current sub-record for each person
-        Assert.Equal(3, CInt(Scalar("select count(*) from A02 where status=1 and pid > " & before)))
+        Assert.Equal(3, CInt(Scalar("select count(*) from A02 where status=1 and pid > @p0", before)))
     End Sub
 End Class

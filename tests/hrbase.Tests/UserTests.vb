@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class UserTests
     Private Shared Sub Check(ByVal nodes As TreeNodeCollection, ByVal text As String)
         For Each n As TreeNode In nodes
@@ -8,19 +6,16 @@ Public Class UserTests
         Next
     End Sub
 
-    Private Shared Function Groups() As DataTable
-        Dim dt As New DataTable
-        dt.Columns.Add("groupname", GetType(String))
-        dt.Columns.Add("warrant", GetType(String))
-        For Each r As DataRow In cBase.GetDataset("select name, warrant from members where pid='-1'").Tables(0).Rows
-            dt.Rows.Add(r(0), r(1))
-        Next
-        Return dt
+    ' The rights dialog of 用户管理, with the groups of its tree.
+    Private Shared Function Rights() As frmWarrant
+        Dim fm As New frmMember
+        fm.UpdateTreeView()
+        Return CType(Field(fm, "fw"), frmWarrant)
     End Function
 
     ''' <summary>A group with menu, view and department rights, saved as frmWarrant saves it.</summary>
     Private Shared Sub SaveGroup(ByVal name As String, ByVal menu As String)
-        Dim fw As New frmWarrant(Groups())
+        Dim fw As frmWarrant = Rights()
         fw.InitGroup("", "")
         fw.txtUser.Text = name
         Check(fw.tvMenus.Nodes, menu)
@@ -44,18 +39,17 @@ Public Class UserTests
     <Fact>
     Public Sub GroupUserRightsAndDelete()
         LoginSa()
-        cBase.ExecuteNonQuery("insert views (name, collect, isstop, body) values ('uview', N'人员视图', 0, '<view/>')")
-        cBase.ExecuteNonQuery("insert views (name, collect, isstop, body) values ('other', N'人员视图', 0, '<view/>')")
+        Exec("insert views (name, collect, isstop, body) values (@p0, @p2, 0, '<view/>'), (@p1, @p2, 0, '<view/>')", "uview", "other", "人员视图")
         cBase.GetDataTable("views", True, False)
 
         ' 新建组
         SaveGroup("Clerks", "代码管理")
-        Dim warrant As String = CStr(Scalar("select warrant from members where name='Clerks' and pid='-1'"))
+        Dim warrant As String = CStr(Scalar("select warrant from members where name=@p0 and pid='-1'", "Clerks"))
         Assert.Contains("<menulist>代码管理;</menulist>", warrant)
-        Assert.Contains("<viewlist>" & Scalar("select id from views where name='uview'").ToString & ";</viewlist>", warrant)
+        Assert.Contains("<viewlist>" & Scalar("select id from views where name=@p0", "uview").ToString & ";</viewlist>", warrant)
 
         ' 新建用户 with a SQL login, in the group
-        Dim fw As New frmWarrant(Groups())
+        Dim fw As frmWarrant = Rights()
         fw.Show()
         fw.InitUser("", "", "")
         fw.txtUser.Text = "clerk1"
@@ -74,8 +68,8 @@ Public Class UserTests
 
         ' 权限设置 on the user, in force at the next login
         LoginSa()
-        fw = New frmWarrant(Groups())
-        fw.InitUser("clerk1", "Clerks", CStr(Scalar("select warrant from members where name='clerk1'")))
+        fw = Rights()
+        fw.InitUser("clerk1", "Clerks", CStr(Scalar("select warrant from members where name=@p0", "clerk1")))
         Check(fw.tvMenus.Nodes, "用户管理")
         Invoke(fw, "btnOK_Click", Nothing, EventArgs.Empty)
         Assert.Equal("", Login("clerk1", "pw1"))
@@ -90,16 +84,16 @@ Public Class UserTests
                 fm.tvMember.SelectedNode = fm.tvMember.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Clerks")
                 Invoke(fm, "btnDelete_Click", Nothing, EventArgs.Empty)
                 Assert.Equal(1, w.Texts.Count)
-                Assert.Equal(1, CInt(Scalar("select count(*) from members where name='Clerks'")))
+                Assert.Equal(1, CInt(Scalar("select count(*) from members where name=@p0", "Clerks")))
             End Using
             fm.tvMember.SelectedNode = fm.tvMember.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Clerks").Nodes(0)
             Invoke(fm, "btnDelete_Click", Nothing, EventArgs.Empty)
-            Assert.Equal(0, CInt(Scalar("select count(*) from members where name='clerk1'")))
+            Assert.Equal(0, CInt(Scalar("select count(*) from members where name=@p0", "clerk1")))
             Assert.NotEqual("", Login("clerk1", "pw1"))
             LoginSa()
             fm.tvMember.SelectedNode = fm.tvMember.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Clerks")
             Invoke(fm, "btnDelete_Click", Nothing, EventArgs.Empty)
-            Assert.Equal(0, CInt(Scalar("select count(*) from members where name='Clerks'")))
+            Assert.Equal(0, CInt(Scalar("select count(*) from members where name=@p0", "Clerks")))
         Finally
             fm.Close()
         End Try
@@ -108,9 +102,9 @@ Public Class UserTests
     <Fact>
     Public Sub AMemberOfTheAdministratorsGroupIsSysadmin()
         LoginSa()
-        cBase.ExecuteNonQuery("insert views (name, collect, isstop, body) values ('bview', N'人员视图', 0, '<view/>')")
+        Exec("insert views (name, collect, isstop, body) values (@p0, @p1, 0, '<view/>')", "bview", "人员视图")
         cBase.GetDataTable("views", True, False)
-        Dim fw As New frmWarrant(Groups())
+        Dim fw As frmWarrant = Rights()
         fw.InitUser("", "", "")
         fw.txtUser.Text = "boss"
         fw.cbGroup.Text = "管理员"

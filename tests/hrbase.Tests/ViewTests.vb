@@ -54,7 +54,7 @@ Public Class ViewTests
         r("name") = "multi" : r("collect") = "人员视图" : r("isstop") = False : r("body") = xml
         dt.Rows.Add(r)
         da.Update(dt)
-        Assert.Equal(xml, CStr(Scalar("select body from views where name='multi'")))
+        Assert.Equal(xml, CStr(Scalar("select body from views where name=@p0", "multi")))
 
         ' reopened in the wizard for editing, it keeps its mode and fields
         Dim w As New frmViewWizard
@@ -64,15 +64,17 @@ Public Class ViewTests
         End Using
         Assert.False(w.IsSingleView)
 
-        ' stopped, it leaves the list of views to choose from; then it is deleted
+        ' 视图's list holds it while it is live; stopped, it leaves the list; then it is deleted
+        Dim listed = Function() New frmViewList().tvViews.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) n.Text).ToList()
+        cBase.GetDataTable("views", True, False)
+        Assert.Contains("multi", listed())
         r("isstop") = True
         da.Update(dt)
         cBase.GetDataTable("views", True, False)
-        Dim list As New frmViewList
-        Assert.DoesNotContain("multi", list.tvViews.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) n.Text))
+        Assert.DoesNotContain("multi", listed())
         r.Delete()
         da.Update(dt)
-        Assert.Equal(0, CInt(Scalar("select count(*) from views where name='multi'")))
+        Assert.Equal(0, CInt(Scalar("select count(*) from views where name=@p0", "multi")))
     End Sub
 
     <Fact>
@@ -132,7 +134,7 @@ Public Class ViewTests
             Using boxes As New MessageBoxWatcher
                 Invoke(opt, "SaveViews")
             End Using
-            Assert.Equal(bodyA, CStr(Scalar("select body from views where name='ViewA'")))
+            Assert.Equal(bodyA, CStr(Scalar("select body from views where name=@p0", "ViewA")))
             Assert.Equal(bodyA, CStr(dt.Select("name='ViewA'")(0)("body")))
         Finally
             opt.Close()
