@@ -108,8 +108,7 @@ Public Class MemoTextbox
     Private Sub PopRefer(ByVal blnpop As Boolean)
         If blnpop = False Then
             HideRefer()
-            ' Lines end in vbCrLf, as the readers split them; Mono's box breaks them with vbLf.
-            txt.Text = Memo.Text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+            txt.Text = CrLfLines(Memo.Text)
         Else
             SetfrmPopLocation()
             ' The editor is reloaded on every open, so discarded edits never reappear.

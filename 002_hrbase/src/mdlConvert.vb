@@ -51,11 +51,16 @@ Module mdlConvert
     End Sub
 
     ''' <summary>
-    ''' Parse handler of a multi-line box whose lines are read split on vbCrLf: Mono's text box
+    ''' The text's lines ending in vbCrLf, as the readers split them: Mono's multi-line text box
     ''' breaks a typed line with vbLf alone.
     ''' </summary>
+    Public Function CrLfLines(ByVal text As String) As String
+        Return text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+    End Function
+
+    ''' <summary>Parse handler of a multi-line box whose lines are read split on vbCrLf.</summary>
     Public Sub LfToCrLf(ByVal sender As Object, ByVal e As ConvertEventArgs)
-        If TypeOf e.Value Is String Then e.Value = CStr(e.Value).Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+        If TypeOf e.Value Is String Then e.Value = CrLfLines(CStr(e.Value))
     End Sub
 
     Public Sub String2Null(ByVal sender As Object, ByVal e As ConvertEventArgs)

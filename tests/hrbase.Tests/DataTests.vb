@@ -24,24 +24,13 @@ Public Class DataTests
     ''' when 关闭 left the form open (it is then disposed, so the test goes on).
     ''' </summary>
     Private Shared Function Edit(ByVal frm As frmMasterUI, ByVal act As Action(Of frmMasterEdit)) As Boolean
-        Dim closed As Boolean = True, done As Boolean = False
-        Using tmr As New Timer With {.Interval = 100}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As frmMasterEdit In Application.OpenForms.OfType(Of frmMasterEdit)().Where(Function(x) x.Visible).ToList()
-                                         If done Then
-                                             closed = False
-                                             f.Dispose()
-                                         Else
-                                             done = True
-                                             act(f)
-                                             Invoke(f, "btnClose_Click", Nothing, EventArgs.Empty)
-                                         End If
-                                     Next
-                                 End Sub
-            tmr.Start()
-            Invoke(frm, "mnuEdit_Click", Nothing, EventArgs.Empty)
-        End Using
-        Return closed
+        Dim form As frmMasterEdit = Nothing
+        Dialogs(Sub() Invoke(frm, "mnuEdit_Click", Nothing, EventArgs.Empty), [On](Of frmMasterEdit)(Sub(f)
+                                                                                                       form = f
+                                                                                                       act(f)
+                                                                                                       Invoke(f, "btnClose_Click", Nothing, EventArgs.Empty)
+                                                                                                   End Sub))
+        Return Not form.IsDisposed
     End Function
 
     ''' <summary>The edit form's control bound to a field.</summary>

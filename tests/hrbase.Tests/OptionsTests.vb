@@ -51,14 +51,20 @@ Public Class OptionsTests
         opt.Close()
     End Sub
 
+    ''' <summary>关联 shown with the master field and the sub-table field picked.</summary>
+    Private Shared Function Relate(ByVal local As String, ByVal relative As String) As frmRelate
+        Dim frm As New frmRelate
+        frm.Show()
+        frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, local)
+        frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, relative)
+        Return frm
+    End Function
+
     <Fact>
     Public Sub RelationTriggerSetsTheMasterFieldFromTheCurrentSubRow()
         LoginSa()
-        Dim frm As New frmRelate
-        frm.Show()
+        Dim frm As frmRelate = Relate("A0101", "A0203")
         Try
-            frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0101")
-            frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0203")
             Invoke(frm, "create_relate", Nothing, EventArgs.Empty)
             Assert.Equal(1, CInt(Scalar("select count(*) from sysobjects where type='TR' and name=@p0", "A02_A0203_update_A0101")))
 
@@ -82,11 +88,8 @@ Public Class OptionsTests
     <Fact>
     Public Sub RelationWhoseFormulaTheServerRefusesIsNotRecorded()
         LoginSa()
-        Dim frm As New frmRelate
-        frm.Show()
+        Dim frm As frmRelate = Relate("A0105", "A0204")
         Try
-            frm.tvLeft.SelectedNode = FindNode(frm.tvLeft.Nodes, "A0105")
-            frm.tvRight.SelectedNode = FindNode(frm.tvRight.Nodes, "A0204")
             frm.tinner.Pushed = True
             ' the formula form, shown modal, gets a formula with a slip and its 确定
             Using boxes As New MessageBoxWatcher

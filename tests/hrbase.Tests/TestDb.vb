@@ -80,10 +80,10 @@ Friend Module TestDb
         Dim clock As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
         Using tmr As New Timer With {.Interval = 100}
             AddHandler tmr.Tick, Sub()
-                                     ' a dialog nobody answers is closed after a while, so the test fails instead of hanging
+                                     ' a dialog left open is disposed after a while, so the test fails instead of hanging
                                      If clock.Elapsed.TotalSeconds > 20 Then
                                          For Each m As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                             m.Close()
+                                             m.Dispose()
                                          Next
                                      End If
                                      If queue.Count = 0 OrElse running.Contains(queue.Peek().Item1) Then Return
