@@ -75,6 +75,9 @@ Partial Public Class frmMasterEdit
                             ctrl.DataBindings.Add(bText)
                         Case EditType.MemoTextBox
                             ctrl = New MemoTextbox()
+                            ' Under Mono a UserControl bound before it has a parent makes a BindingContext
+                            ' of its own, whose record Next and Previous do not move: it gets the form's.
+                            ctrl.BindingContext = BindingContext
                             ctrl.DataBindings.Add(New Binding("text", dvMaster, tname))
                         Case EditType.myComboBox
                             ctrl = New myCombobox(GetStructItemData(tname, "data"), vbCrLf)
@@ -87,6 +90,7 @@ Partial Public Class frmMasterEdit
                             ctrl.DataBindings.Add(bDate)
                         Case EditType.TreeViewBox
                             ctrl = New TreeViewBox
+                            ctrl.BindingContext = BindingContext
                             cBase.InitTreeViewBox(ctrl, CInt(mdlStructItem.GetStructItemData(tname, "collectid")), "code;name", "code;name")
                             CType(ctrl, TreeViewBox).DataBindings.Add(New Binding("value", dvMaster, tname))
                         Case EditType.ImageBox
@@ -108,6 +112,9 @@ Partial Public Class frmMasterEdit
                     lbl.Height = ctrlsize.Height
                     ctrl.Location = New Point(lblxPos + LblWidth, lblyPos)
                     ctrl.Size = ctrlsize
+                    ' Mono binds a field put on the page after the form's BindingContext is made only
+                    ' when the field is given it.
+                    ctrl.BindingContext = BindingContext
                     tabview.Controls.Add(ctrl)
                     tabview.Controls.Add(lbl)
 
@@ -131,8 +138,7 @@ Partial Public Class frmMasterEdit
                 ' The master table name is read back in PositionChanged for image and file fields.
                 tabview.Tag = dvMaster.Table.TableName
                 ' The form's Tag follows the current record's id. A value below 1 marks an unsaved
-                ' new record. Bound after the fields: under Mono a binding of the form made first
-                ' keeps the fields' bindings from ever binding.
+                ' new record.
                 Me.DataBindings.Add(New Binding("tag", dvMaster, "id"))
             Else
                 Dim dtg As MyDataGrid

@@ -63,6 +63,40 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub CodeAndMemoSetAfterNextAreSavedOnThatRecord()
+        LoginSa()
+        Exec("insert A01 (status, A0101, A0104) values (1, @p0, 4), (1, @p1, 5)", "Next one", "Next two")
+        Dim frm As frmMasterUI = OpenView(ViewTests.MultiTableViewXml())
+        Try
+            Dim master As DataView = CType(Field(frm, "dvMaster"), DataView)
+            CType(frm.BindingContext(master), CurrencyManager).Position = master.Cast(Of DataRowView).ToList().FindIndex(Function(r) GetText(r("A0101")) = "Next one")
+            Assert.True(Edit(frm, Sub(f)
+                                      f.btnNext.PerformClick()
+                                      Dim dept As TreeViewBox = CType(FieldBox(f, "A0104"), TreeViewBox)
+                                      Assert.Equal(5, CInt(dept.Value))
+                                      ' picked and typed as the user does, each box left for the next
+                                      Dim memo As Control = FieldBox(f, "A0109")
+                                      f.ActiveControl = dept
+                                      dept.Value = 3
+                                      f.ActiveControl = memo
+                                      memo.Text = "Memo two"
+                                      f.ActiveControl = f.btnPrev
+                                      f.btnPrev.PerformClick()
+                                      Assert.Equal(4, CInt(dept.Value))
+                                  End Sub))
+            Using w As New MessageBoxWatcher
+                frm.SaveData()
+            End Using
+            ' the first record keeps its own department and its empty remark
+            Assert.Equal("4", GetText(Scalar("select A0104 from A01 where A0101=@p0", "Next one")))
+            Assert.Equal("", GetText(Scalar("select A0109 from A01 where A0101=@p0", "Next one")))
+            Assert.Equal(1, CInt(Scalar("select count(*) from A01 where A0101=@p0 and A0104=3 and A0109=@p1", "Next two", "Memo two")))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MasterAndSubRowsAreSavedAndReloaded()
         LoginSa()
         Dim xml As String = ViewTests.MultiTableViewXml()
