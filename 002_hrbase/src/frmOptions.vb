@@ -40,6 +40,8 @@ Partial Public Class frmOptions
             ' Update works on the GetChanges copy, so the rows in the grid keep their pending
             ' states. Clearing and refilling resets them and reads back the database values.
             daFunction.Update(dtFunctionManager.GetChanges)
+            ' As in SaveViews, the cell's edit is ended before the list is reset.
+            dgFunction.EndEdit(dgFunction.TableStyles(0).GridColumnStyles(dgFunction.CurrentCell.ColumnNumber), dgFunction.CurrentCell.RowNumber, False)
             dtFunctionManager.Clear()
             daFunction.Fill(dtFunctionManager)
         Catch ex As Exception
@@ -171,6 +173,8 @@ Partial Public Class frmOptions
         Try
             If dtViewManager.GetChanges Is Nothing Then MsgBox("数据未做更改") : Exit Sub
             daViewM.Update(dtViewManager.GetChanges)
+            ' Mono's grid does not end the cell's edit when its list is reset, so it is ended here.
+            dgViewM.EndEdit(dgViewM.TableStyles(0).GridColumnStyles(dgViewM.CurrentCell.ColumnNumber), dgViewM.CurrentCell.RowNumber, False)
             dtViewManager.Clear()
             daViewM.Fill(dtViewManager)
             cBase.UpdateDataTable("views")

@@ -27,6 +27,38 @@ Public Class OptionsTests
     End Sub
 
     <Fact>
+    Public Sub FunctionBodyChangedRightAfterASaveIsSaved()
+        LoginSa()
+        Dim opt As New frmOptions
+        opt.Show()
+        Try
+            opt.TabControl1.SelectedIndex = 1
+            Dim dt As DataTable = CType(Field(opt, "dtFunctionManager"), DataTable)
+            Dim r As DataRow = dt.NewRow
+            r("collect") = "数字函数" : r("fname") = "sign" : r("returntype") = "数字" : r("body") = "sign()"
+            dt.Rows.Add(r)
+            ' 保存设置 with the 函数体 cell in edit, as Mono's grid has it again once the button has the focus
+            Dim cols As GridColumnStylesCollection = opt.dgFunction.TableStyles(0).GridColumnStyles
+            Dim cell As New DataGridCell(dt.Rows.IndexOf(r), cols.IndexOf(cols("body")))
+            opt.dgFunction.CurrentCell = cell
+            Invoke(opt, "SaveFormulas")
+            ' at once the cell is pressed (on its box while the box is shown) and a new body written in its editor
+            Dim box As MemoTextbox = CType(Field(cols("body"), "MemoBox"), MemoTextbox)
+            cell.RowNumber = dt.Rows.IndexOf(dt.Select("fname='sign'")(0))
+            If Not box.Visible Then opt.dgFunction.CurrentCell = cell
+            Invoke(box, "btn_Click", box, EventArgs.Empty)
+            box.Memo.Text = "sign(x)"
+            Invoke(box, "btn_Click", box, EventArgs.Empty)
+            ' 保存设置: the button takes the focus from the grid
+            Invoke(opt.dgFunction, "OnLeave", EventArgs.Empty)
+            Invoke(opt, "SaveFormulas")
+            Assert.Equal("sign(x)", CStr(Scalar("select body from formulas where fname=@p0", "sign")))
+        Finally
+            opt.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ParametersAreSavedAndReadAtTheNextLogin()
         LoginSa()
         Dim saved As String = CStr(Scalar("select configxml from pconfig"))

@@ -107,35 +107,50 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Public Sub ViewSavedAfterAnotherKeepsTheOthersBody()
+    Public Sub BodyChangedRightAfterASaveIsSavedAndTheNextViewKeepsItsOwn()
         LoginSa()
-        Dim bodyA As String = MultiTableViewXml()
-        Dim bodyB As String = MultiTableViewXml(True)
+        Dim body As String = MultiTableViewXml()
         Dim opt As New frmOptions
         opt.Show()
         Try
             Dim dt As DataTable = CType(Field(opt, "dtViewManager"), DataTable)
-            Dim a As DataRow = dt.NewRow
-            a("name") = "ViewA" : a("collect") = "人员视图" : a("isstop") = False : a("body") = bodyA
-            dt.Rows.Add(a)
-            Invoke(opt, "SaveViews")
-            Dim b As DataRow = dt.NewRow
-            b("name") = "ViewB" : b("collect") = "人员视图" : b("isstop") = False : b("body") = bodyB
-            dt.Rows.Add(b)
-            ' the new view's body cell is edited, then 保存设置 clears and refills the grid
-            Dim rowB As Integer = dt.Rows.IndexOf(b)
-            Dim col As DataGridColumnStyle = opt.dgViewM.TableStyles(0).GridColumnStyles("body")
-            opt.dgViewM.CurrentCell = New DataGridCell(rowB, opt.dgViewM.TableStyles(0).GridColumnStyles.IndexOf(col))
-            opt.dgViewM.BeginEdit(col, rowB)
-            Invoke(opt, "SaveViews")
-            ' Mono's grid then commits the body cell of the first row
-            Dim cm As CurrencyManager = CType(opt.BindingContext(dt), CurrencyManager)
-            col.GetType().GetMethod("Commit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(col, New Object() {cm, 0})
-            Using boxes As New MessageBoxWatcher
+            Dim cols As GridColumnStylesCollection = opt.dgViewM.TableStyles(0).GridColumnStyles
+            Dim cell As New DataGridCell(0, cols.IndexOf(cols("body")))
+            ' a new view saved by 保存设置 with its body cell in edit, as Mono's grid has it again once
+            ' the button has the focus
+            Dim saveNew = Sub(name As String)
+                              Dim r As DataRow = dt.NewRow
+                              r("name") = name : r("collect") = "人员视图" : r("isstop") = False : r("body") = body
+                              dt.Rows.Add(r)
+                              cell.RowNumber = dt.Rows.IndexOf(r)
+                              opt.dgViewM.CurrentCell = cell
+                              Invoke(opt, "SaveViews")
+                          End Sub
+            saveNew("ViewA")
+            ' at once the body cell is pressed: the press lands on its box while the box is shown
+            Dim box As PopupFormTextBox = CType(Field(cols("body"), "PopFormBox"), PopupFormTextBox)
+            cell.RowNumber = dt.Rows.IndexOf(dt.Select("name='ViewA'")(0))
+            If Not box.Visible Then opt.dgViewM.CurrentCell = cell
+            Dim made As String = Nothing
+            Dialogs(Sub() Invoke(box, "btn_Click", box, EventArgs.Empty),
+                    [On](Of frmViewWizard)(Sub(w)
+                                               Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
+                                               For i As Integer = 0 To w.lbFilterFields.Items.Count - 1
+                                                   w.lbFilterFields.SetItemChecked(i, True)
+                                               Next
+                                               Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
+                                               made = w.Statement
+                                           End Sub))
+            ' 保存设置: the button takes the focus from the grid
+            Using New MessageBoxWatcher
+                Invoke(opt.dgViewM, "OnLeave", EventArgs.Empty)
                 Invoke(opt, "SaveViews")
             End Using
-            Assert.Equal(bodyA, CStr(Scalar("select body from views where name=@p0", "ViewA")))
-            Assert.Equal(bodyA, CStr(dt.Select("name='ViewA'")(0)("body")))
+            Assert.NotEqual(body, made)
+            Assert.Equal(made, CStr(Scalar("select body from views where name=@p0", "ViewA")))
+            saveNew("ViewB")
+            Assert.Equal(made, CStr(Scalar("select body from views where name=@p0", "ViewA")))
+            Assert.Equal(body, CStr(Scalar("select body from views where name=@p0", "ViewB")))
         Finally
             opt.Close()
         End Try
