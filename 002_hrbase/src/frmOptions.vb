@@ -40,13 +40,20 @@ Partial Public Class frmOptions
             ' Update works on the GetChanges copy, so the rows in the grid keep their pending
             ' states. Clearing and refilling resets them and reads back the database values.
             daFunction.Update(dtFunctionManager.GetChanges)
-            ' As in SaveViews, the cell's edit is ended before the list is reset.
-            dgFunction.EndEdit(dgFunction.TableStyles(0).GridColumnStyles(dgFunction.CurrentCell.ColumnNumber), dgFunction.CurrentCell.RowNumber, False)
+            EndCellEdit(dgFunction)
             dtFunctionManager.Clear()
             daFunction.Fill(dtFunctionManager)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ends the edit of the grid's current cell before its list is reset: Mono's grid does not end
+    ''' it itself, and the cell's box would stay shown with the edit left over.
+    ''' </summary>
+    Private Sub EndCellEdit(ByVal dg As DataGrid)
+        dg.EndEdit(dg.TableStyles(0).GridColumnStyles(dg.CurrentCell.ColumnNumber), dg.CurrentCell.RowNumber, False)
     End Sub
 
     Public Sub UpdateUdFunction()
@@ -173,8 +180,7 @@ Partial Public Class frmOptions
         Try
             If dtViewManager.GetChanges Is Nothing Then MsgBox("数据未做更改") : Exit Sub
             daViewM.Update(dtViewManager.GetChanges)
-            ' Mono's grid does not end the cell's edit when its list is reset, so it is ended here.
-            dgViewM.EndEdit(dgViewM.TableStyles(0).GridColumnStyles(dgViewM.CurrentCell.ColumnNumber), dgViewM.CurrentCell.RowNumber, False)
+            EndCellEdit(dgViewM)
             dtViewManager.Clear()
             daViewM.Fill(dtViewManager)
             cBase.UpdateDataTable("views")
