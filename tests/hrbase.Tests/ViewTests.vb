@@ -150,6 +150,7 @@ Public Class ViewTests
             Assert.Equal(made, CStr(Scalar("select body from views where name=@p0", "ViewA")))
             saveNew("ViewB")
             Assert.Equal(made, CStr(Scalar("select body from views where name=@p0", "ViewA")))
+            Assert.Equal(made, CStr(dt.Select("name='ViewA'")(0)("body")))
             Assert.Equal(body, CStr(Scalar("select body from views where name=@p0", "ViewB")))
         Finally
             opt.Close()
