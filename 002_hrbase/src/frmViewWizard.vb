@@ -431,7 +431,10 @@ ErrHandler:
         If mIsSingleView = True AndAlso lbShowFields.SelectedIndex <> -1 Then
             With lbShowFields
                 Dim strItem As String = .Items(.SelectedIndex)
-                .Items.RemoveAt(.SelectedIndex)
+                ' Removed once the click is handled: Mono's list then ticks or unticks the item under
+                ' the pointer, which would be the next one if this one were gone already.
+                Dim index As Integer = .SelectedIndex
+                .BeginInvoke(New MethodInvoker(Sub() lbShowFields.Items.RemoveAt(index)))
             End With
         End If
     End Sub

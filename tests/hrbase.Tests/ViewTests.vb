@@ -95,6 +95,18 @@ Public Class ViewTests
             a02.Expand()
             w.tvStructItem.SelectedNode = a02.Nodes(0)
             Invoke(w, "tvStructItem_DoubleClick", Nothing, EventArgs.Empty)
+            ' a double click on a picked field takes it off; the field moving up under the pointer
+            ' keeps its tick
+            Dim lb As CheckedListBox = w.lbShowFields
+            Dim removed As Object = lb.Items(1), moved As Object = lb.Items(2)
+            Dim p As Point = lb.GetItemRectangle(1).Location + New Size(30, 3)
+            For clicks As Integer = 1 To 2
+                Invoke(lb, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0))
+                Invoke(lb, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0))
+            Next
+            Application.DoEvents()
+            Assert.DoesNotContain(removed, lb.Items.Cast(Of Object))
+            Assert.True(lb.GetItemChecked(lb.Items.IndexOf(moved)))
             Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
             Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
             Dim sql As String = CStr(Sqls(w.Statement).Rows(0)("sql"))
