@@ -144,14 +144,14 @@ Values (
 	@cptr,
 	@fullpath,
 	@flag)
-SELECT ID,
+SELECT id,
 	[pid],
 	[collectid],
 	[code],
 	[name],
 	[cptr],
 	[fullpath],
-	[flag] FROM [codeitem] WHERE ID=@@IDENTITY
+	[flag] FROM [codeitem] WHERE id=@@IDENTITY
 GO
 CREATE TABLE [dbo].[structitem] (
 	[id] [int] IDENTITY (1, 1) NOT NULL,
@@ -297,7 +297,7 @@ Values (
 	@funique,
 	@isstop,
 	@memo)
-SELECT ID,
+SELECT id,
 	[pid],
 	[fname],
 	[fcname],
@@ -313,7 +313,7 @@ SELECT ID,
 	[nullable],
 	[funique],
 	[isstop],
-	[memo] FROM [structitem] WHERE ID=@@IDENTITY
+	[memo] FROM [structitem] WHERE id=@@IDENTITY
 GO
 CREATE TABLE [dbo].[views] (
 	[id] [int] IDENTITY (1, 1) NOT NULL,
@@ -375,11 +375,11 @@ Values (
 	@collect,
 	@isstop,
 	@body)
-SELECT ID,
+SELECT id,
 	[name],
 	[collect],
 	[isstop],
-	[body] FROM [views] WHERE ID=@@IDENTITY
+	[body] FROM [views] WHERE id=@@IDENTITY
 GO
 CREATE TABLE [dbo].[formulas] (
 	[id] [int] IDENTITY (1, 1) NOT NULL,
@@ -447,12 +447,12 @@ Values (
 	@fmemo,
 	@returntype,
 	@body)
-SELECT ID,
+SELECT id,
 	[collect],
 	[fname],
 	[fmemo],
 	[returntype],
-	[body] FROM [formulas] WHERE ID=@@IDENTITY
+	[body] FROM [formulas] WHERE id=@@IDENTITY
 GO
 CREATE TABLE [dbo].[conditions] (
 	[id] [int] IDENTITY (1, 1) NOT NULL,
@@ -520,12 +520,12 @@ Values (
 	@body,
 	@isstop,
 	@unittype)
-SELECT ID,
+SELECT id,
 	[name],
 	[collect],
 	[body],
 	[isstop],
-	[unittype] FROM [conditions] WHERE ID=@@IDENTITY
+	[unittype] FROM [conditions] WHERE id=@@IDENTITY
 GO
 CREATE TABLE [dbo].[calculations] (
 	[id] [int] IDENTITY (1, 1) NOT NULL,
@@ -594,12 +594,12 @@ Values (
 	@body,
 	@isstop,
 	@simple)
-SELECT ID,
+SELECT id,
 	[name],
 	[collect],
 	[body],
 	[isstop],
-	[simple] FROM [calculations] WHERE ID=@@IDENTITY
+	[simple] FROM [calculations] WHERE id=@@IDENTITY
 GO
 CREATE TABLE [dbo].[A01] (
 	[id] [int] IDENTITY (1, 1) NOT NULL ,

@@ -81,7 +81,7 @@ Public Class BlobFileBox
             fs.Close()
             Dim cmd As String = "C:\Program Files\Internet Explorer\IEXPLORE.EXE "
             Try
-                Shell(cmd & tempFilePath, AppWinStyle.NormalFocus)
+                Shell(cmd & """" & tempFilePath & """", AppWinStyle.NormalFocus)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try

@@ -173,19 +173,16 @@ Public Class DataGridTreeViewBoxColumn    ' rapper.........غلف رقاىق
     ' The DataGrid sets edit text and cell bounds
     Protected Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
 
-        ' A read-only column never shows the picker and never sets InEdit, so a later Commit
-        ' returns True without writing.
-        If Me.ReadOnly Then
+        ' A read-only column or grid never shows the picker and never sets InEdit, so a later
+        ' Commit returns True without writing.
+        If Me.ReadOnly OrElse [ReadOnly] Then
             Exit Sub
         End If
         ' Store the starting bounds for later comparison
         Dim beginBounds As Rectangle = Bounds
-        ' Store the old text in case we rollback this edit later
-        OldText = TVBox.Text
-        ' OldText and OldVal are taken from the picker before the row value is loaded. Abort
-        ' therefore restores what the picker held before this edit, not the row's stored
-        ' value.
-        OldVal = TVBox.Value
+        ' Store the row's own text and value in case we rollback this edit later
+        OldText = GetText(GetColumnValueAtRow(Source, Rownum))
+        OldVal = GetColumnValue2AtRow(Source, Rownum)
         ' Determine the correct bounds and then show the control
         If CellIsVisible Then
             ' Example with margins of 1: a cell at (10, 20, 100, 18) gives the picker (11, 21,
@@ -238,7 +235,7 @@ Public Class DataGridTreeViewBoxColumn    ' rapper.........غلف رقاىق
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
         ' compute the minimum needed to show the data
         ' the value passed in depends on the setting of the DataGrid.PreferredColumnWidth
-        Dim h As Integer = 0
+        Dim h As Integer = -1
         Dim count As Integer = 0
         ' get the data in the format in which it will be displayed
         Dim s As String = GetText(Value)
@@ -490,16 +487,14 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
     ' The DataGrid sets edit text and cell bounds
     Protected Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
 
-        If Me.ReadOnly Then
+        If Me.ReadOnly OrElse [ReadOnly] Then
             Exit Sub
         End If
-        ' The box is cleared before OldVal is taken, so OldVal is always String.Empty.
-        ' RollBack then leaves the box empty.
         PopFormBox.Text = String.Empty
         ' Store the starting bounds for later comparison
         Dim beginBounds As Rectangle = Bounds
-        ' Store the old text in case we rollback this edit later
-        OldVal = PopFormBox.Text
+        ' Store the row's own text in case we rollback this edit later
+        OldVal = GetText(GetColumnValueAtRow(Source, Rownum))
         ' Determine the correct bounds and then show the control
         If CellIsVisible Then
             ' Example with xMargin 2 and yMargin 1: a cell at (10, 20, 100, 18) gives the box
@@ -549,7 +544,7 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
         ' compute the minimum needed to show the data
         ' the value passed in depends on the setting of the DataGrid.PreferredColumnWidth
-        Dim h As Integer = 0
+        Dim h As Integer = -1
         Dim count As Integer = 0
         ' get the data in the format in which it will be displayed
         Dim s As String = GetText(Value)

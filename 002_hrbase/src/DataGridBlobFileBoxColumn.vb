@@ -57,7 +57,7 @@ Public Class DataGridBlobFileBoxColumn
 
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
 
-        If Me.ReadOnly Then Return
+        If Me.ReadOnly OrElse [ReadOnly] Then Return
 
         ' Fixed placeholder text while editing, whatever the cell's value is.
         Me.BlobBox.Text = "(...)"
@@ -97,16 +97,17 @@ Public Class DataGridBlobFileBoxColumn
     End Function 'GetMinimumHeight
 
     Protected Overloads Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
-        Dim PrefHeight As Integer = 0
+        Dim PrefHeight As Integer = -1
         Dim lineNum As Integer = 0
         Dim szData As String = mBase.GetText(Value)
 
-        While PrefHeight <> -1
-            PrefHeight = szData.IndexOf("r\n", PrefHeight + 1)
+        Do
+            PrefHeight = szData.IndexOf(ControlChars.CrLf, PrefHeight + 1)
 
             lineNum += 1
 
-        End While
+        Loop While PrefHeight <> -1
+        Return (lineNum * Me.FontHeight) + yMargin
     End Function 'GetPreferredHeight
 
     Protected Overloads Overrides Function GetPreferredSize(ByVal g As Graphics, ByVal Value As Object) As Size

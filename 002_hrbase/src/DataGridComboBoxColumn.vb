@@ -85,17 +85,16 @@ Public Class DataGridComboBoxColumn
     Dim InEdit As Boolean = False
 
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' A read-only column never shows the drop-down, so InEdit stays False and Commit writes
-        ' nothing.
-        If Me.ReadOnly Then Return
+        ' A read-only column or grid never shows the drop-down, so InEdit stays False and Commit
+        ' writes nothing.
+        If Me.ReadOnly OrElse [ReadOnly] Then Return
 
 
-        ' OldVal is read right after this clear, so RollBack restores empty text, not the cell's
-        ' stored value.
+        ' RollBack restores the cell's stored value.
         Me.Combo.Text = String.Empty
         Dim OldBounds As Rectangle = Bounds
 
-        OldVal = Combo.Text
+        OldVal = mBase.GetText(GetColumnValueAtRow(Source, Rownum))
 
         If CellIsVisible Then
             Combo.Bounds = Bounds
@@ -140,16 +139,17 @@ Public Class DataGridComboBoxColumn
     End Function 'GetMinimumHeight
 
     Protected Overloads Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
-        Dim PrefHeight As Integer = 0
+        Dim PrefHeight As Integer = -1
         Dim lineNum As Integer = 0
         Dim szData As String = mBase.GetText(Value)
 
-        While PrefHeight <> -1
-            PrefHeight = szData.IndexOf("r\n", PrefHeight + 1)
+        Do
+            PrefHeight = szData.IndexOf(ControlChars.CrLf, PrefHeight + 1)
 
             lineNum += 1
 
-        End While
+        Loop While PrefHeight <> -1
+        Return (lineNum * Me.FontHeight) + yMargin
     End Function 'GetPreferredHeight
 
 

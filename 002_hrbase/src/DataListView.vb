@@ -4,7 +4,7 @@ Public Class DataListView
     Inherits System.Windows.Forms.ListView
 
     Public Event Validating(ByVal row As DataRow, ByRef haserror As Boolean)
-    Public Event BeforeSave(ByVal blnCancel As Boolean)
+    Public Event BeforeSave(ByRef blnCancel As Boolean)
     Public Event BeforeEdit(ByVal fldp As FldProp)
     Public Event AfterSave(ByVal fldp As FldProp, ByVal currVal As Object)
     Dim CurrRow As Integer
@@ -190,7 +190,7 @@ Public Class DataListView
 
     ''' <summary>
     ''' Because of On Error Resume Next, a failing step does not stop the later ones, so the editor
-    ''' is still hidden after an error.
+    ''' is still hidden after an error; only a value the field does not take keeps it open.
     ''' </summary>
     Private Function SaveText() As Boolean
         On Error Resume Next
@@ -218,6 +218,9 @@ Public Class DataListView
                     Else
                         .Items.Item(CurrRow).SubItems.Item(1).Text = mEditCtrl.Text
                         mCurrDataRow(Fld.FldName) = mEditCtrl.Text
+                        ' Text the column does not take is not saved: the list shows the stored
+                        ' value again and the text stays in the editor to be corrected.
+                        If Err.Number <> 0 Then Call DataBind(CurrRow) : Exit Function
                         mEditCtrl.Text = ""
                     End If
 

@@ -123,9 +123,9 @@ Public Class InsertProcedure
             Statement = Statement & Temp2
             Statement = Statement & ")"
             Statement = Statement & vbCrLf
-            ' The new row is read back through @@IDENTITY, which assumes the table has a column
-            ' named ID holding the identity value.
-            Statement = Statement & "SELECT ID," & vbCrLf & Temp1 & " FROM " & Bracket(tbl.Name) & " WHERE " & "ID=@@IDENTITY"
+            ' The new row is read back through @@IDENTITY by its identity column; a table without
+            ' one has nothing to read back.
+            If IDColName <> vbNullString Then Statement = Statement & "SELECT " & IDColName & "," & vbCrLf & Temp1 & " FROM " & Bracket(tbl.Name) & " WHERE " & IDColName & "=@@IDENTITY"
             Return Statement
         End Get
     End Property
@@ -185,12 +185,12 @@ Public Class UpdateProcedure
                             CheckStatement = IIf(CheckStatement = "", "IF ", CheckStatement & " or ") & "@" & .Name & " Is Null"
                         End If
 
-                        If Not (.Identity) Then
+                        If Not (.Identity Or .InPrimaryKey) Then
                             If Temp1 <> vbNullString Then Temp1 &= "," & vbCrLf
                             Temp1 = Temp1 & vbTab & "[" & .Name & "] = @" & .Name
                         Else
-                            ' The row is matched on identity columns only, not on the primary key,
-                            ' and all other columns go into SET.
+                            ' The row is matched on its identity and primary key columns, and all
+                            ' other columns go into SET.
                             If Temp2 <> vbNullString Then Temp2 &= " AND" & vbCrLf
                             Temp2 = Temp2 & vbTab & "[" & .Name & "] = @" & .Name
                         End If

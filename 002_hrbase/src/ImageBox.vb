@@ -218,9 +218,9 @@ Public Class ImageBox
         If tb.Rows.Count > 0 AndAlso Not tb.Rows(0)(mFieldName).Equals(DBNull.Value) Then
             data = CType(tb.Rows(0)(mFieldName), Byte())
             memory = New IO.MemoryStream(data)
+            ' The stream stays open: the image reads from it for as long as it lives.
             Me.Picture1.Image = Image.FromStream(memory)
             AdjustPictureSize()
-            memory.Close()
             Return True
         Else
             ' With no stored data, the result still reports an image that was opened but not
@@ -235,7 +235,7 @@ Public Class ImageBox
         Try
             memory = New IO.MemoryStream()
             Me.Picture1.Image.Save(memory, Me.Picture1.Image.RawFormat)
-            Dim data As Byte() = memory.GetBuffer()
+            Dim data As Byte() = memory.ToArray()
             Dim size As Object = data.Length
 
             ' MaxImageSize is compared in bytes and shown in KB, divided by 1024.
@@ -376,7 +376,9 @@ Public Class ImageBox
             frmPop.StartPosition = FormStartPosition.Manual
             SetpnlPopLocation(DisplayPicture)
             If mShowModelForm Then
-                ' ShowDialog blocks until the pop-up is closed.
+                ' ShowDialog blocks until the pop-up is closed. The layout step left it visible,
+                ' and a visible form cannot be shown as a dialog.
+                frmPop.Visible = False
                 frmPop.ShowDialog(Me.FindForm)
             Else
                 frmPop.Visible = True

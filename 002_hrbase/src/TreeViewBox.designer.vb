@@ -7,6 +7,10 @@ Partial Class TreeViewBox
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
+        End If
+        ' The popup and the borderless form that shows it are not in the control's own tree.
+        If disposing AndAlso frmPop IsNot Nothing Then
+            If TypeOf frmPop.Parent Is Form Then frmPop.Parent.Dispose()
             frmPop.Dispose()
         End If
         MyBase.Dispose(disposing)

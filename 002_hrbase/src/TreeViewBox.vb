@@ -121,7 +121,7 @@ Public Class TreeViewBox
             mSizeable = value
             ' Setting this property is what creates the popup, once. Until then frmPop is Nothing,
             ' and the button, typing and HideTreeview do nothing.
-            If Not Sizeable AndAlso frmPop Is Nothing Then
+            If frmPop Is Nothing Then
                 frmPop = New Panel
                 With frmPop
                     .BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
@@ -477,7 +477,7 @@ Public Class TreeViewBox
             If p(i).Checked Then
                 ret = ret & ";" & GetDispInTextBox(CType(p(i), myTreeNode).Value)
             End If
-            If p(i).Nodes.Count > 0 AndAlso CType(p(i).FirstNode, myTreeNode).Value = -1 Then
+            If p(i).Nodes.Count > 0 AndAlso CType(p(i).FirstNode, myTreeNode).Value <> -1 Then
                 ret = ret & GetCheckedNodeList(p(i).Nodes)
             End If
         Next
@@ -570,6 +570,7 @@ Public Class TreeViewBox
     Protected Overrides Sub OnValidated(ByVal e As System.EventArgs)
         ' Text that GetText turns into "" stores DBNull as the Value.
         If mBase.GetText(Me.Text) = "" Then Me.Value = System.DBNull.Value   '當text為空白，該面板所代表欄位的值等於db null
+        MyBase.OnValidated(e)
     End Sub
     Public Function FindNodeByText(ByVal s As String, ByVal pnode As myTreeNode) As Object
         Dim n As myTreeNode
@@ -619,7 +620,7 @@ Public Class TreeViewBox
             End If
             If tv.SelectedNode.Nodes.Count > 0 Then
                 e.Handled = True
-                If Not frmPop.Visible Then PopRefer(True)
+                If frmPop IsNot Nothing AndAlso Not frmPop.Visible Then PopRefer(True)
             End If
         End If
 

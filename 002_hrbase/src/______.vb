@@ -17,6 +17,8 @@ Module 生成测试数据
             Dim rows() As DataRow = GetCodeItemDataRows(cid)
             '总的项目数
             cnt = rows.Length
+            ' A class without code items has nothing to pick.
+            If cnt = 0 Then Exit Sub
             '获取目标表的id
             Dim dst As DataTable = GetDataset(String.Format(_idlistsql, fld, tbl), CommandType.Text).Tables(0)
             Dim rndvalid As Integer
@@ -69,8 +71,8 @@ Module 生成测试数据
             For Each dr In dst.Rows
                 '生成两个随机字母
 
-                v = Chr(CInt(Int((25 * Rnd()) + 1)) + 65)
-                v &= Chr(CInt(Int((25 * Rnd()) + 1)) + 65)
+                v = Chr(CInt(Int(26 * Rnd())) + 65)
+                v &= Chr(CInt(Int(26 * Rnd())) + 65)
                 ExecuteNonQuery(String.Format("update {0} set {1}='{2}' where id=" + dr("id").ToString(), tbl, fld, v), CommandType.Text)
             Next
         ElseIf t = EditType.IntegerTextBox OrElse t = EditType.NumericTextBox Then

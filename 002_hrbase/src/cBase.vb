@@ -113,7 +113,7 @@ Public Class cBase
 
     ''' <summary>
     ''' The username is compared with lower(name), so it must be passed in lowercase to match. An
-    ''' empty connstring is replaced only after the members lookup below.
+    ''' empty connstring is replaced by the program's own before the members lookup below.
     ''' </summary>
     Public Shared Sub FillDataSetCache(ByVal connstring As String, ByVal username As String)
         Dim da As SqlDataAdapter
@@ -123,7 +123,7 @@ Public Class cBase
         Dim viewlist As String
         Dim departlist As String
 
-
+        If connstring = "" Then connstring = hr_base.ConnectionString
         menulist = hr_base.GetText(SqlHelper.ExecuteScalar(connstring, CommandType.Text, "select warrant from members where lower(name)=@name", New SqlParameter("@name", If(username, ""))))
         ' An empty warrant is treated as "no such user".
         If menulist = "" Then
@@ -151,7 +151,6 @@ Public Class cBase
         strSQL = New Collection
         '填充集合
         'set collection
-        If connstring = "" Then connstring = hr_base.ConnectionString
         cnn = New SqlConnection(connstring)
         If dsCache IsNot Nothing Then dsCache.Clear() : dsCache = Nothing
         dsCache = New DataSet

@@ -97,9 +97,9 @@ Public Class DataGridMemoBoxColumn
 
     ' Prepares the cell for editing a value.
     Protected Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' Only the column's own ReadOnly stops editing here; returning before InEdit is set means
-        ' Commit later leaves the row unchanged.
-        If Me.ReadOnly Then
+        ' The column's own ReadOnly or the grid's stops editing here; returning before InEdit is
+        ' set means Commit later leaves the row unchanged.
+        If Me.ReadOnly OrElse [ReadOnly] Then
             Return
         End If
 
@@ -109,7 +109,8 @@ Public Class DataGridMemoBoxColumn
         ' Bounds is a structure passed ByVal, so this copy keeps the full cell rectangle after
         ' Bounds.Height is reduced; it is used for placement when hidden and for the repaint.
         Dim Bnd As Rectangle = Bounds
-        OldVal = MemoBox.Text
+        ' The cell's own value, which a failed commit puts back.
+        OldVal = GetText(GetColumnValueAtRow(Source, Rownum))
 
         If CellIsVisible Then
             ' Place the ComboBox in the area specified 
@@ -190,12 +191,13 @@ Public Class DataGridMemoBoxColumn
     ' Returns the minimum height required for the specified value.
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Int32  '
         Dim nCount As Integer = 0
-        Dim nPos As Integer = 0
+        Dim nPos As Integer = -1
         Dim s As String = GetText(Value)
-        While nPos <> -1
-            nPos = s.IndexOf("r\n", nPos + 1)
+        Do
+            nPos = s.IndexOf(ControlChars.CrLf, nPos + 1)
             nCount = nCount + 1
-        End While
+        Loop While nPos <> -1
+        Return (nCount * Me.FontHeight) + yMargin
     End Function
 
     ' Returns the preferred size of the cell.
@@ -480,12 +482,13 @@ Public Class DataGridImageBoxColumn
     ' Returns the minimum height required for the specified value.
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Int32  '
         Dim nCount As Integer = 0
-        Dim nPos As Integer = 0
+        Dim nPos As Integer = -1
         Dim s As String = GetText(Value)
-        While nPos <> -1
-            nPos = s.IndexOf("r\n", nPos + 1)
+        Do
+            nPos = s.IndexOf(ControlChars.CrLf, nPos + 1)
             nCount = nCount + 1
-        End While
+        Loop While nPos <> -1
+        Return (nCount * Me.FontHeight) + yMargin
     End Function
 
     ' Returns the preferred size of the cell.
@@ -717,16 +720,15 @@ Public Class DataGridDateTimePickerColumn
 
     ' Prepares the cell for editing a value.
     Protected Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        If Me.ReadOnly Then
+        If Me.ReadOnly OrElse [ReadOnly] Then
             Return
         End If
 
         ' Start editing the value.
 
         Dim Bnd As Rectangle = Bounds
-        ' Captures the picker text left from the previous edit, before this row's value is loaded
-        ' below.
-        OldVal = DtPicker.Text
+        ' The cell's own value, which a failed commit puts back.
+        OldVal = GetText(GetColumnValueAtRow(Source, Rownum))
 
         If CellIsVisible Then
             ' Place the ComboBox in the area specified 
@@ -778,12 +780,13 @@ Public Class DataGridDateTimePickerColumn
     ' Returns the minimum height required for the specified value.
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Int32  '
         Dim nCount As Integer = 0
-        Dim nPos As Integer = 0
+        Dim nPos As Integer = -1
         Dim s As String = GetText(Value)
-        While nPos <> -1
-            nPos = s.IndexOf("r\n", nPos + 1)
+        Do
+            nPos = s.IndexOf(ControlChars.CrLf, nPos + 1)
             nCount = nCount + 1
-        End While
+        Loop While nPos <> -1
+        Return (nCount * Me.FontHeight) + yMargin
     End Function
 
     ' Returns the preferred size of the cell.

@@ -193,6 +193,8 @@ Public Class dbTreeView
             ' Nothing is ignored, so the old source stays bound. Any other value must be a
             ' DataView or the cast throws.
             If Value Is Nothing Then Exit Property
+            ' The manager of an earlier view no longer moves this tree.
+            If cm IsNot Nothing Then RemoveHandler cm.PositionChanged, AddressOf cm_PositionChanged
             mParentView = CType(Value, DataView)
             cm = CType(BindingContext(mParentView), CurrencyManager)
             If FillNow Then     '在设置数据源时，就输出到控件上。

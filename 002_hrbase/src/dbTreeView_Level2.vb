@@ -85,8 +85,8 @@ Public Class dbTreeView_Level2
         ' grandchildren.
         If Level <> 1 Then
             'append child 
-            For k = 0 To Nodes.Count - 1
-                id = CType(Me.Nodes(k), myTreeNode).Value
+            For k = 0 To parentnode.Count - 1
+                id = CType(parentnode(k), myTreeNode).Value
                 drowfromall = GetDataTable().Select("pid=" & id)
                 For Each drow In drowfromall
                     drnode = New myTreeNode(GetDisplay(drow), GetValue(drow), id, False, -1)
@@ -185,8 +185,8 @@ Public Class dbTreeView_Level2
         If Level <> 1 Then
             'append child 
 
-            For k = 0 To Nodes.Count - 1
-                id = CType(Me.Nodes(k), myTreeNode).Value
+            For k = 0 To parentnode.Count - 1
+                id = CType(parentnode(k), myTreeNode).Value
                 drowfromall = GetDataTable().Select("pid=" & id.ToString)
                 For Each drow In drowfromall
                     If mBase.GetInt(drow("type")) < 11 Then

@@ -8,8 +8,8 @@ Public Class frmCalculation
 
     Private StoredCalcuTemplateName As String
     ''' <summary>
-    ''' One instance serves open, save and save-as, so its strXml and CalcuTemplateName carry over
-    ''' between calls.
+    ''' One instance serves open, save and save-as, so its strXml carries over between calls; its
+    ''' CalcuTemplateName names only what the last showing opened or saved.
     ''' </summary>
     Private frmCM As New frmCalculationM(1) '用于保存和打开统计设置
 
@@ -156,7 +156,7 @@ Public Class frmCalculation
                         StoredCalcuTemplateName = frmCM.CalcuTemplateName
 
                     End If
-                    Me.Text = "简单统计 - " & frmCM.CalcuTemplateName
+                    If StoredCalcuTemplateName <> "" Then Me.Text = "简单统计 - " & StoredCalcuTemplateName
                 End If
 
             Case 22  '.Text = "另存"
@@ -167,8 +167,8 @@ Public Class frmCalculation
 
                     frmCM.ShowDialog(Me)
 
-                    StoredCalcuTemplateName = frmCM.CalcuTemplateName
-                    Me.Text = "简单统计 - " & frmCM.CalcuTemplateName
+                    ' A cancelled dialog keeps the template and title the form had.
+                    If frmCM.CalcuTemplateName <> "" Then StoredCalcuTemplateName = frmCM.CalcuTemplateName : Me.Text = "简单统计 - " & frmCM.CalcuTemplateName
                 End If
 
 

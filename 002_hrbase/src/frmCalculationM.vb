@@ -116,9 +116,8 @@ Public Class frmCalculationM
         Dim item As String
         Dim pos As Integer
 
-        ' Deletion acts on the name in txtName, which AfterSelect fills from the selected template
-        ' node.
-        item = txtName.Text
+        ' Deletion acts on the template node under the right click, which the menu is shown for.
+        item = tv.SelectedNode.Text
         If item = "" Then Exit Sub
         If MsgBox("你确定删除统计模板" & item & "吗？", MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then
             Exit Sub
@@ -194,6 +193,8 @@ Public Class frmCalculationM
 #End Region
 
     Private Sub frmCalculationM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+        ' Every showing starts without a name, so a dialog closed without opening or saving gives
+        ' none, not the one an earlier showing gave.
+        mCalcuTemplateName = ""
     End Sub
 End Class

@@ -312,9 +312,9 @@ Public Class frmCodeCollect
         drc.Item("id") = xCollect.GetMaxID
         drc.Item("istree") = False
         drc.Item("nullable") = True
-        ' The new field is ordered after its siblings. With three fields it gets 3; in an empty
-        ' class it gets 0, which the label says means not displayed.
-        drc.Item("colorder") = mc.Nodes.Count
+        ' The new field is ordered after its siblings, numbered from 1: with three fields it gets
+        ' 4, in an empty class 1 (0 means not displayed).
+        drc.Item("colorder") = mc.Nodes.Count + 1
 
         cIsTree.Checked = False
         tv.AddNode(tv.SelectedNode, True)

@@ -184,12 +184,13 @@ Partial Public Class frmCodeManager
             If DestinationNode Is Nothing Then Exit Sub
 
             ' A drop is accepted only inside the dragged node's own group: the target shares its
-            ' Tag, or is the root whose Value equals that Tag. Dropping onto itself or onto its
-            ' current parent does nothing.
+            ' Tag, or is the root whose Value equals that Tag. Dropping onto itself, onto its
+            ' current parent or onto a node under it does nothing.
             If (DraggedNode.Tag = DestinationNode.Tag Or _
                       (DestinationNode.Parent Is Nothing _
                        And DestinationNode.Value = DraggedNode.Tag)) _
                   And Not DraggedNode Is DestinationNode _
+                  And Not DestinationNode.FullPath.StartsWith(DraggedNode.FullPath & tv.PathSeparator) _
                   And Not DraggedNode.Parent Is DestinationNode Then
 
                 If Not DestinationNode.IsExpanded Then
@@ -207,7 +208,9 @@ Partial Public Class frmCodeManager
     End Sub
 
     Private Sub tv_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tv.DragEnter
-        ' Only nodes that have a parent can be dragged onto the tree; dragging a root is refused.
+        ' Only nodes that have a parent can be dragged onto the tree; dragging a root, or anything
+        ' that is not a node, is refused.
+        If Not e.Data.GetDataPresent("hr_base.myTreeNode", True) Then e.Effect = DragDropEffects.None : Exit Sub
         Dim tmpNode As myTreeNode = _
         CType(CType(e.Data.GetData("hr_base.myTreeNode"), myTreeNode).Parent, myTreeNode)
         If Not tmpNode Is Nothing Then

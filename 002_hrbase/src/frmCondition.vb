@@ -270,6 +270,8 @@ err_:
         Dim myTnode As myTreeNode
         Dim intPID As Integer
         SaveChangesToXml()  '自动保存条件
+        ' Another field starts a new condition; the grid's click picks its row after this.
+        currPosition = -1
         If Not tvStructItem.SelectedNode Is Nothing Then
 
             myTnode = CType(tvStructItem.SelectedNode, myTreeNode)
@@ -303,6 +305,8 @@ err_:
 
         '根据运算符和pnlField.tag值确定控件和具体内容
         Dim strName As String = cbOperand.SelectedValue.ToString.Trim
+        ' Only BETWEEN takes a second value; another operator keeps none from before.
+        Ctrl_ = Nothing
         Select Case strName
             Case "="
                 '先判断值的类型，文本还是选择值
@@ -418,11 +422,14 @@ err_:
                 Else
                     drv = dvCondition.AddNew
                 End If
-                drv.Item("lbracket") = ""
-                drv.Item("rbracket") = ""
+                ' A condition picked in the grid keeps its brackets and its AND or OR.
+                If drv.IsNew Then
+                    drv.Item("lbracket") = ""
+                    drv.Item("rbracket") = ""
+                    drv.Item("combine") = "AND"
+                End If
                 drv.Item("fname") = txtField.Tag
                 drv.Item("operand") = cbOperand.SelectedValue
-                drv.Item("combine") = "AND"
                 drv.Item("joinfield") = JoinField_ToCodeItem    '关联到代码字段
                 drv.Item("depict") = txtField.Text & AddSpace(cbOperand.Text) & Ctrl.Text
                 If Not (Ctrl_ Is Nothing) Then drv.Item("depict") += "," & Ctrl_.Text & "之间"

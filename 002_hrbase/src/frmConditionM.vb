@@ -101,7 +101,8 @@ Partial Public Class frmConditionM
     End Sub
 
     Private Sub mnuDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDelete.Click
-        Dim s As String = Me.txtName.Text
+        ' The condition under the right click, which the menu is shown for.
+        Dim s As String = Me.tv.SelectedNode.Text
         If s <> "" Then
             If MsgBox("你确定删除条件" & s & "吗？", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 Dim i As Integer = Me.dv.Find(s)

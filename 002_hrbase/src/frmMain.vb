@@ -143,10 +143,9 @@ Focus:          '设置焦点
 
     '----------------------------------------------------------------------------------------------
     Private Sub mnuHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
-        ' The relative path is resolved against the current working directory, not the program
-        ' folder.
+        ' The help file lies in the program folder, wherever the program was started from.
         Try
-            Shell("hh.exe .\hlp.chm", AppWinStyle.NormalFocus)
+            Shell("hh.exe """ & IO.Path.Combine(Application.StartupPath, "hlp.chm") & """", AppWinStyle.NormalFocus)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try

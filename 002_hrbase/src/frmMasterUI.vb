@@ -265,7 +265,7 @@ Public Class frmMasterUI
                 SFD.ShowDialog()
                 If SFD.FileName <> "" Then
                     Dim ce As New clsExcel(dsData, dgMasterData, SFD.FileName)
-                    ' The export runs on its own thread and reads dsData and the grid directly.
+                    ' clsExcel copies the grid's rows and captions here; its own thread reads only that copy.
                     Dim ExcelThread As New System.Threading.Thread(AddressOf ce.Export2Excel)
                     ExcelThread.Start()
                     ce = Nothing

@@ -55,6 +55,7 @@ Public Class frmMember
         Next
 
         ' The warrant dialog is rebuilt on every refresh so its group list matches the tree.
+        If fw IsNot Nothing Then fw.Dispose()
         fw = Nothing
         fw = New frmWarrant(dt)
 

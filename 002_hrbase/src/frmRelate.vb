@@ -112,10 +112,12 @@ Public Class frmRelate
             frm.Statement = "inserted." & strRelativeFld
             frm.ShowDialog(Me)
             If Not frm.IsFinish Then
+                frm.Dispose()
                 Exit Sub
             End If
             If frm.ReturnType <> GetStructItemSmallType(strLocalFld) Then
                 MsgBox("公式定义返回的类型与要关联的字段类型不一致，请重新选择。")
+                frm.Dispose()
                 Exit Sub
             End If
             formulastr = frm.Statement
@@ -196,6 +198,8 @@ Public Class frmRelate
         '显示已关联的字段于两棵树中
         Dim tmpstr() As String
         tmpstr = Split(Me.lbRelateFlds.Text, RelateCaret)
+        ' An emptied list raises this with no relation selected.
+        If tmpstr.Length < 2 Then Exit Sub
         '如果所选的两个字段的pid相同，说明为单集关联，反之则为主子集关联
         Dim structpid As Object
         structpid = GetStructItemData(Split(tmpstr(0), " ")(0), "pid")

@@ -158,6 +158,7 @@ Public Class frmStatistic
 				Dim frmS As New frmCondition(GetText(drParam("where")), CInt(cbUnitType.SelectedValue), _
 				GetMasterCollID(CInt(cbUnitType.SelectedValue)), True)
 				spConds.Text = "统计范围:" + frmS.GetDepict
+				frmS.Dispose()
 				frmS = Nothing
 				Exit Sub
 			Case 2
@@ -207,6 +208,7 @@ Public Class frmStatistic
 				frmS.ShowDialog(Me)
 				drParam("where") = frmS.GetConditionXml
 				spConds.Text = "统计范围:" + frmS.GetDepict
+				frmS.Dispose()
 				frmS = Nothing
 			Case 35 '关闭
 				Me.Close()

@@ -79,8 +79,8 @@ Public Class frmTest
     Private Sub cbUnitType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbUnitType.SelectedIndexChanged
         tvStructItem.PIDValue = cbUnitType.SelectedValue
         tvStructItem.UpdateTreeView()
-        ' Nodes(0) needs the refreshed tree to have at least one node.
-        tvStructItem.SelectedNode = tvStructItem.Nodes(0)
+        ' A unit type without structure items gives an empty tree, with nothing to select.
+        If tvStructItem.Nodes.Count > 0 Then tvStructItem.SelectedNode = tvStructItem.Nodes(0)
     End Sub
 
     Private Sub btnRandom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRandom.Click

@@ -73,7 +73,11 @@ TryAgain:
                 chkLeftJoin.Checked = dsXml.Tables("param").Rows(0)("leftjoin")
                 dvFields = dsXml.Tables("fields").DefaultView
                 ' The XML holds text; the list's values are integers, and Mono matches them exactly.
+                ' The view's own unit type is no change by the user: its handler would clear the
+                ' view just read.
+                RemoveHandler cbUnitType.SelectedIndexChanged, AddressOf cbUnitType_SelectedIndexChanged
                 cbUnitType.SelectedValue = CInt(dsXml.Tables("param").Rows(0)("unittype"))
+                AddHandler cbUnitType.SelectedIndexChanged, AddressOf cbUnitType_SelectedIndexChanged
                 tvStructItem.PIDValue = cbUnitType.SelectedValue
                 ' Set after dvFields is assigned, because the IsSingleView setter refills the
                 ' field list from dvFields.
@@ -225,10 +229,10 @@ ErrHandler:
         If mIsSingleView = False Then Return
         With tvStructItem
             If .SelectedNode IsNot Nothing Then
-                ' Only leaf nodes are fields. The item is the first word of the parent's text, a
-                ' dot, then the leaf text: parent "T01 Set" with leaf "F1 Name" gives "T01.F1
-                ' Name".
-                If .SelectedNode.GetNodeCount(False) = 0 Then
+                ' Only leaf nodes under a set are fields (a set without fields is a leaf too). The
+                ' item is the first word of the parent's text, a dot, then the leaf text: parent
+                ' "T01 Set" with leaf "F1 Name" gives "T01.F1 Name".
+                If .SelectedNode.GetNodeCount(False) = 0 AndAlso .SelectedNode.Parent IsNot Nothing Then
                     Dim sName As String = Split(.SelectedNode.Parent.Text, " ")(0) + "." + .SelectedNode.Text
                     If FindStringWithCaret(lbShowFields, sName) = False Then
                         lbShowFields.Items.Add(sName)
@@ -913,9 +917,9 @@ ErrHandler:
                 If fieldtype = EditType.TreeViewBox OrElse fieldtype = EditType.myComboBox Then '交验是主表多一个字段Or类型
                     If IsSingleView OrElse (Not IsSingleView AndAlso Strings.Right(tblname, 2) = "01") Then '主表
                         lbFilterFields.Items.Add(fieldname)
-                        ' FilterFieldsList starts with a comma (",F1,F2"), so even its first entry
-                        ' is found at index 1. That is why the test is > 0 rather than > -1.
-                        lbFilterFields.SetItemChecked(lbFilterFields.Items.Count - 1, IIf(FilterFieldsList.IndexOf(field) > 0, True, False))
+                        ' FilterFieldsList starts with a comma (",F1,F2"); a field is found as a
+                        ' whole entry between commas, so F1 is not taken for F10.
+                        lbFilterFields.SetItemChecked(lbFilterFields.Items.Count - 1, IIf((FilterFieldsList & ",").IndexOf("," & field & ",") > -1, True, False))
                     End If
                 End If
             End If
@@ -1075,8 +1079,8 @@ TryAgain:
 
     Private Sub cbUnitType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbUnitType.SelectedIndexChanged
         ' Can run before dvFields is assigned, since the constructor binds the data source. Saved
-        ' fields are discarded only when some exist.
-        If dvFields IsNot Nothing AndAlso dvFields.Count > 0 Then
+        ' fields are discarded only when some exist, in any set: in multi mode the view shows one set.
+        If dvFields IsNot Nothing AndAlso dvFields.Table.Rows.Count > 0 Then
             ClearDsXml()
         End If
         tvStructItem.PIDValue = cbUnitType.SelectedValue

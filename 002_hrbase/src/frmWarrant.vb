@@ -143,7 +143,8 @@ Public Class frmWarrant
     Private Sub SetNodeChecked(ByVal list As String, ByVal nodes As TreeNodeCollection)
         Dim n As TreeNode
         For Each n In nodes
-            n.Checked = (list.IndexOf(n.Text + ";") > -1)
+            ' Matched as a whole item: "统计;" is not in "简单统计;".
+            n.Checked = ((";" + list).IndexOf(";" + n.Text + ";") > -1)
             If n.Nodes.Count > 0 Then
                 SetNodeChecked(list, n.Nodes)
             End If

@@ -234,8 +234,8 @@ Public Class frmStatCond
     Private Sub lbConds_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbConds.SelectedIndexChanged
         ' This keeps the button's Tag in step with the selected row, so the condition editor opens
         ' with that row's XML. Under Mono the list raises this while the constructor binds it,
-        ' before Load sets cm.
-        If cm Is Nothing Then Exit Sub
+        ' before Load sets cm, and once the last condition is deleted, with no row left.
+        If cm Is Nothing OrElse cm.Count = 0 Then Exit Sub
         Dim drv As DataRowView = CType(cm.Current, DataRowView)
         btnCondition.Tag = drv.Item("condxml")
     End Sub

@@ -114,6 +114,8 @@ Module mBase
         Dim dt As DataTable
         If MsgBox("你确定删除吗？在你做了保存操作后，将不能被恢复！", MsgBoxStyle.Information Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
             dt = CType(sender, DataTable)
+            ' An exception from RowDeleting is what keeps the row from being deleted.
+            Throw New DataException("删除已取消。")
         End If
     End Sub
 

@@ -18,7 +18,8 @@ Module mdlCondition
         Dim includehistory As Boolean = IIf(ds.Tables("param").Rows(0).Item("includehistory") = 1, True, False)
 
         Dim name As String = ""
-        Dim prefix As String = ""
+        ' Each joined code table gets its own alias: codeitem0, codeitem1, ...
+        Dim prefix As String = "codeitem"
         Dim join As String = ""
         Dim strcondition As String = ""
         Dim table01 As String, fromsql As String
@@ -31,10 +32,12 @@ Module mdlCondition
                 pname = Split(CType(dr.Item("joinfield"), String), ".")(0)
                 strcondition = strcondition & AddSpace(CType(dr.Item("lbracket") + name + dr.Item("operand") + dr.Item("val") + dr.Item("rbracket") + _
                 AddSpace(CType(dr.Item("combine"), String)), String))
-                join = join & " inner join codeitem " & table01 & " on " & dr.Item("joinfield") & "=" & name
+                ' The code field holds the code item's id.
+                join = join & " inner join codeitem " & table01 & " on " & dr.Item("joinfield") & "=" & table01 & ".id"
                 If (Not includehistory) And (Right(pname, 2) <> MasterColl_SUFFIX) Then
                     join = join & " and " & pname & ".status=1"
                 End If
+                i += 1
             Else
                 pname = Split(CType(dr.Item("fname"), String), ".")(0)
                 strcondition = strcondition + (AddSpace(CType(dr.Item("lbracket"), String)) + dr.Item("fname") + dr.Item("operand") + dr.Item("val"))
@@ -45,6 +48,7 @@ Module mdlCondition
             End If
 
         Next
+        fromsql = tblname & join
         Return (SQL_SPLITSTRING & FromString + fromsql + SQL_SPLITSTRING + WhereString + Left(CType(strcondition, String), Len(strcondition) - 4))
     End Function
 

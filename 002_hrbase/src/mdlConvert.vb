@@ -15,11 +15,15 @@ Module mdlConvert
     End Sub
 
     Public Sub DateToString(ByVal sender As Object, ByVal e As ConvertEventArgs)
-        e.Value = CType(e.Value, Date).ToShortDateString
+        If Not IsDBNull(e.Value) Then
+            e.Value = CType(e.Value, Date).ToShortDateString
+        End If
     End Sub
 
     Public Sub MoneyToString(ByVal sender As Object, ByVal e As ConvertEventArgs)
-        e.Value = CType(e.Value, Decimal).ToString("c")
+        If Not IsDBNull(e.Value) Then
+            e.Value = CType(e.Value, Decimal).ToString("c")
+        End If
     End Sub
 
     Public Sub Null2String(ByVal sender As Object, ByVal e As ConvertEventArgs)

@@ -23,7 +23,7 @@ Module mdlSqlDmo
     ''' </summary>
     Public Function GenerateProcedure(ByVal tblName As String) As Boolean
         Dim objGenerate As New GenerateScripts()
-        objGenerate.Execute(tblName)
+        GenerateProcedure = objGenerate.Execute(tblName)
 
         If tblName = "codeitem" Then
             SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.Text, "update pconfig set " & tblName & "structchanged=0")

@@ -117,6 +117,8 @@ Module mdlTreeView
                     Exit For
                 End If
             Next
+            ' A segment that no child matches leaves nothing selected.
+            If node IsNot Nothing AndAlso Not node.Text.StartsWith(paths(i)) Then node = Nothing : Exit For
         Next
         tv.SelectedNode = node
     End Sub

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports Microsoft.ApplicationBlocks.Data
 
 Public Class TestFormTests
     Private Function ProcText(ByVal name As String) As String
@@ -12,12 +13,18 @@ Public Class TestFormTests
         GenerateProcedure("calculations")
         Assert.Equal(before, ProcText("zg_calculations_insert"))
         Using boxes As New MessageBoxWatcher
-            GenerateProcedure("_all")
-            ' b_fieldtype has no identity column: its update procedure has an empty WHERE, which the server refuses
-            Assert.Equal(1, boxes.Texts.Count)
-            Assert.StartsWith("Failed", boxes.Texts(0))
+            Assert.True(GenerateProcedure("_all"))
+            Assert.Empty(boxes.Texts)
         End Using
         Assert.Equal(before, ProcText("zg_calculations_insert"))
+        ' b_fieldtype's key is no identity column: its update matches the key, its insert reads nothing back
+        Assert.DoesNotContain("@@IDENTITY", ProcText("zg_b_fieldtype_insert"))
+        Dim update = Sub(length As Integer) SqlHelper.ExecuteNonQuery(mBase.ConnectionString, CommandType.StoredProcedure, "zg_b_fieldtype_update",
+            New SqlParameter("@id", 1), New SqlParameter("@typecname", "单行文字"), New SqlParameter("@type", "varchar"),
+            New SqlParameter("@length", length), New SqlParameter("@decimal", 0), New SqlParameter("@smalltype", "字符"))
+        update(60)
+        Assert.Equal(1, CInt(Scalar("select count(*) from b_fieldtype where length=60 and id=1")))
+        update(50)
         ' a data table gets its procedures too
         Assert.Contains("@A0105" & vbTab & "numeric(18,2)", ProcText("zg_A01_insert"))
 
