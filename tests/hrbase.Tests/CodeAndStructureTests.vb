@@ -105,10 +105,27 @@ Public Class CodeAndStructureTests
             Assert.Equal(CInt(Scalar("select count(*) from codeitem where collectid=1155")), cBase.GetCodeItemDataRows(1155).Length)
             ' the items below a code, as 包含下级数据 reads them
             Assert.Equal(topId & "," & childId, mdlCodeItem.GetSubLevelIDList(topId))
+
+            ' a code dragged onto its own sub-code stays where it was, with it
+            frm.tv.ExpandAll()
+            Dim named = Function(name As String) Nodes(frm.tv.Nodes).First(Function(n) n.Text.EndsWith(" " & name))
+            Dim branch As TreeNode = named("Branch"), desk As TreeNode = named("Desk")
+            Dim p As Point = frm.tv.PointToScreen(desk.Bounds.Location + New Size(2, 2))
+            Invoke(frm, "tv_DragDrop", frm.tv, New DragEventArgs(New DataObject("hr_base.myTreeNode", branch), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move))
+            Assert.Same(branch, named("Branch"))
+            Assert.Same(branch, named("Desk").Parent)
+            ' a path to a code no longer there selects nothing
+            mdlTreeView.SelectNodeByFullpath(frm.tv, branch.FullPath & frm.tv.PathSeparator & "99 Gone", True)
+            Assert.Null(frm.tv.SelectedNode)
         Finally
             frm.Close()
         End Try
     End Sub
+
+    ''' <summary>The nodes of a tree at every level.</summary>
+    Private Shared Function Nodes(ByVal level As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return level.Cast(Of TreeNode).SelectMany(Function(n) New TreeNode() {n}.Concat(Nodes(n.Nodes)))
+    End Function
 
     <Fact>
     Public Sub StructureRowsAreSavedAndANewUnitTypeGetsItsFirstTable()

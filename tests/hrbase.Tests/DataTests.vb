@@ -220,6 +220,74 @@ Public Class DataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The data grid's own columns: a row is as high as its lines; a commit the row refuses puts the
+    ''' cell's own value back in the editor; a read-only grid edits nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub GridColumnsFitTheirLinesAndKeepTheCellsOwnValue()
+        LoginSa()
+        Dim memo As New DataGridMemoBoxColumn With {.MappingName = "memo"}
+        Dim day As New DataGridDateTimePickerColumn With {.MappingName = "day"}
+        Dim combo As New DataGridComboBoxColumn("first" & vbCrLf & "second") With {.MappingName = "combo"}
+        Dim body As New DataGridPopFormBoxColumn("hr_base.frmViewWizard") With {.MappingName = "body"}
+        Dim dt As New DataTable("t")
+        For Each c As String In New String() {"memo", "combo", "body", "img", "blob", "tree"}
+            dt.Columns.Add(c)
+        Next
+        dt.Columns.Add("day", GetType(Date))
+        dt.Rows.Add("first", "first", "first", Nothing, Nothing, Nothing, #1/2/2020#)
+        dt.Rows.Add("second", "second", "second", Nothing, Nothing, Nothing, #3/4/2021#)
+        Dim ts As New DataGridTableStyle With {.MappingName = "t"}
+        ts.GridColumnStyles.AddRange(New DataGridColumnStyle() {memo, combo, body, day, New DataGridImageBoxColumn("id", False) With {.MappingName = "img"},
+                                                                New DataGridBlobFileBoxColumn("id") With {.MappingName = "blob"}, New DataGridTreeViewBoxColumn With {.MappingName = "tree"}})
+        Dim grid As New DataGrid With {.Dock = DockStyle.Fill}
+        grid.TableStyles.Add(ts)
+        Dim form As New Form
+        form.Controls.Add(grid)
+        grid.DataSource = dt
+        form.Show()
+        Try
+            Using g As Graphics = grid.CreateGraphics()
+                For Each col As DataGridColumnStyle In ts.GridColumnStyles
+                    Dim one As Integer = CInt(Invoke(col, "GetPreferredHeight", g, ""))
+                    Dim three As Integer = CInt(Invoke(col, "GetPreferredHeight", g, "a" & vbCrLf & "b" & vbCrLf & "c"))
+                    ' a line's height, and the one-pixel margin once
+                    Assert.Equal(3 * (one - 1), three - 1)
+                Next
+            End Using
+            Dim cm As CurrencyManager = CType(grid.BindingContext(dt), CurrencyManager)
+            Dim edit = Sub(col As DataGridColumnStyle, row As Integer, [readOnly] As Boolean)
+                           col.GetType().GetMethod("Edit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing,
+                                                   New Type() {GetType(CurrencyManager), GetType(Integer), GetType(Rectangle), GetType(Boolean), GetType(String), GetType(Boolean)}, Nothing).
+                               Invoke(col, New Object() {cm, row, New Rectangle(0, 0, 100, 20), [readOnly], Nothing, True})
+                       End Sub
+            For Each pair As Tuple(Of DataGridColumnStyle, Object) In {Tuple.Create(CType(memo, DataGridColumnStyle), Field(memo, "MemoBox")), Tuple.Create(CType(day, DataGridColumnStyle), CObj(day.DtPicker)),
+                                                                        Tuple.Create(CType(combo, DataGridColumnStyle), Field(combo, "Combo")), Tuple.Create(CType(body, DataGridColumnStyle), Field(body, "PopFormBox"))}
+                Dim col As DataGridColumnStyle = pair.Item1
+                Dim editor As Object = pair.Item2
+                edit(col, 0, False)
+                Invoke(col, "Abort", 0)
+                edit(col, 1, False)
+                Dim loaded As String = editor.Text
+                editor.Text = If(col Is day, "2022-05-06", "typed")
+                dt.Columns(col.MappingName).ReadOnly = True
+                Assert.False(CBool(Invoke(col, "Commit", cm, 1)))
+                Assert.Equal(loaded, editor.Text)
+                Invoke(col, "Abort", 1)
+                dt.Columns(col.MappingName).ReadOnly = False
+                ' the grid read-only: nothing is written
+                Dim before As Object = dt.Rows(1)(col.MappingName)
+                edit(col, 1, True)
+                editor.Text = If(col Is day, "2022-05-06", "typed")
+                Invoke(col, "Commit", cm, 1)
+                Assert.Equal(before, dt.Rows(1)(col.MappingName))
+            Next
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PictureIsStoredAndReadBack()
         LoginSa()

@@ -127,6 +127,49 @@ Public Class StatisticsTests
         Assert.Equal("", open.strXml)
     End Sub
 
+    <Fact>
+    Public Sub ATemplateDialogClosedWithoutOpeningOrSavingChangesNothing()
+        LoginSa()
+        Dim f As New frmCalculation
+        f.Show()
+        Try
+            Dim setUp = Sub()
+                            f.tvStructItem.SelectedNode = FindNode(f.tvStructItem.Nodes, "A0104")
+                            f.cbKeepTreeLevel.SelectedIndex = f.cbKeepTreeLevel.Items.Count - 1
+                            NodeByText(f.tvGroupbyItem.Nodes, "人事部").Checked = True
+                        End Sub
+            Dim closeBox = [On](Of frmCalculationM)(Sub(d) d.Close())
+            setUp()
+            ' 另存 under a name titles the form with it
+            Dialogs(Sub() Press(f, f.ToolBar1, 22), [On](Of frmCalculationM)(Sub(d)
+                                                                                d.tv.SelectedNode = d.tv.Nodes(0)
+                                                                                d.txtName.Text = "kept"
+                                                                                Invoke(d, "bSave_Click", Nothing, EventArgs.Empty)
+                                                                                d.Close()
+                                                                            End Sub))
+            Assert.Equal("简单统计 - kept", f.Text)
+            Dim body As String = CStr(Scalar("select body from calculations where name=@p0", "kept"))
+
+            ' 打开 closed by its close box reloads nothing over a change
+            f.chkincludesub.Checked = True
+            Dialogs(Sub() Press(f, f.ToolBar1, 1), closeBox)
+            Assert.True(f.chkincludesub.Checked)
+
+            ' after 新建, 另存 and 保存 closed without saving leave the form without a template, so the
+            ' next 保存 asks for a name again and "kept" stays as it was
+            Press(f, f.ToolBar1, 39)
+            setUp()
+            Dialogs(Sub() Press(f, f.ToolBar1, 22), closeBox)
+            Assert.Equal("简单统计", f.Text)
+            Dialogs(Sub() Press(f, f.ToolBar1, 2), closeBox)
+            Assert.Equal("简单统计", f.Text)
+            Dialogs(Sub() Press(f, f.ToolBar1, 2), closeBox)
+            Assert.Equal(body, CStr(Scalar("select body from calculations where name=@p0", "kept")))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>Shows the dialog, picks the template and presses the button while it is shown.</summary>
     Private Shared Sub WhileShown(ByVal dlg As frmCalculationM, ByVal button As String)
         Dialogs(Sub() dlg.ShowDialog(), [On](Of frmCalculationM)(Sub(d)

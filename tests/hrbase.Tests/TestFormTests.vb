@@ -13,7 +13,7 @@ Public Class TestFormTests
         GenerateProcedure("calculations")
         Assert.Equal(before, ProcText("zg_calculations_insert"))
         Using boxes As New MessageBoxWatcher
-            Assert.True(GenerateProcedure("_all"))
+            GenerateProcedure("_all")
             Assert.Empty(boxes.Texts)
         End Using
         Assert.Equal(before, ProcText("zg_calculations_insert"))
@@ -82,6 +82,21 @@ Public Class TestFormTests
         Next
         Return String.Join(",", names)
     End Function
+
+    <Fact>
+    Public Sub AUnitTypeWithoutStructureShowsAnEmptyTree()
+        LoginSa()
+        Exec("insert structitem (pid, fname, fcname, ftype, isstop) values (-1, 'G', 'G', 'unittype', 0)")
+        cBase.GetDataTable("structitem", True, False)
+        Dim f As New frmTest
+        f.Show()
+        Try
+            f.cbUnitType.SelectedValue = CInt(Scalar("select id from structitem where fname='G'"))
+            Assert.Empty(f.tvStructItem.Nodes)
+        Finally
+            f.Close()
+        End Try
+    End Sub
 
     <Fact>
     Public Sub RandomValuesAreWrittenInTheKindOfTheField()

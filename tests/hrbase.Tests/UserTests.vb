@@ -47,6 +47,12 @@ Public Class UserTests
         Dim warrant As String = CStr(Scalar("select warrant from members where name=@p0 and pid='-1'", "Clerks"))
         Assert.Contains("<menulist>代码管理;</menulist>", warrant)
         Assert.Contains("<viewlist>" & Scalar("select id from views where name=@p0", "uview").ToString & ";</viewlist>", warrant)
+        ' reopened, a menu is ticked by its whole caption: 统计 is not in 简单统计
+        Dim reopened As frmWarrant = Rights()
+        reopened.InitGroup("Stats", "<member><warrant><menulist>简单统计;</menulist><viewlist /><departlist /></warrant></member>")
+        Dim stat As TreeNode = reopened.tvMenus.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "统计")
+        Assert.False(stat.Checked)
+        Assert.True(stat.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "简单统计").Checked)
 
         ' 新建用户 with a SQL login, in the group
         Dim fw As frmWarrant = Rights()

@@ -168,4 +168,64 @@ Public Class ViewTests
             opt.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AViewOfAnotherUnitTypeReopensAsSavedAndLeavesWithIt()
+        LoginSa()
+        ' unit type F: sets F01 and F02 with a field each, F03 without fields
+        Exec("insert structitem (pid, fname, fcname, ftype, isstop) values (-1, 'F', 'F', 'unittype', 0)")
+        Dim unit As Integer = CInt(Scalar("select id from structitem where fname='F'"))
+        For Each s As String In New String() {"F01", "F02", "F03"}
+            Exec("insert structitem (pid, fname, fcname, ftype, isstop) values (@p0, @p1, @p1, 'table', 0)", unit, s)
+        Next
+        For Each f As String In New String() {"F0101", "F0201"}
+            Exec("insert structitem (pid, fname, fcname, ftype, flen, nullable, isstop) values (@p0, @p1, @p1, @p2, 50, 1, 0)",
+                 Scalar("select id from structitem where fname=@p0", f.Substring(0, 3)), f, "单行文字")
+        Next
+        cBase.GetDataTable("structitem", True, False)
+
+        Dim w As New frmViewWizard
+        w.Statement = ""
+        w.Show()
+        Dim xml As String
+        Try
+            w.cbUnitType.SelectedValue = unit
+            ' a set without fields is no field to pick
+            w.tvStructItem.SelectedNode = FindNode(w.tvStructItem.Nodes, "F03")
+            Invoke(w, "tvStructItem_DoubleClick", Nothing, EventArgs.Empty)
+            Assert.Empty(w.lbShowFields.Items)
+            w.IsSingleView = False
+            w.tvStructItem.SelectedNode = FindNode(w.tvStructItem.Nodes, "F01")
+            w.lbShowFields.SetItemChecked(0, True)
+            Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
+            Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
+            xml = w.Statement
+        Finally
+            w.Close()
+        End Try
+
+        ' reopened for editing, it keeps its unit type and fields
+        w = New frmViewWizard
+        Using mb As New MessageBoxWatcher
+            w.Statement = xml
+            Assert.Empty(mb.Texts)
+        End Using
+        w.Show()
+        Try
+            Assert.Equal(unit, CInt(w.cbUnitType.SelectedValue))
+            Assert.False(w.IsSingleView)
+            Assert.Equal("F0101 F0101", CStr(w.lbShowFields.CheckedItems(0)))
+            ' another unit type chosen while F02, which has none of them, is shown: F's fields go
+            w.tvStructItem.SelectedNode = FindNode(w.tvStructItem.Nodes, "F02")
+            w.cbUnitType.SelectedValue = 904
+            w.tvStructItem.SelectedNode = FindNode(w.tvStructItem.Nodes, "A01")
+            w.lbShowFields.SetItemChecked(0, True)
+            Invoke(w, "linkNext_LinkClicked", Nothing, Nothing)
+            Invoke(w, "linkFinish_LinkClicked", Nothing, Nothing)
+            Assert.DoesNotContain("F0101", w.Statement)
+            Assert.Contains("A0101", w.Statement)
+        Finally
+            w.Close()
+        End Try
+    End Sub
 End Class
