@@ -7,6 +7,8 @@ Partial Class ImageBox
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            ' The popup form is not in the control's own tree.
+            If frmPop IsNot Nothing Then frmPop.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub

@@ -265,7 +265,8 @@ Public Class frmMasterUI
                 SFD.ShowDialog()
                 If SFD.FileName <> "" Then
                     Dim ce As New clsExcel(dsData, dgMasterData, SFD.FileName)
-                    ' clsExcel copies the grid's rows and captions here; its own thread reads only that copy.
+                    ' clsExcel copies the grid's rows and captions here; its own thread reads only
+                    ' that copy.
                     Dim ExcelThread As New System.Threading.Thread(AddressOf ce.Export2Excel)
                     ExcelThread.Start()
                     ce = Nothing
