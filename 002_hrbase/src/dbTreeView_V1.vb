@@ -11,7 +11,8 @@ Public Class dbTreeView_V1
         Else
             CollapseAll()
             Dim c As myTreeNode
-            For Each c In Nodes
+            ' With a root node the top rows hang under it.
+            For Each c In If(rootText.Trim <> String.Empty, Nodes(0).Nodes, Nodes)
                 c.Nodes.Clear()
                 If c.CPtr Then
                     Dim newchild As myTreeNode
