@@ -103,11 +103,11 @@ Public Class frmCalculationM
     End Sub
 
     Private Sub bCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bCancel.Click
-        ' Cancelling in open mode clears the definition and its name, so the caller opens nothing.
+        ' Cancelling in open mode clears the definition, so the caller reading strXml gets no
+        ' template body.
         If bOpen.Visible Then
             dr = Nothing
             mstrXml = ""
-            mCalcuTemplateName = ""
         End If
         Me.Close()
     End Sub
