@@ -35,7 +35,6 @@ namespace hr_base.csharpdll
             this.Move += TrackCom_Move;
             this.Resize += TrackCom_Resize;
 
-            //control
             BindControl = cont;
             // Once the frame is its parent, the control is placed at the inner corner of the
             // 6-pixel margin.
@@ -133,12 +132,12 @@ namespace hr_base.csharpdll
         private void ChangeLeft(int X)
         {
             int tp;
-            int bm = Right;
+            int right = Right;
             // The right edge stays fixed, mirroring ChangeTop.
-            if ((tp = Left - ComStartPoint.X + X) < bm - 12)
+            if ((tp = Left - ComStartPoint.X + X) < right - 12)
             {
                 Left = tp;
-                Width = bm - Left;
+                Width = right - Left;
             }
         }
 
