@@ -18,8 +18,8 @@ Public Class DataListView
     ''' </summary>
     Const MouseUp_KeyCode As Integer = -100
     Const Leave_KeyCode As Integer = -101
-    Const EditableImageIndex As Integer = 15
-    Const ReadOnlyImageIndex As Integer = 16
+    Const EditableImageIndex As Integer = IMG_EDITABLE
+    Const ReadOnlyImageIndex As Integer = IMG_READONLY
 
     Sub New()
         InitializeComponent()

@@ -108,7 +108,7 @@ Public Class ImageBox
         Me.linkZoomIn.Name = "linkZoomIn"
         Me.linkZoomIn.Size = New System.Drawing.Size(16, 16)
         Me.linkZoomIn.ImageList = mdlImageData.mainImageList
-        Me.linkZoomIn.ImageIndex = 29
+        Me.linkZoomIn.ImageIndex = IMG_ZOOMIN
         Me.linkZoomIn.Cursor = System.Windows.Forms.Cursors.Hand
         '
         'linkZoomOut
@@ -118,7 +118,7 @@ Public Class ImageBox
         Me.linkZoomOut.TabIndex = 0
         Me.linkZoomOut.Size = New System.Drawing.Size(16, 16)
         Me.linkZoomOut.ImageList = mdlImageData.mainImageList
-        Me.linkZoomOut.ImageIndex = 30
+        Me.linkZoomOut.ImageIndex = IMG_ZOOMOUT
         Me.linkZoomOut.Cursor = System.Windows.Forms.Cursors.Hand
 
     End Sub

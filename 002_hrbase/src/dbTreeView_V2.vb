@@ -229,6 +229,6 @@ Public Class dbTreeView_FlatGroup
 
     Private Sub SetImageList()
         Me.ImageList = mdlImageData.mainImageList
-        Me.SelectedImageIndex = 11
+        Me.SelectedImageIndex = IMG_WRITE
     End Sub
 End Class

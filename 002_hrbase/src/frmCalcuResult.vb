@@ -125,7 +125,7 @@ Public Class frmCalcuResult
 
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
         Select Case e.Button.ImageIndex
-            Case 36
+            Case IMG_STATISTICAL
                 If Issimple Then
                     'Issimple 代表指标统计中的人员状况统计
                     Dim excel As New clsExcel(dtReport)
@@ -133,7 +133,7 @@ Public Class frmCalcuResult
                     th.Start()
                     excel = Nothing
                 End If
-            Case 35
+            Case IMG_CLOSE
                 Me.Close()
         End Select
     End Sub

@@ -77,12 +77,12 @@ Public Class frmCalculation
 
         ToolBar1.Visible = False
         cbUnitType.Visible = False
-        ' ToolBar2_ButtonClick also dispatches on ImageIndex, so 23 and 35 here must match its
+        ' ToolBar2_ButtonClick also dispatches on ImageIndex, so these images must match its
         ' cases.
         With ToolBar2
             .ImageList = mainImageList
-            .Buttons(0).ImageIndex = 23     '确定
-            .Buttons(1).ImageIndex = 35     '关闭
+            .Buttons(0).ImageIndex = IMG_OK     '确定
+            .Buttons(1).ImageIndex = IMG_CLOSE     '关闭
             .Visible = True
         End With
 
@@ -112,7 +112,7 @@ Public Class frmCalculation
         ' Buttons are told apart by ImageIndex, not by reference. These cases must match the
         ' indexes that SetToolbarImage_frmCalculation assigns.
         Select Case e.Button.ImageIndex
-            Case 39  '.Text = "新建"
+            Case IMG_CLEAR  '.Text = "新建"
                 ' Assigning "" only resets the XML data to the skeleton. The setter leaves the
                 ' controls untouched for an empty value, so they are reset one by one here.
                 CalcuXmlString = ""
@@ -124,7 +124,7 @@ Public Class frmCalculation
                 lbGroupbyItem.Items.Clear()
                 Me.Text = "简单统计"
 
-            Case 1  '.Text = "打开"
+            Case IMG_OPEN  '.Text = "打开"
                 With frmCM
                     .Text = "打开统计模板"
                     .ShowDialog(Me)
@@ -136,7 +136,7 @@ Public Class frmCalculation
                 End With
 
 
-            Case 2   '.Text = "保存" '赋了值才能进行保存,保存查询条件
+            Case IMG_SAVE   '.Text = "保存" '赋了值才能进行保存,保存查询条件
                 ' The getter shows its own message and returns "" when input is incomplete; in
                 ' that case nothing is saved.
                 Dim strXml As String = CalcuXmlString
@@ -159,7 +159,7 @@ Public Class frmCalculation
                     If StoredCalcuTemplateName <> "" Then Me.Text = "简单统计 - " & StoredCalcuTemplateName
                 End If
 
-            Case 22  '.Text = "另存"
+            Case IMG_SAVEAS  '.Text = "另存"
                 Dim strXml As String = CalcuXmlString
                 If strXml <> "" Then
                     frmCM.Text = "统计模板另存为"
@@ -172,7 +172,7 @@ Public Class frmCalculation
                 End If
 
 
-            Case 36   '.Text = "统计"
+            Case IMG_STATISTICAL   '.Text = "统计"
                 ' Reading CalcuXmlString is what refreshes drParam and rebuilds dtCase from the
                 ' controls, so it must run before frmCalcuResult receives them. An empty result
                 ' means the check failed and a message was already shown.
@@ -182,7 +182,7 @@ Public Class frmCalculation
                     f.ShowDialog()
                 End If
 
-            Case 26  '.Text = "筛选"
+            Case IMG_SEARCH_2  '.Text = "筛选"
                 Dim frm As New frmCondition(GetText(drParam("where")), CType(cbUnitType.SelectedValue, Integer), GetMasterCollID(CInt(cbUnitType.SelectedValue)), True)
                 frm.ShowDialog(Me)
 
@@ -190,7 +190,7 @@ Public Class frmCalculation
                 drParam("where") = frm.GetConditionXml()
                 spConds.Text = "统计范围:" & frm.GetDepict()
 
-            Case 35  '.Text = "关闭"
+            Case IMG_CLOSE  '.Text = "关闭"
                 Me.Close()
 
             Case Else
@@ -545,7 +545,7 @@ Public Class frmCalculation
 
     Private Sub ToolBar2_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar2.ButtonClick
         Select Case e.Button.ImageIndex
-            Case 23  '.Text = "确定" 
+            Case IMG_OK  '.Text = "确定" 
                 '条件表达式，条件描述及前提条件的xml数据生成
                 Dim statItem As String = "" '必须使用缺省值。否则若长度为0，ssql语句出错
                 Dim idx As Integer
@@ -645,7 +645,7 @@ Public Class frmCalculation
 
 
             ' OK only adds rows and leaves the form open; this button closes it.
-            Case 35  '.Text = "关闭"
+            Case IMG_CLOSE  '.Text = "关闭"
                 Me.Close()
 
             Case Else

@@ -162,7 +162,7 @@ Public Class frmCodeCollect
         ' Buttons are told apart by ImageIndex, so these cases must match the indexes the buttons
         ' carry at run time.
         Select Case e.Button.ImageIndex
-            Case 2 '保存
+            Case IMG_SAVE '保存
                 Dim strPath As String = ""
                 If Not tv.SelectedNode Is Nothing Then
                     strPath = tv.SelectedNode.FullPath
@@ -182,7 +182,7 @@ Public Class frmCodeCollect
                     GetDataTable("collectstruct", True, False)
                 End If
 
-            Case 35
+            Case IMG_CLOSE
                 Me.Close()
         End Select
     End Sub

@@ -149,7 +149,7 @@ Partial Public Class frmCodeManager
         ' Buttons are matched by ImageIndex, so changing the toolbar images changes which branch
         ' runs.
         Select Case e.Button.ImageIndex
-            Case 2  'hr_base.frmCodeItem.SaveIndex
+            Case IMG_SAVE
                 '主窗口保存
                 lvCManager.dataLv_Leave(Nothing, Nothing)
                 ' The path is kept before saving so that the same node can be found again after
@@ -167,7 +167,7 @@ Partial Public Class frmCodeManager
                     cBase.GetDataTable("codeitem").Clear()
                     cBase.AlreadyLoadCollectID.Clear()
                 End If
-            Case 35 'hr_base.frmCodeItem.ExitIndex
+            Case IMG_CLOSE
                 Me.Close()
         End Select
 

@@ -506,7 +506,7 @@ err_:
     End Sub
     Private Sub ToolBar2_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar2.ButtonClick
         Select Case e.Button.ImageIndex
-            Case 24 '扩展代码
+            Case IMG_EXTEND '扩展代码
                 If e.Button.Pushed Then
                     AddExtendNodes(tvStructItem.Nodes)
                 Else
@@ -583,7 +583,7 @@ err_:
         Select Case e.Button.ImageIndex
             Case IMG_CLEAR '清空用户自定义的条件
                 FillDataSetFromXml()    '初始化条件集XML
-            Case 1  '打开
+            Case IMG_OPEN  '打开
                 frmCM = New frmConditionM(UnitTypeID(True))
                 With frmCM
                     .Text = "打开条件"
@@ -591,7 +591,7 @@ err_:
                     If .ConditionName <> "" Then FillDataSetFromXml(.strXml, .ConditionName)
                 End With
                 frmCM = Nothing
-            Case 2  '保存
+            Case IMG_SAVE  '保存
                 If dvCondition.Count = 0 Then Exit Sub
                 frmCM = New frmConditionM(UnitTypeID(True))
                 With frmCM
@@ -605,7 +605,7 @@ err_:
                         frmCM = Nothing
                     End If
                 End With
-            Case 22 '另存为
+            Case IMG_SAVEAS '另存为
                 If dvCondition.Count = 0 Then Exit Sub
                 frmCM = New frmConditionM(UnitTypeID(True))
                 With frmCM
@@ -615,11 +615,11 @@ err_:
                     StoredConditionName = .ConditionName
                     frmCM = Nothing
                 End With
-            Case 23 '确定
+            Case IMG_OK '确定
                 mStatement = GetConditionXml()
                 IsFinish = True
                 Me.Close()
-            Case 35 '取消
+            Case IMG_CLOSE '取消
                 IsFinish = False
                 Me.Close()
         End Select

@@ -227,7 +227,7 @@ Public Class frmMasterUI
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
         ' Actions are chosen by ImageIndex, so changing a button's image changes what it does.
         Select Case e.Button.ImageIndex
-            Case 17    '选择视图
+            Case IMG_COLLECT    '选择视图
                 Dim frm As New frmViewList
                 frm.ShowDialog(Me)
                 ' Choosing the same view again does not reload it.
@@ -238,16 +238,16 @@ Public Class frmMasterUI
                     ViewString = frm.strXml
                     Me.Text = "数据管理主窗口 - " & ViewName
                 End If
-            Case 2    '保存数据
+            Case IMG_SAVE    '保存数据
                 If Editable Then SaveData()
-            Case 27 '显示总数据
+            Case IMG_BACK '显示总数据
                 If Not dgMasterData.DataSource.Equals(dvMaster) Then
                     dgMasterData.CanMoveRow = False
                     dgMasterData.DataSource = dvMaster
                 End If
-            Case 35    '关闭
+            Case IMG_CLOSE    '关闭
                 Close()
-            Case 26
+            Case IMG_SEARCH_2
                 ' The designer sets Tag to "1", so before any search the button runs the simple
                 ' search. After that it repeats the last mode chosen.
                 Select Case tSearch.Tag
@@ -258,7 +258,7 @@ Public Class frmMasterUI
                     Case 3
                         mnuSearch3_Click(Nothing, Nothing)
                 End Select
-            Case 25
+            Case IMG_EXPORT
                 Dim SFD As New SaveFileDialog
                 SFD.Filter = "Excel文件|*.xls"
                 SFD.Title = "导出文件保存为"
@@ -271,9 +271,9 @@ Public Class frmMasterUI
                     ExcelThread.Start()
                     ce = Nothing
                 End If
-            Case 15    '打开编辑窗体
+            Case IMG_EDITABLE    '打开编辑窗体
                 ShowEditForm()
-            Case 31    '设置列样式
+            Case IMG_SET    '设置列样式
                 If ViewName <> "" Then
                     Dim frmColumnStyle As New frmColumnStyle
                     Dim tbl As String = CType(dgMasterData.DataSource, DataView).Table.TableName

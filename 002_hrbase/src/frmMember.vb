@@ -34,7 +34,7 @@ Public Class frmMember
         Dim MTable As DataTable = GetDataset("select * from members", CommandType.Text).Tables(0)
         ' Groups are the rows whose pid is '-1'; users point to their group by name in pid.
         For Each dr As DataRow In MTable.Select("pid='-1'")
-            dn = New TreeNode(dr("name"), 33, 33)
+            dn = New TreeNode(dr("name"), IMG_GROUP, IMG_GROUP)
             dn.Tag = dr("warrant")
             tvMember.Nodes.Add(dn)
             Dim drNew As DataRow = dt.NewRow
@@ -48,7 +48,7 @@ Public Class frmMember
         For Each dn In tvMember.Nodes
             ' Quotes are doubled so a group name containing ' still works in the Select filter.
             For Each dr As DataRow In MTable.Select("pid='" & Replace(dn.Text, "'", "''") & "'")
-                ds = New TreeNode(dr("name"), 34, 34)
+                ds = New TreeNode(dr("name"), IMG_USER, IMG_USER)
                 ds.Tag = dr("warrant")
                 dn.Nodes.Add(ds)
             Next

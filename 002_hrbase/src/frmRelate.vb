@@ -252,10 +252,10 @@ Public Class frmRelate
         End If
 
         e.Button.Pushed = True
-        If e.Button.ImageIndex = 21 Then
+        If e.Button.ImageIndex = IMG_SINGLEFORM Then
             Me.ToolBar1.Buttons(1).Pushed = False
             Me.Label1.Text = SigleRelateMessage
-        ElseIf e.Button.ImageIndex = 20 Then
+        ElseIf e.Button.ImageIndex = IMG_MULTIFORM Then
             Me.ToolBar1.Buttons(0).Pushed = False
             Me.Label1.Text = MuiltRelateMessage
         End If

@@ -133,7 +133,7 @@ Public Class frmStatistic
 
 	Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
 		Select Case e.Button.ImageIndex
-			Case 39
+			Case IMG_CLEAR
 				'清空
 				StatXmlString = ""
 				StoredCalcuTemplateName = ""
@@ -142,7 +142,7 @@ Public Class frmStatistic
 				Me.Text = "综合统计"
 
 				Exit Sub
-			Case 1
+			Case IMG_OPEN
 				'打开
 				'统计模块根据参数初始化表头设置Form
 				With frmCM
@@ -161,7 +161,7 @@ Public Class frmStatistic
 				frmS.Dispose()
 				frmS = Nothing
 				Exit Sub
-			Case 2
+			Case IMG_SAVE
 				'保存
 				Dim strXml As String = StatXmlString
 				If strXml = "" Then '只有有统计项时才能保存
@@ -181,7 +181,7 @@ Public Class frmStatistic
 				End If
 
 				Exit Sub
-			Case 22
+			Case IMG_SAVEAS
 				'另存
 				Dim strXml As String = StatXmlString
 				If strXml = "" Then '只有有统计项时才能保存
@@ -197,12 +197,12 @@ Public Class frmStatistic
 				End If
 
 				Exit Sub
-			Case 36
+			Case IMG_STATISTICAL
 				'统计
 				StatisticByConds()
 
 				Exit Sub
-			Case 26 '筛选
+			Case IMG_SEARCH_2 '筛选
 				Dim frmS As New frmCondition(GetText(drParam("where")), CInt(cbUnitType.SelectedValue), _
 				GetMasterCollID(CInt(cbUnitType.SelectedValue)), True)
 				frmS.ShowDialog(Me)
@@ -210,9 +210,9 @@ Public Class frmStatistic
 				spConds.Text = "统计范围:" + frmS.GetDepict
 				frmS.Dispose()
 				frmS = Nothing
-			Case 35 '关闭
+			Case IMG_CLOSE '关闭
 				Me.Close()
-			Case 37 '行定义
+			Case IMG_ROWS '行定义
 				With Me.frmRowColConds
 					.ShowStatType = Me.rbStatTypeOnRow.Checked
 					.UnitType = CInt(Me.cbUnitType.SelectedValue)
@@ -222,7 +222,7 @@ Public Class frmStatistic
 						ShowFrameBydtConds()
 					End If
 				End With
-			Case 38 '列定义
+			Case IMG_COLS '列定义
 				With Me.frmRowColConds
 					.ShowStatType = Me.rbStatTypeOnCol.Checked
 					.UnitType = CInt(Me.cbUnitType.SelectedValue)
@@ -232,7 +232,7 @@ Public Class frmStatistic
 						ShowFrameBydtConds()
 					End If
 				End With
-			Case 25 '导出
+			Case IMG_EXPORT '导出
 				Dim ex As New clsExcel(dtFrame)
 				Dim t As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf ex.Export2Excel_SingleTable))
 				t.Start()

@@ -304,7 +304,7 @@ Public Class frmStructManager
     '保存
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
         Select Case e.Button.ImageIndex
-            Case 2
+            Case IMG_SAVE
                 lvCManager.dataLv_Leave(Nothing, Nothing)
                 Dim fullpath As String = ""
                 If (tv.SelectedNode Is Nothing) Then
@@ -318,11 +318,11 @@ Public Class frmStructManager
                     spMsg.Text = "特别提示：如果你删除了某些指标集或指标项，必须对使用了这些指标集或指标项的视图重新进行设置。"
                     cBase.GetDataTable("structitem", True, False)
                 End If
-            Case 32
+            Case IMG_RELATE
                 Dim rf As New frmRelate()
                 rf.ShowDialog(Me)
                 rf = Nothing
-            Case 35
+            Case IMG_CLOSE
                 Me.Close()
         End Select
     End Sub

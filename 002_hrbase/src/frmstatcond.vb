@@ -97,7 +97,7 @@ Public Class frmStatCond
         ' Actions are picked by image index, so changing the toolbar images changes which action a
         ' button runs.
         Select Case e.Button.ImageIndex
-            Case 0
+            Case IMG_NEW
                 'insert 
                 Dim dr As DataRow = dvConds.Table.NewRow
                 dr("condtype") = mCondType
@@ -121,12 +121,12 @@ Public Class frmStatCond
                 ' Committing right away marks the new row as unchanged rather than added.
                 dvConds.Table.AcceptChanges()
                 cm.Position = cm.Count - 1
-            Case 19
+            Case IMG_CLOSE1
                 'del
                 If cm.Position > -1 Then
                     cm.RemoveAt(cm.Position)
                 End If
-            Case 39
+            Case IMG_CLEAR
                 '删除所有条件
                 Dim i As Integer
                 ' Counting down matters because each Delete drops the row from the view and shifts
@@ -135,10 +135,10 @@ Public Class frmStatCond
                     dvConds(i).Delete()
                 Next
                 dvConds.Table.AcceptChanges()
-            Case 40
+            Case IMG_GO
                 Dim f As New frmCalculation(UnitType, ShowStatType, dvConds.Table, CondType)
                 f.ShowDialog(Me)
-            Case 23
+            Case IMG_OK
                 'ok
                 cm.EndCurrentEdit()
 
@@ -154,7 +154,7 @@ Public Class frmStatCond
                 ' Closing any other way leaves Tag as the empty string set in Load.
                 Me.Tag = "ok"
                 Me.Close()
-            Case 35
+            Case IMG_CLOSE
                 Me.Tag = "cancel"
                 Me.Close()
         End Select

@@ -69,11 +69,11 @@ Friend Module mdlImageData
 
     ''' <summary>
     ''' Buttons are addressed by position, so the toolbar needs at least as many buttons as the
-    ''' highest index set here, or an exception is thrown. The literal 2 is IMG_SAVE.
+    ''' highest index set here, or an exception is thrown.
     ''' </summary>
     Public Sub SetToolbarImage_frmStructManager(ByRef tb As ToolBar)
         tb.ImageList = mainImageList
-        tb.Buttons(0).ImageIndex = 2    'save
+        tb.Buttons(0).ImageIndex = IMG_SAVE
         tb.Buttons(1).ImageIndex = IMG_RELATE
         tb.Buttons(2).ImageIndex = IMG_CLOSE
 
@@ -84,22 +84,21 @@ Friend Module mdlImageData
     ''' </summary>
     Public Sub SetToolbarImage_frmOption(ByRef tb As ToolBar)
         tb.ImageList = mainImageList
-        tb.Buttons(1).ImageIndex = 2    'save
+        tb.Buttons(1).ImageIndex = IMG_SAVE
         tb.Buttons(3).ImageIndex = IMG_WRITE
         tb.Buttons(5).ImageIndex = IMG_CLOSE
     End Sub
 
     Public Sub SetToolbarImage(ByRef tb As ToolBar)
         tb.ImageList = mainImageList
-        tb.Buttons(0).ImageIndex = 2    'save
+        tb.Buttons(0).ImageIndex = IMG_SAVE
         tb.Buttons(1).ImageIndex = IMG_CLOSE
     End Sub
 
     Public Sub SetToolbarImage_frmMaster(ByRef tb As ToolBar)
         tb.ImageList = mainImageList
         tb.Buttons.Item(0).ImageIndex = IMG_COLLECT
-        ' 2 is IMG_SAVE.
-        tb.Buttons.Item(1).ImageIndex = 2
+        tb.Buttons.Item(1).ImageIndex = IMG_SAVE
         tb.Buttons.Item(2).ImageIndex = IMG_SEARCH_2
         tb.Buttons.Item(3).ImageIndex = IMG_EXPORT
         tb.Buttons.Item(4).ImageIndex = IMG_EDITABLE
@@ -116,13 +115,12 @@ Friend Module mdlImageData
     End Sub
 
     ''' <summary>
-    ''' Sets both the main toolbar and the second toolbar tb_. The literals 1 and 2 are IMG_OPEN
-    ''' and IMG_SAVE.
+    ''' Sets both the main toolbar and the second toolbar tb_.
     ''' </summary>
     Public Sub SetToolbarImage_frmCondition(ByRef tb As ToolBar, ByRef tb_ As ToolBar)
         tb.ImageList = mainImageList
-        tb.Buttons.Item(0).ImageIndex = 1
-        tb.Buttons.Item(1).ImageIndex = 2
+        tb.Buttons.Item(0).ImageIndex = IMG_OPEN
+        tb.Buttons.Item(1).ImageIndex = IMG_SAVE
         tb.Buttons.Item(2).ImageIndex = IMG_SAVEAS
         tb.Buttons.Item(3).ImageIndex = IMG_OK
         tb.Buttons.Item(4).ImageIndex = IMG_CLEAR
@@ -135,9 +133,8 @@ Friend Module mdlImageData
     Public Sub SetToolbarImage_frmCalculation(ByRef tb As ToolBar)
 
         tb.ImageList = mainImageList
-        ' 1 and 2 are IMG_OPEN and IMG_SAVE, as in the other editor toolbars.
-        tb.Buttons.Item(0).ImageIndex = 1
-        tb.Buttons.Item(1).ImageIndex = 2
+        tb.Buttons.Item(0).ImageIndex = IMG_OPEN
+        tb.Buttons.Item(1).ImageIndex = IMG_SAVE
         tb.Buttons.Item(2).ImageIndex = IMG_SAVEAS
         tb.Buttons.Item(3).ImageIndex = IMG_SEARCH_2
         tb.Buttons.Item(4).ImageIndex = IMG_CLEAR
@@ -148,8 +145,8 @@ Friend Module mdlImageData
     Public Sub SetToolbarImage_frmStatistic(ByRef tb As ToolBar)
 
         tb.ImageList = mainImageList
-        tb.Buttons.Item(0).ImageIndex = 1
-        tb.Buttons.Item(1).ImageIndex = 2
+        tb.Buttons.Item(0).ImageIndex = IMG_OPEN
+        tb.Buttons.Item(1).ImageIndex = IMG_SAVE
         tb.Buttons.Item(2).ImageIndex = IMG_SAVEAS
         tb.Buttons.Item(3).ImageIndex = IMG_ROWS
         tb.Buttons.Item(4).ImageIndex = IMG_COLS
@@ -165,8 +162,7 @@ Friend Module mdlImageData
 
 
         tb.ImageList = mainImageList
-        ' 0 is IMG_NEW.
-        tb.Buttons.Item(0).ImageIndex = 0
+        tb.Buttons.Item(0).ImageIndex = IMG_NEW
         ' IMG_CLOSE1 shares index 19 with IMG_DELETE, so this button shows the delete picture.
         tb.Buttons.Item(1).ImageIndex = IMG_CLOSE1
         tb.Buttons.Item(2).ImageIndex = IMG_CLEAR
