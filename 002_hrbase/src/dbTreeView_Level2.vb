@@ -52,8 +52,8 @@ Public Class dbTreeView_Level2
         If rootText.Trim <> String.Empty Then
             r = New myTreeNode
             r.Text = rootText
-            r.ImageIndex = 17
-            r.SelectedImageIndex = 17
+            r.ImageIndex = NodeImageIndex.Collect
+            r.SelectedImageIndex = NodeImageIndex.Collect
             Nodes.Add(r)
             parentnode = r.Nodes
         Else
@@ -69,13 +69,13 @@ Public Class dbTreeView_Level2
         drowfromall = GetDataTable().Select("pid=" & mPIDValue)
         For Each drow In drowfromall
             drnode = New myTreeNode(GetDisplay(drow), GetValue(drow), -1, HasChild, -1)
-            ' Rows added and not yet saved get image 16, all others 17.
+            ' Rows added and not yet saved get the new-node image, all others the collect image.
             If drow.RowState = DataRowState.Added Then
-                drnode.ImageIndex = 16
-                drnode.SelectedImageIndex = 16
+                drnode.ImageIndex = NodeImageIndex.NewNode
+                drnode.SelectedImageIndex = NodeImageIndex.NewNode
             Else
-                drnode.ImageIndex = 17
-                drnode.SelectedImageIndex = 17
+                drnode.ImageIndex = NodeImageIndex.Collect
+                drnode.SelectedImageIndex = NodeImageIndex.Collect
             End If
             parentnode.Add(drnode)
             drnode = Nothing
@@ -91,11 +91,11 @@ Public Class dbTreeView_Level2
                 For Each drow In drowfromall
                     drnode = New myTreeNode(GetDisplay(drow), GetValue(drow), id, False, -1)
                     If drow.RowState = DataRowState.Added Then
-                        drnode.ImageIndex = 16
-                        drnode.SelectedImageIndex = 16
+                        drnode.ImageIndex = NodeImageIndex.NewNode
+                        drnode.SelectedImageIndex = NodeImageIndex.NewNode
                     Else
-                        drnode.ImageIndex = 15 'class image
-                        drnode.SelectedImageIndex = 15
+                        drnode.ImageIndex = NodeImageIndex.EditNode 'class image
+                        drnode.SelectedImageIndex = NodeImageIndex.EditNode
                     End If
                     parentnode(k).Nodes.Add(drnode)
 
@@ -109,11 +109,11 @@ Public Class dbTreeView_Level2
                             ' parent's id.
                             tmpnode = New myTreeNode(GetDisplay(drow2), GetValue(drow2), id, False, -1)
                             If drow.RowState = DataRowState.Added Then
-                                tmpnode.ImageIndex = 16
-                                tmpnode.SelectedImageIndex = 16
+                                tmpnode.ImageIndex = NodeImageIndex.NewNode
+                                tmpnode.SelectedImageIndex = NodeImageIndex.NewNode
                             Else
-                                tmpnode.ImageIndex = 15
-                                tmpnode.SelectedImageIndex = 15
+                                tmpnode.ImageIndex = NodeImageIndex.EditNode
+                                tmpnode.SelectedImageIndex = NodeImageIndex.EditNode
                             End If
                             drnode.Nodes.Add(tmpnode)
                             tmpnode = Nothing
@@ -148,8 +148,8 @@ Public Class dbTreeView_Level2
         If rootText.Trim <> String.Empty Then
             r = New myTreeNode
             r.Text = rootText
-            r.ImageIndex = 17
-            r.SelectedImageIndex = 17
+            r.ImageIndex = NodeImageIndex.Collect
+            r.SelectedImageIndex = NodeImageIndex.Collect
             Nodes.Add(r)
             parentnode = r.Nodes
         Else
@@ -168,13 +168,13 @@ Public Class dbTreeView_Level2
 
                 ' Any non-zero type gets a "table.field" Tag from the struct item lookup.
                 If drnode.PID > 0 Then drnode.Tag = mdlStructItem.GetStructItemTableName(CStr(drow("fname"))) & "." & drow("fname").ToString
-                ' Type 0 rows get image 17, all other types the class image.
+                ' Type 0 rows get the collect image, all other types the class image.
                 If mBase.GetInt(drow("type")) = 0 Then
-                    drnode.ImageIndex = 17
-                    drnode.SelectedImageIndex = 17
+                    drnode.ImageIndex = NodeImageIndex.Collect
+                    drnode.SelectedImageIndex = NodeImageIndex.Collect
                 Else
-                    drnode.ImageIndex = 15 'class image
-                    drnode.SelectedImageIndex = 15
+                    drnode.ImageIndex = NodeImageIndex.EditNode 'class image
+                    drnode.SelectedImageIndex = NodeImageIndex.EditNode
                 End If
 
                 parentnode.Add(drnode)
@@ -195,8 +195,8 @@ Public Class dbTreeView_Level2
                         ' The table prefix is the first space-separated word of the parent's text.
                         ' Parent text "emp Staff" with fname "age" gives "emp.age".
                         If drnode.PID > 0 Then drnode.Tag = Split(parentnode(k).Text, " ")(0) & "." & drow("fname").ToString
-                        drnode.ImageIndex = 15 'class image
-                        drnode.SelectedImageIndex = 15
+                        drnode.ImageIndex = NodeImageIndex.EditNode 'class image
+                        drnode.SelectedImageIndex = NodeImageIndex.EditNode
                         parentnode(k).Nodes.Add(drnode)
 
                         drnode = Nothing
@@ -236,8 +236,8 @@ Public Class dbTreeView_Level2
         rowcurrent = cm.Position
         newnode = New myTreeNode(GetDisplay(rowcurrent), GetValue(rowcurrent), GetDataView().Item(rowcurrent).Item("pid"), HasChild, -1)
 
-        newnode.ImageIndex = 16
-        newnode.SelectedImageIndex = 16
+        newnode.ImageIndex = NodeImageIndex.NewNode
+        newnode.SelectedImageIndex = NodeImageIndex.NewNode
 
         If pnode Is Nothing Then
             Nodes.Add(newnode)

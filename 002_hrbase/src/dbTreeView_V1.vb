@@ -35,8 +35,8 @@ Public Class dbTreeView_V1
         Dim r As myTreeNode
         If rootText.Trim <> String.Empty Then
             r = New myTreeNode
-            r.ImageIndex = 17
-            r.SelectedImageIndex = 17
+            r.ImageIndex = NodeImageIndex.Collect
+            r.SelectedImageIndex = NodeImageIndex.Collect
             r.Text = rootText
             Nodes.Add(r)
             parentnode = r.Nodes
@@ -49,8 +49,8 @@ Public Class dbTreeView_V1
 
         For k = 0 To GetDataView().Count - 1
             drnode = New myTreeNode(GetDisplay(k), GetValue(k), -1, HasChild, -1)
-            drnode.ImageIndex = 17
-            drnode.SelectedImageIndex = 17
+            drnode.ImageIndex = NodeImageIndex.Collect
+            drnode.SelectedImageIndex = NodeImageIndex.Collect
 
             ' The -1 placeholder lets the expand handler know it still has to load this branch.
             If drnode.CPtr Then

@@ -42,11 +42,11 @@ Public Class dbTreeView_V2
             newnode = New myTreeNode(GetDisplay(rowcurrent), GetValue(rowcurrent), GetPid(rowcurrent), GetCPtr(rowcurrent), -1)
             newnode.Tag = rowcurrent("collectid") 'record CollectID
             If rowcurrent.RowState = DataRowState.Added Then
-                newnode.ImageIndex = 16
-                newnode.SelectedImageIndex = 16
+                newnode.ImageIndex = NodeImageIndex.NewNode
+                newnode.SelectedImageIndex = NodeImageIndex.NewNode
             Else
-                newnode.ImageIndex = 15
-                newnode.SelectedImageIndex = 15
+                newnode.ImageIndex = NodeImageIndex.EditNode
+                newnode.SelectedImageIndex = NodeImageIndex.EditNode
             End If
             If newnode.CPtr Then
                 tmpnode = New myTreeNode
@@ -129,8 +129,8 @@ Public Class dbTreeView_V2
         rowcurrent = cm.Position
         newnode = New myTreeNode(GetDisplay(rowcurrent), GetValue(rowcurrent), GetPid(rowcurrent), GetCPtr(rowcurrent), -1)
         newnode.Tag = mChildView.Item(rowcurrent).Item("collectid") 'record CollectID
-        newnode.ImageIndex = 16
-        newnode.SelectedImageIndex = 16
+        newnode.ImageIndex = NodeImageIndex.NewNode
+        newnode.SelectedImageIndex = NodeImageIndex.NewNode
         pnode.Nodes.Add(newnode)
 
         If selectit Then
@@ -163,8 +163,8 @@ Public Class dbTreeView_FlatGroup
 
         For i = 0 To parentnodes.Length - 1
             tmpnode = New TreeNode(parentnodes(i))
-            tmpnode.ImageIndex = 17
-            tmpnode.SelectedImageIndex = 17
+            tmpnode.ImageIndex = NodeImageIndex.Collect
+            tmpnode.SelectedImageIndex = NodeImageIndex.Collect
             Nodes.Add(tmpnode)
 
             'contruct filter
@@ -176,8 +176,8 @@ Public Class dbTreeView_FlatGroup
             ' The select runs on dv.Table, so the view's own RowFilter and sort do not apply.
             For Each dr In dv.Table.Select(tmpfilter)
                 newnode = New TreeNode(mBase.GetDisplay(dr, dispmember))
-                newnode.ImageIndex = 16
-                newnode.SelectedImageIndex = 16
+                newnode.ImageIndex = NodeImageIndex.NewNode
+                newnode.SelectedImageIndex = NodeImageIndex.NewNode
                 If tagMember <> "" Then newnode.Tag = dr(tagMember)
                 tmpnode.Nodes.Add(newnode)
             Next
@@ -202,8 +202,8 @@ Public Class dbTreeView_FlatGroup
             tmpnode.Text = parentnodes(i)
             ' Value 0 marks a heading, as against a data row.
             tmpnode.Value = 0
-            tmpnode.ImageIndex = 17
-            tmpnode.SelectedImageIndex = 17
+            tmpnode.ImageIndex = NodeImageIndex.Collect
+            tmpnode.SelectedImageIndex = NodeImageIndex.Collect
             Nodes.Add(tmpnode)
 
             'contruct filter
@@ -217,8 +217,8 @@ Public Class dbTreeView_FlatGroup
                 If valueMember <> "" Then newnode.Value = dr(valueMember)
                 If pidmember <> "" Then newnode.PID = dr(pidmember)
                 If tagmember <> "" Then newnode.Tag = dr(tagmember)
-                newnode.ImageIndex = 16
-                newnode.SelectedImageIndex = 16
+                newnode.ImageIndex = NodeImageIndex.NewNode
+                newnode.SelectedImageIndex = NodeImageIndex.NewNode
                 tmpnode.Nodes.Add(newnode)
             Next
         Next

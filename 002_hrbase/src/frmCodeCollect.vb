@@ -209,9 +209,9 @@ Public Class frmCodeCollect
                 mnuDelete.Visible = True
             End If
             mnuAdvance.Visible = tv.SelectedNode.Parent Is Nothing
-            ' Nodes with ImageIndex 16 are offered neither New Field nor Discard.
-            mnuNewField.Visible = tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> 16
-            mnuDicard.Visible = tv.SelectedNode.ImageIndex <> 16
+            ' New nodes, not yet saved, are offered neither New Field nor Discard.
+            mnuNewField.Visible = tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
+            mnuDicard.Visible = tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
             mnuP.Show(tv, New Point(e.X, e.Y))
         End If
 

@@ -53,8 +53,8 @@ Partial Public Class frmCodeManager
             tv.SelectedNode = tv.GetNodeAt(New Point(e.X, e.Y))
             If tv.SelectedNode Is Nothing Then Exit Sub
             mnuDelete.Visible = Not tv.SelectedNode.Parent Is Nothing
-            mnuDicard.Visible = Not tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> 16
-            mnuNew.Visible = tv.SelectedNode.ImageIndex <> 16
+            mnuDicard.Visible = Not tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
+            mnuNew.Visible = tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
             mnuP.Show(tv, New Point(e.X, e.Y))
         End If
     End Sub

@@ -208,12 +208,12 @@ Public Class frmStructManager
         If e.Button = MouseButtons.Right Then
             tv.SelectedNode = tv.GetNodeAt(New Point(e.X, e.Y))
             If tv.SelectedNode Is Nothing Then Return
-            mnuDicard.Visible = Not (tv.SelectedNode.ImageIndex = 16)
-            mnuNewColl.Visible = OldPID = 1221 And (Not (tv.SelectedNode.ImageIndex = 16))
+            mnuDicard.Visible = Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)
+            mnuNewColl.Visible = OldPID = 1221 And (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode))
             ' Setting SelectedNode above raises AfterSelect first, so OldPID already matches the
             ' clicked node's depth when these checks run. New fields are offered only while the
             ' node has fewer than 90 children.
-            mnuNewItem.Visible = (OldPID = 1180) AndAlso (Not (tv.SelectedNode.ImageIndex = 16)) AndAlso (tv.SelectedNode.GetNodeCount(False) < 90)
+            mnuNewItem.Visible = (OldPID = 1180) AndAlso (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)) AndAlso (tv.SelectedNode.GetNodeCount(False) < 90)
             mnuAdvance.Visible = mnuNewColl.Visible
             If (OldPID = 1180) AndAlso (tv.SelectedNode.Index = 0) Then     '基本信息的系统指标只能显示不能删除
                 mnuDelete.Visible = False
