@@ -128,8 +128,8 @@ Public Class dbTreeView_Level2
     End Sub
 
     ''' <summary>
-    ''' Condition fields: only rows with type below 11 are shown, and each node's PID holds the
-    ''' row's type, not a parent id.
+    ''' Condition fields: only rows with type below ImageBox are shown, and each node's PID holds
+    ''' the row's type, not a parent id.
     ''' </summary>
     Private Sub FillTree_ConditionItem()
         Dim k As Integer
@@ -163,13 +163,13 @@ Public Class dbTreeView_Level2
 
         drowfromall = GetDataTable().Select("pid=" & Me.mPIDValue.ToString)
         For Each drow In drowfromall
-            If mBase.GetInt(drow("type")) < 11 Then
+            If mBase.GetInt(drow("type")) < EditType.ImageBox Then
                 drnode = New myTreeNode(GetDisplay(drow), GetValue(drow), mBase.GetInt(drow("type")), HasChild, -1)
 
                 ' Any non-zero type gets a "table.field" Tag from the struct item lookup.
                 If drnode.PID > 0 Then drnode.Tag = mdlStructItem.GetStructItemTableName(CStr(drow("fname"))) & "." & drow("fname").ToString
                 ' Type 0 rows get the collect image, all other types the class image.
-                If mBase.GetInt(drow("type")) = 0 Then
+                If mBase.GetInt(drow("type")) = EditType.None Then
                     drnode.ImageIndex = NodeImageIndex.Collect
                     drnode.SelectedImageIndex = NodeImageIndex.Collect
                 Else
@@ -189,7 +189,7 @@ Public Class dbTreeView_Level2
                 id = CType(parentnode(k), myTreeNode).Value
                 drowfromall = GetDataTable().Select("pid=" & id.ToString)
                 For Each drow In drowfromall
-                    If mBase.GetInt(drow("type")) < 11 Then
+                    If mBase.GetInt(drow("type")) < EditType.ImageBox Then
                         drnode = New myTreeNode(GetDisplay(drow), GetValue(drow), mBase.GetInt(drow("type")), False, -1)
 
                         ' The table prefix is the first space-separated word of the parent's text.

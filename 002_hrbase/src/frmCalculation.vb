@@ -380,7 +380,7 @@ Public Class frmCalculation
         tvStructItem.PIDValue = cbUnitType.SelectedValue '    方式二：当信息类别重新选择时，treeview还指向原有的类别
         tvStructItem.UpdateTreeView()
         '过滤掉标题节点
-        RemoveNodes(tvStructItem.Nodes, CStr(9) & "," & CStr(8))
+        RemoveNodes(tvStructItem.Nodes, CStr(EditType.TreeViewBox) & "," & CStr(EditType.myComboBox))
         ' An empty tree makes Nodes(0) throw. The error is swallowed and no item is selected.
         Try
             tvStructItem.SelectedNode = tvStructItem.Nodes(0)
@@ -490,7 +490,7 @@ Public Class frmCalculation
                     tvCalcuItem.UpdateTreeView()
 
                     '过滤掉日期和代码节点
-                    RemoveNodes(tvCalcuItem.Nodes, CStr(4) & "," & CStr(3))
+                    RemoveNodes(tvCalcuItem.Nodes, CStr(EditType.NumericTextBox) & "," & CStr(EditType.IntegerTextBox))
                 End If
             Else
                 ' Count has no calculation item, so the tag is cleared and no earlier item leaks

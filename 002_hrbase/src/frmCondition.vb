@@ -311,48 +311,48 @@ err_:
             Case "="
                 '先判断值的类型，文本还是选择值
                 Select Case CInt(pnlField.Tag)
-                    Case 7  '逻辑型
+                    Case EditType.CheckBox  '逻辑型
                         Ctrl = chkVal
-                    Case 1 To 4
+                    Case EditType.StringTextBox To EditType.NumericTextBox
                         txtVal1.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
-                    Case 8  '文本
+                    Case EditType.myComboBox  '文本
                         If str = "codeitem" Then    '字段类型为代码型
                             cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, str_), vbCrLf)
                         Else
                             cbVal.AddListItem(CStr(GetStructItemData(str_, "data")), vbCrLf)
                         End If
                         Ctrl = cbVal
-                    Case 5
+                    Case EditType.myDTPicker
                         Ctrl = dtStart
-                    Case 9
+                    Case EditType.TreeViewBox
                         InitTreeViewBox(tvbVal, CInt(GetStructItemData(str_, "collectid")), "code;name", "code;name")
                         Ctrl = tvbVal
                 End Select
             Case ">", ">=", "<", "<="
                 Select Case CInt(pnlField.Tag)
-                    Case 1 To 4
+                    Case EditType.StringTextBox To EditType.NumericTextBox
                         txtVal1.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
-                    Case 8 '文本
+                    Case EditType.myComboBox '文本
                         If str = "codeitem" Then    '字段类型为代码型
                             cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, str_), vbCrLf)
                         Else
                             cbVal.AddListItem(CStr(GetStructItemData(str_, "data")), vbCrLf)
                         End If
                         Ctrl = cbVal
-                    Case 5
+                    Case EditType.myDTPicker
                         Ctrl = dtStart
-                    Case 9
+                    Case EditType.TreeViewBox
                         InitTreeViewBox(tvbVal, CInt(GetStructItemData(str_, "collectid")), "code;name", "code;name")
                         Ctrl = tvbVal
                 End Select
             Case "LIKE"
                 Select Case CInt(pnlField.Tag)
-                    Case 1, 2
+                    Case EditType.StringTextBox, EditType.MemoTextBox
                         txtVal1.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
-                    Case 8 '文本
+                    Case EditType.myComboBox '文本
                         If str = "codeitem" Then    '字段类型为代码型
                             cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, str_), vbCrLf)
                         Else
@@ -362,20 +362,20 @@ err_:
                 End Select
             Case "IN", "NOT IN"
                 Select Case CInt(pnlField.Tag)
-                    Case 1 To 4
+                    Case EditType.StringTextBox To EditType.NumericTextBox
                         Ctrl = txtVal1
-                    Case 9  '代码
+                    Case EditType.TreeViewBox  '代码
                         InitTreeViewBox(tvbVal, CInt(GetStructItemData(str_, "collectid")), "code;name", "code;name")
                         Ctrl = tvbVal
                 End Select
             Case "BETWEEN"
                 Select Case CInt(pnlField.Tag)
-                    Case 1 To 4
+                    Case EditType.StringTextBox To EditType.NumericTextBox
                         txtVal1.DType = CInt(pnlField.Tag)
                         txtVal2.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
                         Ctrl_ = txtVal2
-                    Case 5      '时间
+                    Case EditType.myDTPicker      '时间
                         Ctrl = dtStart
                         Ctrl_ = dtEnd
                 End Select
@@ -434,25 +434,25 @@ err_:
                 drv.Item("depict") = txtField.Text & AddSpace(cbOperand.Text) & Ctrl.Text
                 If Not (Ctrl_ Is Nothing) Then drv.Item("depict") += "," & Ctrl_.Text & "之间"
                 Select Case CInt(pnlField.Tag)
-                    Case 3, 4
+                    Case EditType.IntegerTextBox, EditType.NumericTextBox
                         drv.Item("val") = CStr(Ctrl.Text)
                         If Not (Ctrl_ Is Nothing) Then drv.Item("val") += " and " & Ctrl_.Text
-                    Case 1, 2
+                    Case EditType.StringTextBox, EditType.MemoTextBox
                         drv.Item("val") = "'" & Replace(CStr(Ctrl.Text), "'", "''") & "'"
                         If Not (Ctrl_ Is Nothing) Then drv.Item("val") += " and '" & Replace(Ctrl_.Text, "'", "''") & "'"
-                    Case 8  '文本
+                    Case EditType.myComboBox  '文本
                         drv.Item("val") = "'" & Replace(CStr(Ctrl.Text), "'", "''") & "'"
-                    Case 5  '时间
+                    Case EditType.myDTPicker  '时间
                         drv.Item("val") = "'" & Replace(CStr(Ctrl.Text), "'", "''") & "'"
                         If Not (Ctrl_ Is Nothing) Then drv.Item("val") += " and '" & Replace(Ctrl_.Text, "'", "''") & "'"
-                    Case 9  '代码
+                    Case EditType.TreeViewBox  '代码
                         intCodeItemID = CInt(CType(Ctrl, TreeViewBox).Value)
                         If drv.Item("operand").ToString.Trim = "=" Then
                             drv.Item("val") = intCodeItemID
                         Else
                             drv.Item("val") = "(select id from codeitem where fullpath like '" & GetFullPath(intCodeItemID) & "%')"
                         End If
-                    Case 7  '逻辑
+                    Case EditType.CheckBox  '逻辑
                         drv.Item("val") = IIf(chkVal.Checked = True, 1, 0)
                 End Select   '类型
                 If drv.Item("operand").ToString.Trim = "LIKE" Then '替换* 为 %

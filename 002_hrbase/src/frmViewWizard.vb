@@ -605,7 +605,7 @@ ErrHandler:
                         ' Code-tree fields add a display column: T02.B gives
                         ' "T02.B,dbo.GETCODENAME(T02.B) as B_DISP,".
                         sql += fieldsname + ",dbo.GETCODENAME(" + fieldsname + ") as " + joincolname + "_DISP" + ","
-                    ElseIf fieldtype >= 11 Then
+                    ElseIf fieldtype >= EditType.ImageBox Then
                         sql += AddInvertedComma("(...)") + " as " + joincolname + ","
                     Else
                         sql += fieldsname + ","
@@ -638,7 +638,7 @@ ErrHandler:
                             Dim fieldtype As EditType = mdlStructItem.GetStructItemTypeID(joincolname)
                             If fieldtype = EditType.TreeViewBox Then
                                 sql += fieldsname + ",dbo.GETCODENAME(" + fieldsname + ") as " + joincolname + "_DISP" + ","
-                            ElseIf fieldtype >= 11 Then
+                            ElseIf fieldtype >= EditType.ImageBox Then
                                 sql += AddInvertedComma("(...)") + " as " + joincolname + ","
 
                             Else
@@ -665,8 +665,8 @@ ErrHandler:
                         fieldsname = Split(dvFields.Item(i)("name"), " ")(0)
                         If dvFields(i)("show") = 1 AndAlso IsExist(fieldsname) Then
                             Dim nType As EditType = mdlStructItem.GetStructItemTypeID(fieldsname)
-                            ' Only types below 11 are written by insert and update.
-                            If nType < 11 Then
+                            ' Only types below ImageBox are written by insert and update.
+                            If nType < EditType.ImageBox Then
                                 sql += fieldsname + ","
                                 strValues += "@" + fieldsname + ","
                             End If
@@ -686,7 +686,7 @@ ErrHandler:
                         fieldsname = Split(dvFields.Item(i)("name"), " ")(0)
                         If dvFields(i)("show") = 1 AndAlso IsExist(fieldsname) Then
                             Dim nType As EditType = mdlStructItem.GetStructItemTypeID(fieldsname)
-                            If nType < 11 Then '当要更新一个数组时需要考虑
+                            If nType < EditType.ImageBox Then '当要更新一个数组时需要考虑
                                 sql += fieldsname & "=" & "@" & fieldsname + ","
                                 strOrder += fieldsname + ","
                             End If

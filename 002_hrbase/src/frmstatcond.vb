@@ -204,7 +204,7 @@ Public Class frmStatCond
                 tvStatItem.PIDValue = UnitType
                 tvStatItem.UpdateTreeView()
                 '只接收计数、数值得到值
-                RemoveNodes(tvStatItem.Nodes, 4 & "," & 3)
+                RemoveNodes(tvStatItem.Nodes, CStr(EditType.NumericTextBox) & "," & CStr(EditType.IntegerTextBox))
             End If
         Else
             tvStatItem.Tag = ""
@@ -225,7 +225,7 @@ Public Class frmStatCond
         Dim n As myTreeNode = CType(tvStatItem.SelectedNode, myTreeNode)
         Dim et As EditType = CType(n.PID, EditType)  '变量类型
         ' Nodes with an EditType of 0 or less leave the previous item in place.
-        If et > 0 Then
+        If et > EditType.None Then
             tvStatItem.Tag = n.Tag
         End If
     End Sub
