@@ -332,11 +332,11 @@ Public Class DataListView
                 Case mdlConst.EditType.MemoTextBox
                     mEditCtrl = mMemoBox
                 Case mdlConst.EditType.myComboBox
-                    ' The list is filled only for CollectID -1000 or 0. For 0, the choices are the
-                    ' CRLF-separated lines of the field's Data. Any other CollectID keeps whatever
-                    ' list the combo box already holds.
-                    If .CollectID = -1000 Then
-                        Call mComboBox.AddListItem(-1000)
+                    ' The list is filled only for CollectID FieldType_Flag or 0. For 0, the choices
+                    ' are the CRLF-separated lines of the field's Data. Any other CollectID keeps
+                    ' whatever list the combo box already holds.
+                    If .CollectID = FieldType_Flag Then
+                        Call mComboBox.AddListItem(FieldType_Flag)
                     ElseIf .CollectID = 0 Then
                         Call mComboBox.AddListItem(.Data, vbCrLf)
                     End If
@@ -386,18 +386,18 @@ Public Class DataListView
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
 
-        ' Messages 276 and 277 hide the editor without saving it. The editor sits at fixed
+        ' Scroll messages hide the editor without saving it. The editor sits at fixed
         ' coordinates taken from the row bounds when editing began, so anything that moves the
         ' rows leaves it out of place.
-        If (m.Msg = 277) Or (m.Msg = 276) Then
+        If (m.Msg = WM_VSCROLL) Or (m.Msg = WM_HSCROLL) Then
             HideEditCtrl()
         End If
 
-        ' On message 15, column 0 is held at no less than MinWidth and column 1 takes the rest of
+        ' On WM_PAINT, column 0 is held at no less than MinWidth and column 1 takes the rest of
         ' the client width. For example, with a client width of 400, column 0 at 80 and MinWidth
         ' 100, column 0 becomes 100 and column 1 becomes 300. If the client is no wider than
         ' column 0, column 1 keeps its width.
-        If m.Msg = 15 Then FitColumns()
+        If m.Msg = WM_PAINT Then FitColumns()
         MyBase.WndProc(m)
     End Sub
 

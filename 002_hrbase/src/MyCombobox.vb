@@ -30,8 +30,8 @@ Public Class myCombobox
 
     Public Sub AddListItem(ByVal flag As Integer)
         Me.Items.Clear()
-        ' Only -1000 fills the list. Any other flag leaves it empty.
-        If flag = -1000 Then
+        ' Only FieldType_Flag fills the list. Any other flag leaves it empty.
+        If flag = FieldType_Flag Then
             Dim uTable As DataView = cBase.dv_FieldType(True)
             With Me
                 .Items.Clear()

@@ -442,10 +442,10 @@ Public Class TreeViewBox
         For i = 0 To mDataView.Count - 1
             tn = New myTreeNode(GetDisplay(i), GetValue(i), GetPid(i), GetCPtr(i), -1)
             ' The placeholder child makes the plus sign appear before any child rows are read.
-            ' tv_BeforeExpand and GetCheckedNodeList both recognise it by Value -1.
+            ' tv_BeforeExpand and GetCheckedNodeList both recognise it by Value NoExpandNodeValue.
             If tn.CPtr Then
                 ctn = New myTreeNode
-                ctn.Value = -1
+                ctn.Value = NoExpandNodeValue
                 tn.Nodes.Add(ctn)
             End If
             If pnode Is Nothing Then
@@ -477,7 +477,7 @@ Public Class TreeViewBox
             If p(i).Checked Then
                 ret = ret & ";" & GetDispInTextBox(CType(p(i), myTreeNode).Value)
             End If
-            If p(i).Nodes.Count > 0 AndAlso CType(p(i).FirstNode, myTreeNode).Value <> -1 Then
+            If p(i).Nodes.Count > 0 AndAlso CType(p(i).FirstNode, myTreeNode).Value <> NoExpandNodeValue Then
                 ret = ret & GetCheckedNodeList(p(i).Nodes)
             End If
         Next
@@ -506,10 +506,10 @@ Public Class TreeViewBox
         IsClickCaret = True
         Dim pn As myTreeNode = CType(e.Node, myTreeNode)
         With pn
-            ' Lazy loading: a first child with Value -1 is the placeholder FillTree adds. On first
-            ' expand it is cleared and replaced by the rows whose parent column equals this node's
-            ' Value. Later expands find real children and load nothing.
-            If CType(.FirstNode, myTreeNode).Value = -1 Then
+            ' Lazy loading: a first child with Value NoExpandNodeValue is the placeholder FillTree
+            ' adds. On first expand it is cleared and replaced by the rows whose parent column
+            ' equals this node's Value. Later expands find real children and load nothing.
+            If CType(.FirstNode, myTreeNode).Value = NoExpandNodeValue Then
                 .Nodes.Clear()
                 FillTree(pn, mPidMember & "=" & .Value)
             End If
@@ -543,8 +543,8 @@ Public Class TreeViewBox
         ' the pointer at (175,180) shows PanSE. Dragging to (250,300) then makes the panel
         ' 280x330.
         If tv.Cursor Is Cursors.PanSE AndAlso e.Button = Windows.Forms.MouseButtons.Left Then
-            frmPop.Size = New Size(e.X + 30, e.Y + 30)
-        ElseIf e.X + 30 >= tv.Width And e.Y + 30 >= tv.Height Then
+            frmPop.Size = New Size(e.X + AngleWidth, e.Y + AngleHeight)
+        ElseIf e.X + AngleWidth >= tv.Width And e.Y + AngleHeight >= tv.Height Then
             tv.Cursor = Cursors.PanSE
         Else : tv.Cursor = Cursors.Default
         End If

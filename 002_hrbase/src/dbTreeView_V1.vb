@@ -17,7 +17,7 @@ Public Class dbTreeView_V1
                 If c.CPtr Then
                     Dim newchild As myTreeNode
                     newchild = New myTreeNode
-                    newchild.Value = -1
+                    newchild.Value = NoExpandNodeValue
                     c.Nodes.Add(newchild)
                 End If
             Next
@@ -52,10 +52,10 @@ Public Class dbTreeView_V1
             drnode.ImageIndex = NodeImageIndex.Collect
             drnode.SelectedImageIndex = NodeImageIndex.Collect
 
-            ' The -1 placeholder lets the expand handler know it still has to load this branch.
+            ' The placeholder lets the expand handler know it still has to load this branch.
             If drnode.CPtr Then
                 tmpnode = New myTreeNode
-                tmpnode.Value = -1
+                tmpnode.Value = NoExpandNodeValue
                 drnode.Nodes.Add(tmpnode)
             End If
             parentnode.Add(drnode)

@@ -50,7 +50,7 @@ Public Class dbTreeView_V2
             End If
             If newnode.CPtr Then
                 tmpnode = New myTreeNode
-                tmpnode.Value = -1
+                tmpnode.Value = NoExpandNodeValue
                 newnode.Nodes.Add(tmpnode)
             End If
             pnode.Nodes.Add(newnode)

@@ -6,11 +6,10 @@ Public Class dbTreeView_CodeItem
     Inherits dbTreeView
 
     ''' <summary>
-    ''' -1 means no depth limit. It is also the Value of the placeholder child that marks an
-    ''' unloaded branch.
+    ''' -1 means no depth limit.
     ''' </summary>
     Private Const AllLevel As Integer = -1
-    Private mKeepLevel As Integer = -1
+    Private mKeepLevel As Integer = AllLevel
     Private mIsTree As Boolean
 
     Property KeepLevel() As Integer
@@ -30,9 +29,9 @@ Public Class dbTreeView_CodeItem
     Private Sub tv_BeforeExpand(ByVal sender As Object, ByVal e As TreeViewCancelEventArgs) Handles MyBase.BeforeExpand
         Dim cnode As myTreeNode = CType(e.Node, myTreeNode)
         With cnode
-            ' A first child with Value -1 is the placeholder added by FillTree. It is swapped for
-            ' the real rows only once, so re-expanding does not reload.
-            If CType(.FirstNode, myTreeNode).Value = -1 Then
+            ' A first child with Value NoExpandNodeValue is the placeholder added by FillTree. It
+            ' is swapped for the real rows only once, so re-expanding does not reload.
+            If CType(.FirstNode, myTreeNode).Value = NoExpandNodeValue Then
                 .Nodes.Clear()
                 FillTree(cnode, PidMember & "=" & .Value)
             End If
@@ -82,7 +81,7 @@ Public Class dbTreeView_CodeItem
             If newnode.CPtr Then
                 ' The placeholder gives the node a plus sign without reading its children yet.
                 tmpnode = New myTreeNode
-                tmpnode.Value = AllLevel
+                tmpnode.Value = NoExpandNodeValue
                 newnode.Nodes.Add(tmpnode)
                 ' Only root-level parents decide whether lines are shown.
                 If pnode Is Nothing AndAlso mIsTree = False Then

@@ -32,7 +32,7 @@ Public Class frmCondition
                 lblMessage.Text = ""    '在工具栏其他地方不显示内容。
         End Select
     End Sub
-    Public Sub New(ByVal viewflds As DataView, Optional ByVal strStatement As String = "", Optional ByVal unittypeid As Integer = 904, Optional ByVal tableid As Integer = 836, Optional ByVal highclass As Boolean = True, Optional ByVal onlyshowviewflds As Boolean = False)
+    Public Sub New(ByVal viewflds As DataView, Optional ByVal strStatement As String = "", Optional ByVal unittypeid As Integer = Def_UnitTypeID, Optional ByVal tableid As Integer = Def_TableID, Optional ByVal highclass As Boolean = True, Optional ByVal onlyshowviewflds As Boolean = False)
         Me.New(strStatement, unittypeid, tableid, highclass)
         ViewFields = viewflds
         If onlyshowviewflds Then
@@ -48,7 +48,7 @@ Public Class frmCondition
         End If
     End Sub
 
-    Public Sub New(Optional ByVal strStatement As String = "", Optional ByVal unittypeid As Integer = 904, Optional ByVal tableid As Integer = 836, Optional ByVal highclass As Boolean = True)
+    Public Sub New(Optional ByVal strStatement As String = "", Optional ByVal unittypeid As Integer = Def_UnitTypeID, Optional ByVal tableid As Integer = Def_TableID, Optional ByVal highclass As Boolean = True)
         MyBase.New()
 
         '该调用是 Windows 窗体设计器所必需的。

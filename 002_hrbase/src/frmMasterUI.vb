@@ -457,7 +457,7 @@ Public Class frmMasterUI
     Private Sub frmMasterUI_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The seven xGridFormat values are added in order, so the combo index equals the enum
         ' value used below.
-        For i As Integer = 0 To 6
+        For i As Integer = 0 To xGridFormat.xProfessional2
             cbXGridFormat.Items.Add(CType(i, xGridFormat).ToString)
         Next
     End Sub

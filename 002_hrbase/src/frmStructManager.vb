@@ -209,13 +209,13 @@ Public Class frmStructManager
             tv.SelectedNode = tv.GetNodeAt(New Point(e.X, e.Y))
             If tv.SelectedNode Is Nothing Then Return
             mnuDicard.Visible = Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)
-            mnuNewColl.Visible = OldPID = 1221 And (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode))
+            mnuNewColl.Visible = OldPID = StructUnitType_PID And (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode))
             ' Setting SelectedNode above raises AfterSelect first, so OldPID already matches the
             ' clicked node's depth when these checks run. New fields are offered only while the
             ' node has fewer than 90 children.
-            mnuNewItem.Visible = (OldPID = 1180) AndAlso (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)) AndAlso (tv.SelectedNode.GetNodeCount(False) < 90)
+            mnuNewItem.Visible = (OldPID = StructColl_PID) AndAlso (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)) AndAlso (tv.SelectedNode.GetNodeCount(False) < 90)
             mnuAdvance.Visible = mnuNewColl.Visible
-            If (OldPID = 1180) AndAlso (tv.SelectedNode.Index = 0) Then     '基本信息的系统指标只能显示不能删除
+            If (OldPID = StructColl_PID) AndAlso (tv.SelectedNode.Index = 0) Then     '基本信息的系统指标只能显示不能删除
                 mnuDelete.Visible = False
             Else
                 mnuDelete.Visible = True
@@ -229,15 +229,15 @@ Public Class frmStructManager
         Dim pid As Integer
 
         With e.Node
-            ' The node's depth decides which property list applies: root 1221, second level 1180,
-            ' deeper 1187. The list is reloaded only when the depth changes.
+            ' The node's depth decides which property list applies: a unit type at the root, a set
+            ' at the second level, an item deeper. The list is reloaded only when the depth changes.
             If .Parent Is Nothing Then
-                pid = 1221
+                pid = StructUnitType_PID
             Else
                 If .Parent.Parent Is Nothing Then
-                    pid = 1180
+                    pid = StructColl_PID
                 Else
-                    pid = 1187
+                    pid = StructItem_PID
                 End If
             End If
         End With

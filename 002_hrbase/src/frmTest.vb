@@ -46,7 +46,7 @@ Public Class frmTest
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim frm As frmCondition
-        frm = New frmCondition("", 904, 836, True)
+        frm = New frmCondition("", Def_UnitTypeID, Def_TableID, True)
         frm.ShowDialog(Me)
         TextBox2.Text = frm.Statement
         frm.Dispose()

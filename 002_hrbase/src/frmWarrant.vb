@@ -48,10 +48,10 @@ Public Class frmWarrant
         tvViews.Init_myTreeNode(ViewTypeList, dv, "name", "collect", "id", "", _
             "body", vbCrLf, False, "")
         tvViews.ExpandAll()
-        ' Only department items with flag=1 under collect 1155 are listed, and the department list
-        ' saves their values.
-        sfilter = "flag=1 and collectid=" & 1155.ToString
-        tvDepartMent.InitByRowFilter(1155, sfilter, "code;name", False, False, True)
+        ' Only department items with flag=1 under the department collect are listed, and the
+        ' department list saves their values.
+        sfilter = "flag=1 and collectid=" & CodeCollectID_Department.ToString
+        tvDepartMent.InitByRowFilter(CodeCollectID_Department, sfilter, "code;name", False, False, True)
         mf.Dispose()
     End Sub
 
