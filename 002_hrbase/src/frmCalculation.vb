@@ -290,7 +290,7 @@ Public Class frmCalculation
             ' non-empty value must also contain a param element with at least one row, or Rows(0)
             ' throws.
             If Value.Equals("") Then
-                sr = New StringReader("<calculation><param><unittype /><groupbyitem /><includesub /><includehistory /><calcutype /><calcuitem /><where /><keeplevel /></param><case><val /><cname /></case></calculation>")
+                sr = New StringReader(CalculationTemplate)
             Else
                 sr = New StringReader(Value)
             End If

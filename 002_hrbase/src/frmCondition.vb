@@ -152,7 +152,7 @@ nextstep:
         Dim sr As IO.StringReader
 
         If str = "" Then
-            sr = New IO.StringReader("<conditions><condition><lbracket /><fname /><operand /><val /><rbracket /><combine /><joinfield /><depict /></condition><param><unittype /><tableid /><includehistory /></param></conditions>") '空白模板
+            sr = New IO.StringReader(ConditionTemplate) '空白模板
             dsXml.ReadXml(sr)
             dsXml.Clear()
         Else

@@ -67,14 +67,7 @@ Public Class frmStatistic
 			dsXml = New DataSet
 
 			If Value.Equals("") Then
-				sr = New StringReader("<statistic>" _
-									  + "<param>" _
-									  + "<unittype /><stattypeonrow /><where />" _
-									  + "</param>" _
-									  + "<cond>" _
-									  + "<order /><condtype /><tbl /><cname /><depict /><condstring /><condxml /><stattype /><statitem /><statstr />" _
-									  + "</cond>" _
-									  + "</statistic>")
+				sr = New StringReader(StatisticTemplate)
 			Else
 				sr = New StringReader(Value)
 			End If

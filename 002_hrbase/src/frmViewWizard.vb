@@ -57,7 +57,7 @@ TryAgain:
             If value.Equals("") Then '新增模式
                 ' The template gives ReadXml the four tables and their columns. ClearDsXml then
                 ' removes the empty rows it creates, leaving the schema with no data.
-                ioStr = New StringReader("<view><fields><name /><tname /><show /><order /><sort /><isfilter /></fields><tables><name /><order /><includehistory /></tables><sqls><name /><sql /><type /></sqls><param><unittype /><issingleview /><leftjoin /><where /></param></view>")
+                ioStr = New StringReader(ViewTemplate)
                 dsXml.ReadXml(ioStr)
                 ClearDsXml()
                 chkLeftJoin.Checked = True

@@ -106,7 +106,7 @@ Public Class frmWarrant
             ' An empty warrant gets an empty skeleton so the warrant row always exists. The tree
             ' checks are then left as they are.
             If Value.Equals("") Then
-                source = New StringReader("<member><warrant><menulist /><viewlist /><departlist /></warrant></member>")
+                source = New StringReader(WarrantTemplate)
             Else
                 source = New StringReader(Value)
             End If

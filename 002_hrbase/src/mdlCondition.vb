@@ -89,7 +89,7 @@ Module mdlCondition
 
     Public Function GenerateConditionXml(ByVal unittype As Integer, ByVal fname As String, ByVal operand As String, ByVal val As String, ByVal depict As String) As String
         Dim ds As New DataSet
-        Dim sr As New StringReader("<conditions><condition><lbracket /><fname /><operand /><val /><rbracket /><combine /><joinfield /><depict /></condition><param><unittype /><tableid /><includehistory /></param></conditions>")
+        Dim sr As New StringReader(ConditionTemplate)
         ds.ReadXml(sr)
         sr.Close()
 
