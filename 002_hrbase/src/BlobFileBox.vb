@@ -9,7 +9,7 @@ Public Class BlobFileBox
     ''' <summary>
     ''' Keeps the control at least mHeight + 1 pixels high, that is 17 with the default of 16.
     ''' </summary>
-    Private Sub TreeViewBox_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub BlobFileBox_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If (Me.Height <= mHeight) Then
             Me.Height = mHeight + 1
         End If

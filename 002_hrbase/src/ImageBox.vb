@@ -123,14 +123,14 @@ Public Class ImageBox
 
     End Sub
 
-#Region "TreeView相关方法属性"
+#Region "ImageBox相关方法属性"
 
     Dim mHeight As Integer = 16 '控件的高度
     Private winStyle As Integer '控件的样式
     Private Const GWL_EXSTYLE As Integer = (-20) '控件的样式
     Private mReadOnly As Boolean = False
 
-    Private Sub TreeViewBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub ImageBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' Keeps the control at least mHeight + 1 (17) pixels high.
         If Me.Height <= mHeight Then Me.Height = mHeight + 1
     End Sub

@@ -190,7 +190,7 @@ Public Class PopupFormTextBox
         End If
     End Sub
 
-    Private Sub MemoTextBox_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub PopupFormTextBox_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         If Me.Height <= mHeight Then
             ' The control is kept at least 17 pixels high.
             Me.Height = mHeight + 1
@@ -205,13 +205,13 @@ Public Class PopupFormTextBox
         PopRefer(frmPop.Visible = False)
     End Sub
 
-    Private Sub MemoTextBox_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+    Private Sub PopupFormTextBox_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         If Me.Visible = False Then
             HideRefer()
         End If
     End Sub
 
-    Private Sub MemoTextbox_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub PopupFormTextBox_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         HideRefer()
     End Sub
 

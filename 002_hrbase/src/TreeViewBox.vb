@@ -646,7 +646,7 @@ Public Class TreeViewBox
         End Try
     End Sub
 
-    Private Sub _VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+    Private Sub TreeViewBox_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         If Not Visible Then HideTreeview()
     End Sub
 

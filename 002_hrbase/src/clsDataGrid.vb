@@ -39,7 +39,7 @@ Public Class DataGridMemoBoxColumn
         RollBack()
 
         '' Hide the ComboBox.
-        HideComboBox()
+        HideMemoBox()
 
         ' Release the Combo box.
         EndEdit()
@@ -50,7 +50,7 @@ Public Class DataGridMemoBoxColumn
     Protected Overrides Function Commit(ByVal DataSource As CurrencyManager, ByVal RowNum As Integer) As Boolean
 
         '' Hide the ComboBox.
-        HideComboBox()
+        HideMemoBox()
 
         ' Only update the model if the user changed the value.
         If Not InEdit Then
@@ -280,8 +280,8 @@ Public Class DataGridMemoBoxColumn
         Invalidate()
     End Sub
 
-    ' Hides the ComboBox.
-    Private Sub HideComboBox()
+    ' Hides the MemoBox.
+    Private Sub HideMemoBox()
         ' Hide the combo box, and if it had the focus,
         ' return the focus to the DataGrid.
         If MemoBox.Focused Then

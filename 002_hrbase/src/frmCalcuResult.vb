@@ -139,7 +139,7 @@ Public Class frmCalcuResult
     End Sub
 
     Function GetSql_Simple(ByVal drparam As DataRow) As String
-        Dim mastercoll, calcufiled, groupfield As String
+        Dim mastercoll, calcufield, groupfield As String
         Dim treefield As String
         Dim isnothistory As Boolean
         Dim myusingjoin As String = " inner join "
@@ -149,7 +149,7 @@ Public Class frmCalcuResult
         mastertable = GetMasterCollName(drparam("unittype"))
 
         groupfield = drparam("groupbyitem") '统计分组的字段名称
-        calcufiled = drparam("calcuitem")  '统计字段名称
+        calcufield = drparam("calcuitem")  '统计字段名称
         calculationType = drparam("calcutype") '统计方式：求和，平均... 
         isnothistory = drparam("includehistory") = "True"
 
@@ -171,10 +171,10 @@ Public Class frmCalcuResult
             selectid &= _
             String.Format("count(distinct {0}.id) as calcudata", mastertable)
         Else
-            selectid += drparam("calcutype") + AddBracket(calcufiled) + " as calcudata"
+            selectid += drparam("calcutype") + AddBracket(calcufield) + " as calcudata"
             ' An average rolled up over sub-levels needs each item's sum and count.
-            If calculationType = "avg" Then selectid &= ",sum" & AddBracket(calcufiled) & " as calcusum,count" & AddBracket(calcufiled) & " as calcucount"
-            Dim s As String = Split(calcufiled, ".")(0)
+            If calculationType = "avg" Then selectid &= ",sum" & AddBracket(calcufield) & " as calcusum,count" & AddBracket(calcufield) & " as calcucount"
+            Dim s As String = Split(calcufield, ".")(0)
             If myjoinlist.IndexOf(s) = -1 Then
                 sql &= myusingjoin & AddSpace(s) & String.Format("on {0}.id={1}.pid ", mastertable, s)
                 If Not isnothistory Then

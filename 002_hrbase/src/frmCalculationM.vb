@@ -43,7 +43,7 @@ Public Class frmCalculationM
         tv.Init(CalcuTypeList, dv, "name", "collect", "", vbCrLf, True, "simple=" & simple.ToString)
     End Sub
 
-    Private Sub frmConditionM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
+    Private Sub frmCalculationM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
 
         If Me.Text = "打开统计模板" Then
             bOpen.Visible = True

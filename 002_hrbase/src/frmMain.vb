@@ -136,7 +136,7 @@ Focus:          '设置焦点
     End Sub
 
     '----------------------------------------------------------------------------------------------
-    Private Sub MenuItem3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+    Private Sub mnuAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         Dim frm As New frmAbout
         frm.ShowDialog(Me)
     End Sub

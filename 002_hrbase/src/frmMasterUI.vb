@@ -590,7 +590,7 @@ Public Class frmMasterUI
     End Sub
 #End Region
 
-#Region "даны"
+#Region "数据菜单"
     Private Sub mnuDiscardAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDiscardAll.Click
         If ViewName = "" Then Exit Sub
         dsData.RejectChanges()

@@ -131,7 +131,7 @@ Partial Public Class frmOptions
                         Dim t As DataGridTextBoxColumn = myGridStyle.AddXGridTextBoxColumns("函数名称", "fname", gridStyleF, HorizontalAlignment.Left, "", Not UserIsAdmin, 100)
                         ' The handler is attached only when the name column is editable. It locks
                         ' the name on "自定义函数" rows, which are edited through frmUdFunction.
-                        If Not t.ReadOnly Then AddHandler t.TextBox.GotFocus, AddressOf _GotFocus
+                        If Not t.ReadOnly Then AddHandler t.TextBox.GotFocus, AddressOf FunctionName_GotFocus
 
                         myGridStyle.AddXGridMemoBoxColumns("函数说明", "fmemo", gridStyleF, HorizontalAlignment.Left, "", Not UserIsAdmin, 160)
                         ' This list is split on ";". The category lists above are split on line
@@ -197,12 +197,12 @@ Partial Public Class frmOptions
         MsgBox("success")
     End Sub
 
-    Private Sub _GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim dg As TextBox = CType(sender, TextBox)
+    Private Sub FunctionName_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim txt As TextBox = CType(sender, TextBox)
         If dgFunction.Item(dgFunction.CurrentRowIndex, 0).equals("自定义函数") Then
-            dg.ReadOnly = True
+            txt.ReadOnly = True
         Else
-            dg.ReadOnly = False
+            txt.ReadOnly = False
         End If
     End Sub
 #End Region

@@ -4,8 +4,8 @@ Imports Microsoft.ApplicationBlocks.Data
 
 Public Class frmRelate
     Private Const RelateCaret As String = " <--> "
-    Private Const MuiltRelateMessage As String = "为了保存变动信息，常将变动情况放入子集中，但有时也需要在主集中看到当前信息，（例如部门，既需要记录历史变动情况，又要在主集看到当前部门）。这样就会做两次工作：在子集中进行数据变动后，再对主集中的相关指标项进行修改。通过设置关联，可以做到在对子集进行变动后，数据即时更新到主集中去，这样只需一步即可。但同时，主集中的该指标项不再允许直接修改。"
-    Private Const SigleRelateMessage As String = "要求在录入身份证号后，由身份证号生成出生日期、性别、年龄，或者由进单位时间生成工龄等，可以通过指标集内部关联来实现。"
+    Private Const MultiRelateMessage As String = "为了保存变动信息，常将变动情况放入子集中，但有时也需要在主集中看到当前信息，（例如部门，既需要记录历史变动情况，又要在主集看到当前部门）。这样就会做两次工作：在子集中进行数据变动后，再对主集中的相关指标项进行修改。通过设置关联，可以做到在对子集进行变动后，数据即时更新到主集中去，这样只需一步即可。但同时，主集中的该指标项不再允许直接修改。"
+    Private Const SingleRelateMessage As String = "要求在录入身份证号后，由身份证号生成出生日期、性别、年龄，或者由进单位时间生成工龄等，可以通过指标集内部关联来实现。"
     Private dt As DataTable
 
     Public Sub New()
@@ -30,7 +30,7 @@ Public Class frmRelate
             .ValueMember = "id"
             .DataSource = GetUnitTypeDataTable()
         End With
-        Me.Label1.Text = MuiltRelateMessage
+        Me.Label1.Text = MultiRelateMessage
         Me.Button1.Enabled = UserIsAdmin
         Me.Button2.Enabled = UserIsAdmin
     End Sub
@@ -254,10 +254,10 @@ Public Class frmRelate
         e.Button.Pushed = True
         If e.Button.ImageIndex = IMG_SINGLEFORM Then
             Me.ToolBar1.Buttons(1).Pushed = False
-            Me.Label1.Text = SigleRelateMessage
+            Me.Label1.Text = SingleRelateMessage
         ElseIf e.Button.ImageIndex = IMG_MULTIFORM Then
             Me.ToolBar1.Buttons(0).Pushed = False
-            Me.Label1.Text = MuiltRelateMessage
+            Me.Label1.Text = MultiRelateMessage
         End If
 
         cbUnitType_SelectedIndexChanged(Nothing, Nothing)

@@ -419,7 +419,7 @@ Public Class frmStatistic
 
 		Dim str As String
 		Dim i, j As Integer
-		Dim bRowTyle As Boolean = Me.rbStatTypeOnRow.Checked
+		Dim bRowType As Boolean = Me.rbStatTypeOnRow.Checked
 
 		'循环
 		Dim dvRows, dvCols As DataView
@@ -438,7 +438,7 @@ Public Class frmStatistic
 			dr = dtFrame.NewRow()
 			dr("项目") = dvRows(j)("cname")
 			For i = 0 To dvCols.Count - 1
-				If bRowTyle Then
+				If bRowType Then
 					str = CStr(dvRows(j)("statstr"))
 				Else
 					str = CStr(dvCols(i)("statstr"))

@@ -13,7 +13,7 @@ Public Class frmTest
         GenerateProcedure(TextBox1.Text)
     End Sub
 
-    Private Sub frm1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim dv As DataView
         Me.PopupFormTextBox1.PopupFormClassName = "hr_base.frmFormula"
         Me.PopupFormTextBox1.ShowModelForm = False

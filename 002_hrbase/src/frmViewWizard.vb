@@ -306,7 +306,7 @@ ErrHandler:
         End If
         If tvStructItem.SelectedNode Is Nothing Then Return
         '保存上一个选择项状态
-        WriteItemStateToDataset_SingleView_Fasle()
+        WriteItemStateToDataset_SingleView_False()
         '初始化集合项
         AddListItem(lbShowFields, Split(tvStructItem.SelectedNode.Tag, vbCrLf)(0), ";")
         ' A set with no fields splits into one empty string; that placeholder item is removed.
@@ -346,7 +346,7 @@ ErrHandler:
         dvFields.Table.AcceptChanges()
     End Sub
 
-    Private Sub WriteItemStateToDataset_SingleView_Fasle()
+    Private Sub WriteItemStateToDataset_SingleView_False()
         If lbShowFields.Tag Is Nothing Then Return
         Dim sTableName As String = lbShowFields.Tag.ToString
         If sTableName.Equals("") Then Return
@@ -717,8 +717,8 @@ ErrHandler:
         If strwherexml.Equals("") Then Return vbCrLf + " FROM " + tblname
 
 
-        Dim l_var As String = ""
-        Dim fieldname As String, w_var As String
+        Dim strWhere As String = ""
+        Dim fieldname As String, strFrom As String
         Dim tables As New ArrayList
         Dim leftjoin As String
         If chkLeftJoin.Checked = True Then
@@ -742,16 +742,16 @@ ErrHandler:
                 fieldname = Split(dr("joinfield"), ".")(0)
                 ' A condition with a joinfield becomes a subquery on codeitem, as in "T02.B in
                 ' (select id from codeitem where ...)". A plain condition compares fname directly.
-                l_var += AddSpace(dr("lbracket")) + mBase.GetText(dr("joinfield")) + " in " + AddBracket("select id from codeitem where" + AddSpace(dr("fname")) + dr("operand") + dr("val")) + dr("rbracket") + AddSpace(dr("combine"))
+                strWhere += AddSpace(dr("lbracket")) + mBase.GetText(dr("joinfield")) + " in " + AddBracket("select id from codeitem where" + AddSpace(dr("fname")) + dr("operand") + dr("val")) + dr("rbracket") + AddSpace(dr("combine"))
             Else
                 fieldname = Split(dr("fname"), ".")(0)
-                l_var += AddSpace(dr("lbracket")) + dr("fname") + dr("operand") + dr("val")
+                strWhere += AddSpace(dr("lbracket")) + dr("fname") + dr("operand") + dr("val")
                 ' For sets not ending in "01", "and T.status=1" goes inside the condition's
                 ' brackets unless history is included.
                 If Not blnNoWhere And Not Strings.Right(fieldname, 2) = "01" Then
-                    l_var += " and " + fieldname + ".status=1"
+                    strWhere += " and " + fieldname + ".status=1"
                 End If
-                l_var += dr("rbracket") + AddSpace(dr("combine"))
+                strWhere += dr("rbracket") + AddSpace(dr("combine"))
             End If
 
             ' Each set not ending in "01" that a condition names is joined once.
@@ -768,29 +768,29 @@ ErrHandler:
                 ' Each join links master id to the set's pid, for example " left join T05 on
                 ' T01.id=T05.pid  and T05.status=1". status=1 is omitted only for the set checked
                 ' in lbIncludeHistoryTables.
-                w_var += leftjoin + tables.Item(i) + " on " + mastertble + ".id=" + tables.Item(i) + ".pid "
+                strFrom += leftjoin + tables.Item(i) + " on " + mastertble + ".id=" + tables.Item(i) + ".pid "
                 Dim intindex As Integer = lbIncludeHistoryTables.FindString(tables.Item(i))
                 If intindex <= -1 OrElse Not lbIncludeHistoryTables.GetItemChecked(intindex) Then
-                    w_var += " and " + tables.Item(i) + ".status=1"
+                    strFrom += " and " + tables.Item(i) + ".status=1"
                 End If
             Next
         End If
         ' Joins the target set itself when it is not the master and no condition has already
         ' joined it.
         If mastertble <> tblname AndAlso tables.IndexOf(tblname) = -1 Then
-            w_var += leftjoin + tblname + " on " + mastertble + ".id=" + tblname + ".pid "
+            strFrom += leftjoin + tblname + " on " + mastertble + ".id=" + tblname + ".pid "
         End If
-        w_var = mastertble & w_var
+        strFrom = mastertble & strFrom
         ' Drops the last 4 characters of the condition text, expecting them to be the combine word
         ' appended after the final condition.
-        Return vbCrLf + " FROM " & w_var & vbCrLf & " WHERE " & Strings.Left(l_var, Len(l_var) - 4)
+        Return vbCrLf + " FROM " & strFrom & vbCrLf & " WHERE " & Strings.Left(strWhere, Len(strWhere) - 4)
     End Function
 
     Private Function GetFromAndWhereByXml_SingleView_True(ByVal tblname As String, ByVal strwherexml As String) As String
-        Dim l_var As String = ""
+        Dim strWhere As String = ""
         Dim tables As New ArrayList
         '下面变量不赋初值
-        Dim w_var As String
+        Dim strFrom As String
 
         Dim mastertble As String = Strings.Left(tblname, 1) + "01"  '二级仅一级指标即一级指标集必须在where条件或多表视图查询时
         Dim leftjoin As String
@@ -830,14 +830,14 @@ ErrHandler:
                 dr = dv(i)
                 If mBase.GetText(dr("joinfield")) <> "" Then
                     fieldname = Split(dr("joinfield"), ".")(0)
-                    l_var += AddSpace(dr("lbracket")) + mBase.GetText(dr("joinfield")) + " in " + AddBracket("select id from codeitem where" + AddSpace(dr("fname")) + dr("operand") + dr("val")) + dr("rbracket") + AddSpace(dr("combine"))
+                    strWhere += AddSpace(dr("lbracket")) + mBase.GetText(dr("joinfield")) + " in " + AddBracket("select id from codeitem where" + AddSpace(dr("fname")) + dr("operand") + dr("val")) + dr("rbracket") + AddSpace(dr("combine"))
                 Else
                     fieldname = Split(dr("fname"), ".")(0)
-                    l_var += AddSpace(dr("lbracket")) + dr("fname") + dr("operand") + dr("val")
+                    strWhere += AddSpace(dr("lbracket")) + dr("fname") + dr("operand") + dr("val")
                     If Not blnNoWhere And Not fieldname = mastertble Then
-                        l_var += " and " + fieldname + ".status=1"
+                        strWhere += " and " + fieldname + ".status=1"
                     End If
-                    l_var += dr("rbracket") + AddSpace(dr("combine"))
+                    strWhere += dr("rbracket") + AddSpace(dr("combine"))
                 End If
 
 
@@ -851,22 +851,22 @@ ErrHandler:
         If tables.Count > 0 Then
             Dim i As Integer
             For i = 0 To tables.Count - 1
-                w_var += leftjoin + tables.Item(i) + " on " + mastertble + ".id=" + tables.Item(i) + ".pid "
+                strFrom += leftjoin + tables.Item(i) + " on " + mastertble + ".id=" + tables.Item(i) + ".pid "
                 Dim intindex As Integer = lbIncludeHistoryTables.FindString(tables.Item(i))
                 If intindex <= -1 OrElse Not lbIncludeHistoryTables.GetItemChecked(intindex) Then
-                    w_var += " and " + tables.Item(i) + ".status=1"
+                    strFrom += " and " + tables.Item(i) + ".status=1"
                 End If
             Next
         End If
-        ' w_var starts as Nothing, which string concatenation treats as empty, so with no joins
+        ' strFrom starts as Nothing, which string concatenation treats as empty, so with no joins
         ' the FROM clause is just the master set.
-        w_var = mastertble & w_var
+        strFrom = mastertble & strFrom
         ' Without conditions no WHERE clause is emitted.
-        If l_var <> "" Then
-            l_var = vbCrLf & " WHERE " & Strings.Left(l_var, Len(l_var) - 4)
+        If strWhere <> "" Then
+            strWhere = vbCrLf & " WHERE " & Strings.Left(strWhere, Len(strWhere) - 4)
         End If
 
-        Return vbCrLf & " FROM " & w_var & l_var
+        Return vbCrLf & " FROM " & strFrom & strWhere
     End Function
     Private Sub linkNext_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkNext.LinkClicked
         ' An empty list leaves the user on step 1.
@@ -879,7 +879,7 @@ ErrHandler:
         Else
             ' In multi mode this also saves the set currently shown, which AfterSelect only saves
             ' when the selection moves.
-            WriteItemStateToDataset_SingleView_Fasle()
+            WriteItemStateToDataset_SingleView_False()
         End If
         '将所选指标集加入列表框.
         lbTables.Items.Clear()
