@@ -49,7 +49,7 @@ Partial Class frmMain
     Friend WithEvents mnuSetAlarm As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuInputTemplate As System.Windows.Forms.MenuItem
     Friend WithEvents mnuWindowCascade As System.Windows.Forms.MenuItem
     Friend WithEvents mnuWindowTileHorizontal As System.Windows.Forms.MenuItem
     Friend WithEvents mnuWindowTileVertical As System.Windows.Forms.MenuItem
@@ -75,7 +75,7 @@ Partial Class frmMain
         Me.mnuMember = New System.Windows.Forms.MenuItem
         Me.MenuItem14 = New System.Windows.Forms.MenuItem
         Me.mnuSetAlarm = New System.Windows.Forms.MenuItem
-        Me.MenuItem7 = New System.Windows.Forms.MenuItem
+        Me.mnuInputTemplate = New System.Windows.Forms.MenuItem
         Me.menu1 = New System.Windows.Forms.MenuItem
         Me.mnuMaster = New System.Windows.Forms.MenuItem
         Me.MenuItem8 = New System.Windows.Forms.MenuItem
@@ -139,7 +139,7 @@ Partial Class frmMain
         'menuBase
         '
         Me.menuBase.Index = 1
-        Me.menuBase.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuCodeCollect, Me.mnuCodeManager, Me.MenuItem5, Me.mnuStructManager, Me.MenuItem2, Me.mnuOptions, Me.mnuMember, Me.MenuItem14, Me.mnuSetAlarm, Me.MenuItem7})
+        Me.menuBase.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuCodeCollect, Me.mnuCodeManager, Me.MenuItem5, Me.mnuStructManager, Me.MenuItem2, Me.mnuOptions, Me.mnuMember, Me.MenuItem14, Me.mnuSetAlarm, Me.mnuInputTemplate})
         Me.menuBase.Text = "基础设置(&B)"
         '
         'mnuCodeCollect
@@ -187,10 +187,10 @@ Partial Class frmMain
         Me.mnuSetAlarm.Index = 8
         Me.mnuSetAlarm.Text = "预警设置(&Y)"
         '
-        'MenuItem7
+        'mnuInputTemplate
         '
-        Me.MenuItem7.Index = 9
-        Me.MenuItem7.Text = "录入模板设置"
+        Me.mnuInputTemplate.Index = 9
+        Me.mnuInputTemplate.Text = "录入模板设置"
         '
         'menu1
         '

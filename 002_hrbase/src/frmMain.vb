@@ -184,8 +184,8 @@ Focus:          '设置焦点
     End Sub
 
     '------------------------------------------------------------------------------------------------------
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
-        CreateForm(GetType(frm1))
+    Private Sub mnuInputTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInputTemplate.Click
+        CreateForm(GetType(frmInputTemplate))
     End Sub
 
     '------------------------------------------------------------------------------------------------------

@@ -5,7 +5,7 @@ Public Class TemplateTests
     <Fact>
     Public Sub DroppedFieldIsFramedMovedAndResizedByAHandle()
         LoginSa()
-        Dim frm As New frm1
+        Dim frm As New frmInputTemplate
         frm.Show()
         Try
             Dim node As myTreeNode = Nothing

@@ -1,6 +1,6 @@
 Imports hr_base.csharpdll
 
-Partial Public Class frm1
+Partial Public Class frmInputTemplate
 
     Public Sub New()
         MyBase.New()

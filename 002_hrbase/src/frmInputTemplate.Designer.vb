@@ -1,4 +1,4 @@
-Partial Public Class frm1
+Partial Public Class frmInputTemplate
     Inherits System.Windows.Forms.Form
 
     'Form 重写 Dispose，以清理组件列表。
@@ -220,7 +220,7 @@ Partial Public Class frm1
         '
         Me.tCancel.Text = "取消"
         '
-        'frm1
+        'frmInputTemplate
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 14)
         Me.ClientSize = New System.Drawing.Size(696, 450)
@@ -230,7 +230,7 @@ Partial Public Class frm1
         Me.DockPadding.Bottom = 1
         Me.DockPadding.Left = 2
         Me.DockPadding.Right = 2
-        Me.Name = "frm1"
+        Me.Name = "frmInputTemplate"
         Me.Text = "定义录入模板"
         Me.Panel1.ResumeLayout(False)
         Me.Panel2.ResumeLayout(False)
