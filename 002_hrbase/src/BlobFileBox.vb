@@ -51,7 +51,7 @@ Public Class BlobFileBox
             ' Read-only shifts pnlEdit right so only its first linkDisplay.Width pixels stay
             ' inside the control, and linkDisplay sits there.
             If Value Then
-                Me.pnlEdit.Left = CInt(Me.Width - Me.linkDisplay.Width)
+                Me.pnlEdit.Left = Me.Width - Me.linkDisplay.Width
             Else
                 Me.pnlEdit.Left = Me.Width - Me.pnlEdit.Width
             End If
@@ -70,8 +70,7 @@ Public Class BlobFileBox
             ' ImportFile stores the file bytes, then the type byte, then one zero byte, because
             ' the bound len + 1 gives len + 2 elements. A 1000-byte file gives a 1002-byte value
             ' with the type byte at index 1000.
-            Dim filetype As Byte = CByte(buffer(completeCount - 2))
-            Dim mAssembly As AssemblyInfo = New AssemblyInfo()
+            Dim filetype As Byte = buffer(completeCount - 2)
             'get the path of the current application
             Dim tempFilePath As String = IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "temp." & GetFileExtendName(filetype))
             Dim fs As FileStream = New FileStream(tempFilePath, FileMode.Create)
@@ -152,7 +151,6 @@ Public Class BlobFileBox
     ''' </summary>
     Private Function GetFileType(ByVal filename As String) As Byte
         Dim ext As String = Microsoft.VisualBasic.Right(filename, 3).ToLower
-        Dim t As Byte
         Select Case ext
             Case "doc"
                 Return filetype.doc
@@ -161,7 +159,7 @@ Public Class BlobFileBox
             Case "pdf"
                 Return filetype.pdf
         End Select
-        Return t
+        Return 0
     End Function
 
     ''' <summary>

@@ -716,7 +716,7 @@ Public Class DataGridNotNullBoolColumn    ' rapper.........غلف رقاىق
                 If .Type = DataGrid.HitTestType.Cell AndAlso DirectCast(Me.DataGridTableStyle.GridColumnStyles(.Column), System.Object).Equals(Me) Then
                     ' Both the column and the cell test out as this column.
                     ' Safe to manipulate the data in the underlying data store.
-                    grid(.Row, .Column) = CType(Not CType(grid(.Row, .Column), Boolean), Object)
+                    grid(.Row, .Column) = Not CType(grid(.Row, .Column), Boolean)
                 End If
             Catch ex As Exception
             End Try

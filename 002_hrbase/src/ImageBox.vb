@@ -236,7 +236,7 @@ Public Class ImageBox
             memory = New IO.MemoryStream()
             Me.Picture1.Image.Save(memory, Me.Picture1.Image.RawFormat)
             Dim data As Byte() = memory.ToArray()
-            Dim size As Object = data.Length
+            Dim size As Integer = data.Length
 
             ' MaxImageSize is compared in bytes and shown in KB, divided by 1024.
             If size > MaxImageSize Then
@@ -319,7 +319,7 @@ Public Class ImageBox
             .Top = reOwner.Y + reOwner.Height + 1
             If Not keepsize Then
                 ' The pop-up is never narrower than the control or the edit panel plus 16.
-                Dim c As Object = Math.Max(reOwner.Width, pnlEdit.Width + 16)
+                Dim c As Integer = Math.Max(reOwner.Width, pnlEdit.Width + 16)
                 If hasData Then
                     .Width = Math.Max(Picture1.Width + 1, c)
                 Else

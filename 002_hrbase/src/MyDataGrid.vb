@@ -22,7 +22,7 @@ Public Class MyDataGrid
 
     Private Sub MyDataGrid_MouseUp(ByVal sender As Object, ByVal e As Forms.MouseEventArgs) Handles MyBase.MouseUp
         ' Only a right click on a column header, and only when CanMoveRow is set, shows the menu.
-        If CType(e.Button, Windows.Forms.MouseButtons) = Windows.Forms.MouseButtons.Right And CanMoveRow Then
+        If e.Button = Windows.Forms.MouseButtons.Right And CanMoveRow Then
             Dim myHitTestInfo As HitTestInfo = Me.HitTest(e.X, e.Y)
             If myHitTestInfo.Type = HitTestType.ColumnHeader Then
                 mnuPop.Show(Me, New Point(e.X, e.Y))
@@ -94,7 +94,7 @@ Public Class MyDataGrid
     End Sub
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
 
-        If CanMoveRow AndAlso CType(e.Button, Windows.Forms.MouseButtons) = Windows.Forms.MouseButtons.Left Then
+        If CanMoveRow AndAlso e.Button = Windows.Forms.MouseButtons.Left Then
 
             ' first test to see what is clicked on
             Dim myHitTestInfo As HitTestInfo = Me.HitTest(e.X, e.Y)

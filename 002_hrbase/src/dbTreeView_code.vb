@@ -68,7 +68,7 @@ Public Class dbTreeView_CodeItem
             End If
         Next
         ' Only a depth of 1 gives a flat list, which hides lines and plus/minus signs.
-        mIsTree = CType(If(KeepLevel = 1, False, True), Boolean)
+        mIsTree = KeepLevel <> 1
     End Sub
 
     Private Sub FillTree(ByRef pnode As myTreeNode, ByVal filter As String)

@@ -356,7 +356,7 @@ Public Class frmCalculation
                             ' item that starts with the saved text is the one checked.
                             Dim iIndex As Integer = lbGroupbyItem.FindString(dr("val").ToString)
                             If iIndex > -1 Then
-                                lbGroupbyItem.SetItemChecked(CInt(iIndex), True)
+                                lbGroupbyItem.SetItemChecked(iIndex, True)
                             End If
                         Next
                     End If
@@ -537,7 +537,7 @@ Public Class frmCalculation
         ElseIf lbGroupbyItem.Visible AndAlso lbGroupbyItem.Items.Count > 0 Then
             'listbox全选
             For i As Integer = 0 To lbGroupbyItem.Items.Count - 1
-                lbGroupbyItem.SetItemChecked(CInt(i), bCheck)
+                lbGroupbyItem.SetItemChecked(i, bCheck)
             Next
         End If
 

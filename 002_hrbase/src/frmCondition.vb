@@ -435,15 +435,15 @@ err_:
                 If Not (Ctrl_ Is Nothing) Then drv.Item("depict") += "," & Ctrl_.Text & "之间"
                 Select Case CInt(pnlField.Tag)
                     Case EditType.IntegerTextBox, EditType.NumericTextBox
-                        drv.Item("val") = CStr(Ctrl.Text)
+                        drv.Item("val") = Ctrl.Text
                         If Not (Ctrl_ Is Nothing) Then drv.Item("val") += " and " & Ctrl_.Text
                     Case EditType.StringTextBox, EditType.MemoTextBox
-                        drv.Item("val") = "'" & Replace(CStr(Ctrl.Text), "'", "''") & "'"
+                        drv.Item("val") = "'" & Replace(Ctrl.Text, "'", "''") & "'"
                         If Not (Ctrl_ Is Nothing) Then drv.Item("val") += " and '" & Replace(Ctrl_.Text, "'", "''") & "'"
                     Case EditType.myComboBox  '文本
-                        drv.Item("val") = "'" & Replace(CStr(Ctrl.Text), "'", "''") & "'"
+                        drv.Item("val") = "'" & Replace(Ctrl.Text, "'", "''") & "'"
                     Case EditType.myDTPicker  '时间
-                        drv.Item("val") = "'" & Replace(CStr(Ctrl.Text), "'", "''") & "'"
+                        drv.Item("val") = "'" & Replace(Ctrl.Text, "'", "''") & "'"
                         If Not (Ctrl_ Is Nothing) Then drv.Item("val") += " and '" & Replace(Ctrl_.Text, "'", "''") & "'"
                     Case EditType.TreeViewBox  '代码
                         intCodeItemID = CInt(CType(Ctrl, TreeViewBox).Value)

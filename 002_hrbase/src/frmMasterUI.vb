@@ -326,7 +326,7 @@ Public Class frmMasterUI
             Dim relationPID As DataColumn
             For i = 1 To tblarray.Count - 1
                 relationPID = dsData.Tables(tblarray.Item(i)).Columns("pid")
-                Dim dr As New DataRelation(GetStructItemName(CType(tblarray, ArrayList)(i)), relationID, relationPID)
+                Dim dr As New DataRelation(GetStructItemName(tblarray(i)), relationID, relationPID)
                 dsData.Relations.Add(dr)
             Next
         End If

@@ -147,7 +147,7 @@ Public Class frmRelate
             Err.Clear()
             ExecuteNonQuery("alter" & condstr, CommandType.Text)
         End If
-        Dim relastring
+        Dim relastring As String
         If Err.Number = 0 Then
             relastring = Me.tvLeft.SelectedNode.Text & RelateCaret & Me.tvRight.SelectedNode.Text
             AddRelate(relastring, triggername, strRelativeFld, strLocalFld)
@@ -160,7 +160,7 @@ Public Class frmRelate
     End Sub
 
     Private Sub AddRelate(ByVal relastring As String, ByVal triggername As String, ByVal origfld As String, ByVal destfld As String)
-        Dim cmdText As Object
+        Dim cmdText As String
         Dim sqlparams() As SqlParameter
         cmdText = "insert relate (unittype,relastring,trigname,origfld,destfld) values (@unittype,@relastring,@trigname,@origfld,@destfld)"
         ReDim sqlparams(4)

@@ -8,9 +8,7 @@ Public Class frmStructManager
         '该调用是 Windows 窗体设计器所必需的。
         InitializeComponent()
 
-        Dim TB As ToolBar = ToolBar1
-        SetToolbarImage_frmStructManager(TB)
-        ToolBar1 = TB
+        SetToolbarImage_frmStructManager(Me.ToolBar1)
     End Sub
 
     Private xStructM As New StructManager

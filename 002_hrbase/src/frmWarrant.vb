@@ -28,7 +28,7 @@ Public Class frmWarrant
         Dim sfilter As String
         Dim mf As New frmMain
         Dim mmi, smi As MenuItem
-        Dim mtn, smtn As TreeNode
+        Dim mtn As TreeNode
         For Each mmi In mf.Menu.MenuItems
             If mmi.Text.EndsWith(")") AndAlso _
                 Not mmi.MdiList AndAlso Not mmi.Text.StartsWith("帮助") AndAlso Not mmi.Text.StartsWith("操作") Then
@@ -37,7 +37,7 @@ Public Class frmWarrant
                 mtn = tvMenus.Nodes.Add(Microsoft.VisualBasic.Left(mmi.Text, Len(mmi.Text) - 4))
                 For Each smi In mmi.MenuItems
                     If smi.Text.EndsWith(")") Then
-                        smtn = mtn.Nodes.Add(Microsoft.VisualBasic.Left(smi.Text, Len(smi.Text) - 4))
+                        mtn.Nodes.Add(Microsoft.VisualBasic.Left(smi.Text, Len(smi.Text) - 4))
                     End If
                 Next
             End If

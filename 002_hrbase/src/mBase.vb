@@ -47,7 +47,7 @@ Module mBase
         Dim s As String(), res As String
         s = Split(dispmember, SPLITSTRING)
 
-        For i As Integer = 0 To CType(s.Length - 1, Integer)
+        For i As Integer = 0 To s.Length - 1
             res = CType(res & IIf(i > 0, LINKSTRING, "") & dr.Item(s(i)), String)
         Next
         Return res
@@ -57,7 +57,7 @@ Module mBase
         Dim s As String(), res As String
         s = Split(dispmember, SPLITSTRING)
 
-        For i As Integer = 0 To CType(s.Length - 1, Integer)
+        For i As Integer = 0 To s.Length - 1
             res = CType(res & IIf(i > 0, LINKSTRING, "") & dr.Item(s(i)), String)
         Next
         Return res

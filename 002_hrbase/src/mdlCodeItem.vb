@@ -18,7 +18,7 @@ Module mdlCodeItem
         If fullpath <> "" Then
             If Not includeSelf Then fullpath = fullpath & "_"
             Dim drs As DataRow() = cBase.GetDataTable("codeitem", False, True).Select("fullpath like '" & fullpath & "%'")
-            For i As Integer = 0 To CType(drs.Length - 1, Integer)
+            For i As Integer = 0 To drs.Length - 1
                 res = res & "," & drs(i)("id").ToString
             Next
 

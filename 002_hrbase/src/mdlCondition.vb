@@ -49,7 +49,7 @@ Module mdlCondition
 
         Next
         fromsql = tblname & join
-        Return (SQL_SPLITSTRING & FromString + fromsql + SQL_SPLITSTRING + WhereString + Left(CType(strcondition, String), Len(strcondition) - 4))
+        Return (SQL_SPLITSTRING & FromString + fromsql + SQL_SPLITSTRING + WhereString + Left(strcondition, Len(strcondition) - 4))
     End Function
 
     Private Function GetCombineCondition(ByVal strXml As String, ByVal origXml As String) As DataTable
@@ -80,7 +80,7 @@ Module mdlCondition
         End If
         If origSql.IndexOf(OrderbyString) > 0 Then
             ss = Split(origSql, SQL_SPLITSTRING)
-            ss(2) = CType(ss(2) + newCondition, String)
+            ss(2) = ss(2) + newCondition
             Return Join(ss, SQL_SPLITSTRING)
         Else
             Return origSql & newCondition

@@ -49,9 +49,7 @@ Module mdlSqlDmo
         Return str
     End Function '构建一个字段的定义串
     Public Function Bracket(ByVal Value As String) As String
-        Dim str As String
-        str = "[" & Value & "]"
-        Return str
+        Return "[" & Value & "]"
     End Function
 #End Region
 #Region "更新数据结构"

@@ -45,9 +45,7 @@ Friend Module mdlStructItem
     End Function
 
     Public Function GetStructItemTypeID(ByVal fname As String) As mdlConst.EditType
-        Dim objType As mdlConst.EditType
-        objType = mBase.GetInt(GetStructItemData(fname, "type"))
-        Return objType
+        Return mBase.GetInt(GetStructItemData(fname, "type"))
     End Function
 
     Public Function GetStructItemSmallType(ByVal fname As String) As String
@@ -267,7 +265,7 @@ Friend Module mdlStructItem
     Public Function FullDataTypeByFname(ByVal fname As String) As String
         Dim dr As DataRow
         Dim dataType, fullType As String
-        Dim objType As Object
+        Dim objType As Integer
         objType = mBase.GetInt(GetStructItemData(fname, "type"))
         ' An unknown type throws here. Decimal with flen 18 and fdec 2 gives "decimal(18,2)",
         ' and varchar with flen 50 gives "varchar(50)".
