@@ -37,7 +37,7 @@ Public Class BlobFileBox
     ''' Must be called before any link is used, because every query builds its table, column and id
     ''' from these three values.
     ''' </summary>
-    Public Sub SetBolbInfo(ByVal id As Integer, ByVal tablename As String, ByVal fieldname As String)
+    Public Sub SetBlobInfo(ByVal id As Integer, ByVal tablename As String, ByVal fieldname As String)
         Me.ID = id : Me.FieldName = fieldname : Me.TableName = tablename
     End Sub
 

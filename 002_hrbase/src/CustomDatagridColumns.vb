@@ -575,7 +575,7 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
     ''' </summary>
     Protected Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal AlignToRight As Boolean)
         ' Get the text to be displayed in this column's cell
-        Dim Text As String = "(...)"
+        Dim Text As String = ShowMemoText
         ' Call the overload of Paint that will draw the text
         PaintText(g, Bounds, Text, AlignToRight)
     End Sub
@@ -583,7 +583,7 @@ Public Class DataGridPopFormBoxColumn    ' rapper.........غلف رقاىق
     ' Draws the string inside the cell
     Protected Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         ' Get the text to be displayed in this column's cell
-        Dim Text As String = "(...)"
+        Dim Text As String = ShowMemoText
         ' Call the overload of Paint that will draw the text
         PaintText(g, Bounds, Text, BackBrush, ForeBrush, AlignToRight)
 

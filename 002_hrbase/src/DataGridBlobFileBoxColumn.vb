@@ -28,7 +28,6 @@ Public Class DataGridBlobFileBoxColumn
     ''' is Nothing, RowNum is negative or the list is empty.
     ''' </summary>
     Protected Function GetColumnValue2AtRow(ByVal cm As CurrencyManager, ByVal RowNum As Integer) As Object
-        Dim ReturnObj As Object
         If Me._ValueMember = "" Then Exit Function
         Dim MyList As IList = cm.List
         If Not MyList Is Nothing AndAlso Not Me._ValueMember = "" AndAlso (RowNum >= 0 And 0 < MyList.Count) Then
@@ -36,7 +35,7 @@ Public Class DataGridBlobFileBoxColumn
 
             Return prop.GetValue(MyList(RowNum))
         Else
-            Return ReturnObj
+            Return Nothing
         End If
     End Function
 
@@ -60,13 +59,13 @@ Public Class DataGridBlobFileBoxColumn
         If Me.ReadOnly OrElse [ReadOnly] Then Return
 
         ' Fixed placeholder text while editing, whatever the cell's value is.
-        Me.BlobBox.Text = "(...)"
+        Me.BlobBox.Text = ImageText
         ' The ID comes from valmember, but the table name is looked up from MappingName.
-        ' SetBolbInfo receives the ID, table and field together.
-        Dim BolbID As Integer = mBase.GetInt(GetColumnValue2AtRow(Source, Rownum))
+        ' SetBlobInfo receives the ID, table and field together.
+        Dim BlobID As Integer = mBase.GetInt(GetColumnValue2AtRow(Source, Rownum))
         Dim fldname As String = Me.MappingName
         Dim tblName As String = mdlStructItem.GetStructItemTableName(fldname)
-        Me.BlobBox.SetBolbInfo(BolbID, tblName, fldname)
+        Me.BlobBox.SetBlobInfo(BlobID, tblName, fldname)
         Dim OldBounds As Rectangle = Bounds
 
 

@@ -30,9 +30,9 @@ Public Class DataGridValidateTextColumn
                 Case EditType.CheckBox
                     mValidateString = "01"
                 Case EditType.IntegerTextBox
-                    mValidateString = "-0123456789"
+                    mValidateString = IntValidateString
                 Case EditType.NumericTextBox
-                    mValidateString = "-0123456789."
+                    mValidateString = FloatValidateString
                 Case EditType.StringTextBox, EditType.MemoTextBox
                     mValidateString = ""
                 Case Else

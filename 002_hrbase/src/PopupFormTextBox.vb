@@ -222,7 +222,7 @@ Public Class PopupFormTextBox
             Return oldText
         End Get
         Set(ByVal Value As String)
-            txt.Text = "(...)"
+            txt.Text = ShowMemoText
             oldText = Value
         End Set
     End Property

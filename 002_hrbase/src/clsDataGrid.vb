@@ -431,7 +431,7 @@ Public Class DataGridImageBoxColumn
     Protected Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
         ' The cell shows a button-style caption; the record is identified by the value-member key,
         ' the table name and the mapping name passed below.
-        ImgBox.Text = "(...)"
+        ImgBox.Text = ImageText
         Dim IDItem As Integer = GetInt(GetColumnValue2AtRow(Source, Rownum))
         Dim mapnam As String = Me.MappingName
 

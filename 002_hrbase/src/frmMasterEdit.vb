@@ -211,7 +211,7 @@ Partial Public Class frmMasterEdit
             If ctrl.GetType Is GetType(ImageBox) Then
                 CType(ctrl, ImageBox).SetImageInfo(ID, tabview.Tag, tabview.Controls.Item(j).Tag)
             ElseIf ctrl.GetType Is GetType(BlobFileBox) Then
-                CType(ctrl, BlobFileBox).SetBolbInfo(ID, tabview.Tag, tabview.Controls.Item(j).Tag)
+                CType(ctrl, BlobFileBox).SetBlobInfo(ID, tabview.Tag, tabview.Controls.Item(j).Tag)
 
             End If
         Next

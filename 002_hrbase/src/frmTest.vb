@@ -17,7 +17,7 @@ Public Class frmTest
         Dim dv As DataView
         Me.PopupFormTextBox1.PopupFormClassName = "hr_base.frmFormula"
         Me.PopupFormTextBox1.ShowModelForm = False
-        BlobFileBox1.SetBolbInfo(TableType.tt_Self, "a01", "e0343")
+        BlobFileBox1.SetBlobInfo(TableType.tt_Self, "a01", "e0343")
         cBase.InitTreeViewBox(TreeViewBox1, 1, "code;name", "code;name")
         ImageBox1.SetImageInfo(TableType.tt_Self, "a01", "e0342")
         dv = cBase.GetDataView("structitem", True)

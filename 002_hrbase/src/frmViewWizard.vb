@@ -606,7 +606,7 @@ ErrHandler:
                         ' "T02.B,dbo.GETCODENAME(T02.B) as B_DISP,".
                         sql += fieldsname + ",dbo.GETCODENAME(" + fieldsname + ") as " + joincolname + "_DISP" + ","
                     ElseIf fieldtype >= EditType.ImageBox Then
-                        sql += AddInvertedComma("(...)") + " as " + joincolname + ","
+                        sql += AddInvertedComma(ImageText) + " as " + joincolname + ","
                     Else
                         sql += fieldsname + ","
                     End If
@@ -639,7 +639,7 @@ ErrHandler:
                             If fieldtype = EditType.TreeViewBox Then
                                 sql += fieldsname + ",dbo.GETCODENAME(" + fieldsname + ") as " + joincolname + "_DISP" + ","
                             ElseIf fieldtype >= EditType.ImageBox Then
-                                sql += AddInvertedComma("(...)") + " as " + joincolname + ","
+                                sql += AddInvertedComma(ImageText) + " as " + joincolname + ","
 
                             Else
                                 sql += fieldsname + ","

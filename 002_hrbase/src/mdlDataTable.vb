@@ -68,8 +68,8 @@ Friend Module mdlDataTable
     End Function
 
     ''' <summary>
-    ''' Sets defaults, nullability and uniqueness for each column from field metadata. id gets
-    ''' nothing, and pid gets nothing (see the existing comment).
+    ''' Sets defaults, nullability and uniqueness for each column from field metadata. id and pid
+    ''' get nothing.
     ''' </summary>
     Public Sub SetColumnsProperty(ByRef dt As DataTable)
         On Error Resume Next

@@ -54,9 +54,9 @@ Public Class myTextBox
                 Case mdlConst.EditType.CheckBox
                     mValidateString = "01"
                 Case mdlConst.EditType.IntegerTextBox
-                    mValidateString = "-0123456789"
+                    mValidateString = IntValidateString
                 Case mdlConst.EditType.NumericTextBox
-                    mValidateString = "-0123456789."
+                    mValidateString = FloatValidateString
                 Case mdlConst.EditType.StringTextBox, mdlConst.EditType.MemoTextBox
                     mValidateString = ""
             End Select
