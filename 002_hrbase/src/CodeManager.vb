@@ -31,7 +31,7 @@ Public Class CodeManager
     End Function
 
     Private Function GetCodeItemDataAdapter() As SqlDataAdapter
-        Return GetDataAdpterByTableName("codeitem")
+        Return GetDataAdapterByTableName("codeitem")
     End Function
 
     Public ReadOnly Property DataSet() As DataSet

@@ -116,7 +116,7 @@ Public Class DataGridTreeViewBoxColumn    ' rapper.........غلف رقاىق
     ' the DataGrid calls this to abort edit
     Protected Overrides Sub Abort(ByVal RowNum As Integer)
         RollBack()
-        HideTVBoxBox()
+        HideTVBox()
         EndEdit()
     End Sub
 
@@ -124,7 +124,7 @@ Public Class DataGridTreeViewBoxColumn    ' rapper.........غلف رقاىق
     ' the DataGrid calls this to commit edit
     Protected Overrides Function Commit(ByVal DataSource As CurrencyManager, ByVal RowNum As Integer) As Boolean
         ' Hide the TextBox
-        HideTVBoxBox()
+        HideTVBox()
         ' Don't do anything if edit wasn't initiated by this column
         If Not InEdit Then
             ' True would also be OK.
@@ -328,7 +328,7 @@ Public Class DataGridTreeViewBoxColumn    ' rapper.........غلف رقاىق
     End Sub
 
     ' hides the TextBoxBox and gives the focus to the DataGrid
-    Private Sub HideTVBoxBox()
+    Private Sub HideTVBox()
         ' Focus goes back to the grid before the picker is hidden, so keyboard focus is not
         ' left on an invisible control.
         If TVBox.Focused Then

@@ -49,7 +49,7 @@ Partial Class DataListView
         '
         'mDtPicker
         '
-        Me.mDtPicker.DefValue = hr_base.myDateTimePicker.DefautValue.Today
+        Me.mDtPicker.DefValue = hr_base.myDateTimePicker.DefaultValue.Today
         Me.mDtPicker.Location = New System.Drawing.Point(17, 17)
         Me.mDtPicker.Name = "mDtPicker"
         Me.mDtPicker.TabIndex = 1

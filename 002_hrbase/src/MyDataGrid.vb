@@ -14,7 +14,7 @@ Public Class MyDataGrid
     Private currentMouseRow As Integer
     Private movingMouseDown As Boolean
     Private oldY As Integer
-    Private Draging As Boolean
+    Private Dragging As Boolean
 
     Dim mCanMoveRow As Boolean
     Dim mnuPop As ContextMenu
@@ -63,17 +63,17 @@ Public Class MyDataGrid
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         ' Drops only if the pointer actually reached another row. Otherwise the base handles it as
         ' a normal click.
-        If CanMoveRow AndAlso movingMouseDown AndAlso Draging Then
+        If CanMoveRow AndAlso movingMouseDown AndAlso Dragging Then
             EraseLine(oldY)
             MoveRowFromTo(mouseDownRow, currentMouseRow)
         Else
             MyBase.OnMouseUp(e)
         End If
-        Draging = False
+        Dragging = False
     End Sub
 
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
-        If CanMoveRow AndAlso Draging Then
+        If CanMoveRow AndAlso Dragging Then
 
             Dim myHitTestInfo As HitTestInfo = Me.HitTest(e.X, e.Y)
             ' Redraws only when the row under the pointer changes. Outside the rows Row is -1,
@@ -104,7 +104,7 @@ Public Class MyDataGrid
                 Me.mouseDownRow = myHitTestInfo.Row
                 Me.currentMouseRow = myHitTestInfo.Row
                 movingMouseDown = False
-                Draging = True
+                Dragging = True
             End If
 
         End If

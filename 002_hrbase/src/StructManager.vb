@@ -18,7 +18,7 @@ Public Class StructManager
     End Property
 
     Private Function GetStructItemDataAdapter() As SqlDataAdapter
-        Return GetDataAdpterByTableName("structitem")
+        Return GetDataAdapterByTableName("structitem")
     End Function
 
     Public ReadOnly Property GetDataView() As DataView

@@ -5,7 +5,7 @@ Public Class frmCalculationM
 
         '该调用是 Windows 窗体设计器所必需的。
         InitializeComponent()
-        da = mdlDataAdapter.GetDataAdpterByTableName("calculations")
+        da = mdlDataAdapter.GetDataAdapterByTableName("calculations")
         dt = New DataTable
         da.Fill(dt)
         dv = dt.DefaultView

@@ -38,7 +38,7 @@ Partial Class frmCodeCollect
     Friend WithEvents StatusBar1 As System.Windows.Forms.StatusBar
     Friend WithEvents record As System.Windows.Forms.StatusBarPanel
     Friend WithEvents StatusBarPanel1 As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents mnuDicard As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDiscard As System.Windows.Forms.MenuItem
     Friend WithEvents lblname As System.Windows.Forms.Label
     Friend WithEvents lblcode As System.Windows.Forms.Label
     Friend WithEvents lblistree As System.Windows.Forms.Label
@@ -65,7 +65,7 @@ Partial Class frmCodeCollect
         Me.mnuP = New System.Windows.Forms.ContextMenu
         Me.mnuNewField = New System.Windows.Forms.MenuItem
         Me.mnuDelete = New System.Windows.Forms.MenuItem
-        Me.mnuDicard = New System.Windows.Forms.MenuItem
+        Me.mnuDiscard = New System.Windows.Forms.MenuItem
         Me.mnuDiscardAll = New System.Windows.Forms.MenuItem
         Me.mnuRefresh = New System.Windows.Forms.MenuItem
         Me.mnuAdvance = New System.Windows.Forms.MenuItem
@@ -139,7 +139,7 @@ Partial Class frmCodeCollect
         '
         'mnuP
         '
-        Me.mnuP.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewField, Me.mnuDelete, Me.mnuDicard, Me.mnuDiscardAll, Me.mnuRefresh, Me.mnuAdvance})
+        Me.mnuP.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewField, Me.mnuDelete, Me.mnuDiscard, Me.mnuDiscardAll, Me.mnuRefresh, Me.mnuAdvance})
         '
         'mnuNewField
         '
@@ -151,10 +151,10 @@ Partial Class frmCodeCollect
         Me.mnuDelete.Index = 1
         Me.mnuDelete.Text = "删除"
         '
-        'mnuDicard
+        'mnuDiscard
         '
-        Me.mnuDicard.Index = 2
-        Me.mnuDicard.Text = "取消更改"
+        Me.mnuDiscard.Index = 2
+        Me.mnuDiscard.Text = "取消更改"
         '
         'mnuDiscardAll
         '

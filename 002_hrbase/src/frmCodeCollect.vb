@@ -211,7 +211,7 @@ Public Class frmCodeCollect
             mnuAdvance.Visible = tv.SelectedNode.Parent Is Nothing
             ' New nodes, not yet saved, are offered neither New Field nor Discard.
             mnuNewField.Visible = tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
-            mnuDicard.Visible = tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
+            mnuDiscard.Visible = tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
             mnuP.Show(tv, New Point(e.X, e.Y))
         End If
 
@@ -363,7 +363,7 @@ Public Class frmCodeCollect
         tv.UpdateTreeView()
     End Sub
 
-    Private Sub mnuDicard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDicard.Click
+    Private Sub mnuDiscard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDiscard.Click
         ' This cancels only the current row's pending edit.
         cm.CancelCurrentEdit()
     End Sub

@@ -7,7 +7,7 @@ Partial Public Class frmCodeManager
     Friend WithEvents StatusBarPanel1 As System.Windows.Forms.StatusBarPanel
     Friend WithEvents tv As hr_base.dbTreeView_V2
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
-    Friend WithEvents mnuDicard As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDiscard As System.Windows.Forms.MenuItem
     Friend WithEvents record As System.Windows.Forms.StatusBarPanel
     Friend WithEvents lvCManager As hr_base.DataListView
     Friend WithEvents mnuNew As System.Windows.Forms.MenuItem
@@ -44,7 +44,7 @@ Partial Public Class frmCodeManager
         Me.mnuP = New System.Windows.Forms.ContextMenu
         Me.mnuNew = New System.Windows.Forms.MenuItem
         Me.mnuDelete = New System.Windows.Forms.MenuItem
-        Me.mnuDicard = New System.Windows.Forms.MenuItem
+        Me.mnuDiscard = New System.Windows.Forms.MenuItem
         Me.mnuDiscardAll = New System.Windows.Forms.MenuItem
         Me.mnuRefresh = New System.Windows.Forms.MenuItem
         Me.StatusBar1 = New System.Windows.Forms.StatusBar
@@ -129,7 +129,7 @@ Partial Public Class frmCodeManager
         '
         'mnuP
         '
-        Me.mnuP.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNew, Me.mnuDelete, Me.mnuDicard, Me.mnuDiscardAll, Me.mnuRefresh})
+        Me.mnuP.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNew, Me.mnuDelete, Me.mnuDiscard, Me.mnuDiscardAll, Me.mnuRefresh})
         '
         'mnuNew
         '
@@ -141,10 +141,10 @@ Partial Public Class frmCodeManager
         Me.mnuDelete.Index = 1
         Me.mnuDelete.Text = "删除"
         '
-        'mnuDicard
+        'mnuDiscard
         '
-        Me.mnuDicard.Index = 2
-        Me.mnuDicard.Text = "取消更改"
+        Me.mnuDiscard.Index = 2
+        Me.mnuDiscard.Text = "取消更改"
         '
         'mnuDiscardAll
         '

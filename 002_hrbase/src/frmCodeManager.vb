@@ -53,7 +53,7 @@ Partial Public Class frmCodeManager
             tv.SelectedNode = tv.GetNodeAt(New Point(e.X, e.Y))
             If tv.SelectedNode Is Nothing Then Exit Sub
             mnuDelete.Visible = Not tv.SelectedNode.Parent Is Nothing
-            mnuDicard.Visible = Not tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
+            mnuDiscard.Visible = Not tv.SelectedNode.Parent Is Nothing And tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
             mnuNew.Visible = tv.SelectedNode.ImageIndex <> NodeImageIndex.NewNode
             mnuP.Show(tv, New Point(e.X, e.Y))
         End If
@@ -125,7 +125,7 @@ Partial Public Class frmCodeManager
         End If
     End Sub
 
-    Private Sub mnuDicard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDicard.Click
+    Private Sub mnuDiscard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDiscard.Click
         tv.currDataRow.RejectChanges()
     End Sub
 

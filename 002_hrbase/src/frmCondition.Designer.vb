@@ -293,7 +293,7 @@ Partial Public Class frmCondition
         '
         Me.dtEnd.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.dtEnd.DefValue = hr_base.myDateTimePicker.DefautValue.Empty
+        Me.dtEnd.DefValue = hr_base.myDateTimePicker.DefaultValue.Empty
         Me.dtEnd.Location = New System.Drawing.Point(184, 40)
         Me.dtEnd.Name = "dtEnd"
         Me.dtEnd.Size = New System.Drawing.Size(152, 21)
@@ -304,7 +304,7 @@ Partial Public Class frmCondition
         '
         Me.dtStart.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.dtStart.DefValue = hr_base.myDateTimePicker.DefautValue.Empty
+        Me.dtStart.DefValue = hr_base.myDateTimePicker.DefaultValue.Empty
         Me.dtStart.Location = New System.Drawing.Point(56, 32)
         Me.dtStart.Name = "dtStart"
         Me.dtStart.Size = New System.Drawing.Size(160, 21)

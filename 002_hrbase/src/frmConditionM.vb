@@ -17,7 +17,7 @@ Partial Public Class frmConditionM
         InitializeComponent()
 
         '在 InitializeComponent() 调用之后添加任何初始化
-        da = mdlDataAdapter.GetDataAdpterByTableName("conditions")
+        da = mdlDataAdapter.GetDataAdapterByTableName("conditions")
         dt = New DataTable
         da.Fill(dt)
         dv = dt.DefaultView

@@ -153,7 +153,7 @@ Public Class frmMasterUI
                         ' miss.
                         da(i) = GetCachedDataAdapter(ViewName, tbl)
                         If da(i) Is Nothing Then
-                            da(i) = GetDataAdpterByDataView(tbl, dvSqls, dvFields)
+                            da(i) = GetDataAdapterByDataView(tbl, dvSqls, dvFields)
                             CacheDataAdapter(ViewName, tbl, da(i))
                         End If
                         '2007年12月27日发现的一个异常，当第一个数据库中的表名不是字典表，而是一个被复制到公有库，此处生成的字典表数据适配器将选择到公用库中的设置。
@@ -170,7 +170,7 @@ Public Class frmMasterUI
                     tbl = "table"
                     da(0) = GetCachedDataAdapter(ViewName, tbl)
                     If da(0) Is Nothing Then
-                        da(0) = GetDataAdpterBySql(dvSqls(0)("sql"))
+                        da(0) = GetDataAdapterBySql(dvSqls(0)("sql"))
                         CacheDataAdapter(ViewName, tbl, da(0))
                     End If
                     ts = GenerateTableStyle(dvFields)

@@ -98,7 +98,7 @@ Partial Public Class frmOptions
             If .TabPages(.SelectedIndex).Tag <> "load" Then
                 Select Case .SelectedIndex
                     Case 0
-                        daViewM = mdlDataAdapter.GetDataAdpterByTableName("views")
+                        daViewM = mdlDataAdapter.GetDataAdapterByTableName("views")
                         dtViewManager = New DataTable
                         daViewM.Fill(dtViewManager)
                         ' Duplicate view names are rejected in the grid before saving. This line
@@ -120,7 +120,7 @@ Partial Public Class frmOptions
                         ' The procedure runs before Fill, so the grid reads formulas as the
                         ' procedure leaves them.
                         UpdateUdFunction()
-                        daFunction = mdlDataAdapter.GetDataAdpterByTableName("formulas")
+                        daFunction = mdlDataAdapter.GetDataAdapterByTableName("formulas")
                         dtFunctionManager = New DataTable
                         daFunction.Fill(dtFunctionManager)
                         dtFunctionManager.TableName = "formulas"

@@ -31,7 +31,7 @@
     Friend WithEvents mnuPop As System.Windows.Forms.ContextMenu
     Friend WithEvents mnuNewItem As System.Windows.Forms.MenuItem
     Friend WithEvents mnuDelete As System.Windows.Forms.MenuItem
-    Friend WithEvents mnuDicard As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDiscard As System.Windows.Forms.MenuItem
     Friend WithEvents mnuDiscardAll As System.Windows.Forms.MenuItem
     Friend WithEvents mnuRefresh As System.Windows.Forms.MenuItem
     Friend WithEvents mnuNewColl As System.Windows.Forms.MenuItem
@@ -50,7 +50,7 @@
         Me.mnuNewColl = New System.Windows.Forms.MenuItem
         Me.mnuNewItem = New System.Windows.Forms.MenuItem
         Me.mnuDelete = New System.Windows.Forms.MenuItem
-        Me.mnuDicard = New System.Windows.Forms.MenuItem
+        Me.mnuDiscard = New System.Windows.Forms.MenuItem
         Me.mnuDiscardAll = New System.Windows.Forms.MenuItem
         Me.mnuRefresh = New System.Windows.Forms.MenuItem
         Me.mnuAdvance = New System.Windows.Forms.MenuItem
@@ -139,7 +139,7 @@
         '
         'mnuPop
         '
-        Me.mnuPop.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewColl, Me.mnuNewItem, Me.mnuDelete, Me.mnuDicard, Me.mnuDiscardAll, Me.mnuRefresh, Me.mnuAdvance})
+        Me.mnuPop.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewColl, Me.mnuNewItem, Me.mnuDelete, Me.mnuDiscard, Me.mnuDiscardAll, Me.mnuRefresh, Me.mnuAdvance})
         Me.mnuPop.RightToLeft = System.Windows.Forms.RightToLeft.No
         '
         'mnuNewColl
@@ -157,10 +157,10 @@
         Me.mnuDelete.Index = 2
         Me.mnuDelete.Text = "删除"
         '
-        'mnuDicard
+        'mnuDiscard
         '
-        Me.mnuDicard.Index = 3
-        Me.mnuDicard.Text = "取消更改"
+        Me.mnuDiscard.Index = 3
+        Me.mnuDiscard.Text = "取消更改"
         '
         'mnuDiscardAll
         '

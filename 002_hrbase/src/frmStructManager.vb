@@ -167,7 +167,7 @@ Public Class frmStructManager
     End Sub
 
     '放弃更改
-    Private Sub mnuDicard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDicard.Click
+    Private Sub mnuDiscard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDiscard.Click
         With tv
             .currDataRow.RejectChanges()
         End With
@@ -206,7 +206,7 @@ Public Class frmStructManager
         If e.Button = MouseButtons.Right Then
             tv.SelectedNode = tv.GetNodeAt(New Point(e.X, e.Y))
             If tv.SelectedNode Is Nothing Then Return
-            mnuDicard.Visible = Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)
+            mnuDiscard.Visible = Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode)
             mnuNewColl.Visible = OldPID = StructUnitType_PID And (Not (tv.SelectedNode.ImageIndex = NodeImageIndex.NewNode))
             ' Setting SelectedNode above raises AfterSelect first, so OldPID already matches the
             ' clicked node's depth when these checks run. New fields are offered only while the

@@ -197,7 +197,7 @@ Partial Class frmTest
         '
         'DateTimePicker1
         '
-        Me.DateTimePicker1.DefValue = myDateTimePicker.DefautValue.Empty
+        Me.DateTimePicker1.DefValue = myDateTimePicker.DefaultValue.Empty
         Me.DateTimePicker1.Location = New System.Drawing.Point(88, 62)
         Me.DateTimePicker1.Name = "DateTimePicker1"
         Me.DateTimePicker1.Size = New System.Drawing.Size(208, 21)

@@ -99,7 +99,7 @@ Public Class frmTest
     End Sub
 
     Private Sub btnRandomName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRandomName.Click
-        生成测试数据.genarate_a0101()
+        生成测试数据.generate_a0101()
     End Sub
 
     Private Sub btnNewSubRecord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNewSubRecord.Click

@@ -101,7 +101,7 @@ Friend Module mdlDataAdapter
         cmd.CommandType = CommandType.Text
     End Sub
 
-    Public Function GetDataAdpterBySql(ByVal sql As String) As SqlDataAdapter
+    Public Function GetDataAdapterBySql(ByVal sql As String) As SqlDataAdapter
         Dim da As New SqlDataAdapter
         Dim cn As New SqlConnection(ConnectionString)
         da.SelectCommand = New SqlCommand(sql, cn)
@@ -114,7 +114,7 @@ Friend Module mdlDataAdapter
     ''' SQL texts come from the dvSql rows named by GetProcedureName. All four commands share one
     ''' connection, which the adapter opens and closes itself when it is closed.
     ''' </summary>
-    Public Function GetDataAdpterByDataView(ByVal tblname As String, ByVal dvSql As DataView, ByVal dvFields As DataView) As SqlDataAdapter
+    Public Function GetDataAdapterByDataView(ByVal tblname As String, ByVal dvSql As DataView, ByVal dvFields As DataView) As SqlDataAdapter
         Dim da As New SqlDataAdapter
         Dim cn As New SqlConnection(ConnectionString)
         da.SelectCommand = New SqlCommand(GetSql(dvSql, GetProcedureName(tblname, "selectall")), cn)
@@ -141,20 +141,20 @@ Friend Module mdlDataAdapter
         dv.RowFilter = "name='" & procName & "'"
         Return CType(dv(0)("sql"), String)
     End Function
-    Public Function GetDataAdpterByTableName(ByVal tblName As String) As SqlDataAdapter
+    Public Function GetDataAdapterByTableName(ByVal tblName As String) As SqlDataAdapter
         Dim procSel, procUpdate, procInsert, procDel As String
         procSel = GetProcedureName(tblName, "selectall")
         procUpdate = GetProcedureName(tblName, "update")
         procInsert = GetProcedureName(tblName, "insert")
         procDel = GetProcedureName(tblName, "delete")
-        Return GetDataAdpterByTableName(tblName, procSel, procUpdate, procDel, procInsert)
+        Return GetDataAdapterByTableName(tblName, procSel, procUpdate, procDel, procInsert)
     End Function
     ''' <summary>
     ''' Stored-procedure variant. An empty procedure name falls back to the zg_ naming rule.
     ''' Parameter lists are read from the database at construction, with one query for each of
     ''' insert, update and delete.
     ''' </summary>
-    Public Function GetDataAdpterByTableName(ByVal tblName As String, ByVal procSelect As String, _
+    Public Function GetDataAdapterByTableName(ByVal tblName As String, ByVal procSelect As String, _
                             Optional ByVal procUpdate As String = "", _
                             Optional ByVal procDelete As String = "", _
                             Optional ByVal procInsert As String = "") As SqlDataAdapter

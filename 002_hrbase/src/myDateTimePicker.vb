@@ -11,24 +11,24 @@ Public Class myDateTimePicker
 
     Private txt As TextBox
 
-    Enum DefautValue As Integer
+    Enum DefaultValue As Integer
         Empty
         Today
     End Enum
 
     'default value
-    Private mDefValue As DefautValue = myDateTimePicker.DefautValue.Empty
-    Public Property DefValue() As DefautValue
+    Private mDefValue As DefaultValue = myDateTimePicker.DefaultValue.Empty
+    Public Property DefValue() As DefaultValue
         Get
             Return mDefValue
         End Get
-        Set(ByVal value As DefautValue)
+        Set(ByVal value As DefaultValue)
             mDefValue = value
         End Set
     End Property
 
 
-    Public Sub New(ByVal defval As DefautValue)
+    Public Sub New(ByVal defval As DefaultValue)
         MyBase.New()
         txt = New TextBox
         Me.Controls.Add(txt)
@@ -39,7 +39,7 @@ Public Class myDateTimePicker
         txt.Bounds = New Rectangle(0, 0, Me.Width - 20, Me.Height)
         txt.Show()
         DefValue = defval
-        If defval = DefautValue.Empty Then
+        If defval = DefaultValue.Empty Then
             txt.Text = ""
         Else '.Today
             txt.Text = mBase.Date2String(Date.Today())
@@ -79,9 +79,9 @@ Public Class myDateTimePicker
                 ' Replaces the text written by ValueChanged with the string exactly as given.
                 txt.Text = Value
             Else
-                If DefValue = DefautValue.Empty Then
+                If DefValue = DefaultValue.Empty Then
                     txt.Text = ""
-                ElseIf DefValue = DefautValue.Today Then
+                ElseIf DefValue = DefaultValue.Today Then
                     Me.Value = Date.Today()
                     txt.Text = mBase.Date2String(Date.Today())
                 End If

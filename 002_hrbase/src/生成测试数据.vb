@@ -90,7 +90,7 @@ Module 生成测试数据
     End Sub
     '生成a0101字段的数据
 
-    Public Sub genarate_a0101()
+    Public Sub generate_a0101()
         '获取目标表的id
         Dim dst As DataTable = GetDataset("select id,a0101 from a01", CommandType.Text).Tables(0)
 

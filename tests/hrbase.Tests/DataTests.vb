@@ -2,7 +2,7 @@ Public Class DataTests
     ''' <summary>Saves the view as 视图管理 does and opens it through 视图's list.</summary>
     Friend Shared Function OpenView(ByVal xml As String) As frmMasterUI
         Dim name As String = "data" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim da As SqlClient.SqlDataAdapter = mdlDataAdapter.GetDataAdpterByTableName("views")
+        Dim da As SqlClient.SqlDataAdapter = mdlDataAdapter.GetDataAdapterByTableName("views")
         Dim dt As New DataTable
         da.Fill(dt)
         Dim r As DataRow = dt.NewRow

@@ -18,7 +18,7 @@ Public Class OptionsTests
         Assert.Equal(1, CInt(Scalar("select count(*) from formulas where collect=@p0 and fname=@p1", "自定义函数", "TWICE")))
 
         ' formula rows are edited and saved through their adapter, as 函数管理 saves them
-        Dim da = mdlDataAdapter.GetDataAdpterByTableName("formulas")
+        Dim da = mdlDataAdapter.GetDataAdapterByTableName("formulas")
         Dim dt As New DataTable
         da.Fill(dt)
         dt.Select("fname='abs'")(0)("fmemo") = "absolute value"

@@ -28,7 +28,7 @@ Public Class TestFormTests
         ' a data table gets its procedures too
         Assert.Contains("@A0105" & vbTab & "numeric(18,2)", ProcText("zg_A01_insert"))
 
-        Dim da As SqlDataAdapter = mdlDataAdapter.GetDataAdpterByTableName("calculations")
+        Dim da As SqlDataAdapter = mdlDataAdapter.GetDataAdapterByTableName("calculations")
         Dim dt As New DataTable("calculations")
         da.Fill(dt)
         Dim r As DataRow = dt.NewRow
@@ -110,7 +110,7 @@ Public Class TestFormTests
         generaterandvalue("A01.A0103", EditType.myDTPicker)
         generaterandvalue("A01.A0106", EditType.IntegerTextBox)
         generaterandvalue("A01.A0109", EditType.MemoTextBox)
-        genarate_a0101()
+        generate_a0101()
         For Each r As DataRow In cBase.GetDataset("select * from A01 where id > " & before).Tables(0).Rows
             Assert.Equal(1155, CInt(Scalar("select collectid from codeitem where id=@p0", r("A0104"))))
             Assert.Contains(CStr(r("A0102")), New String() {"男", "女"})

@@ -47,7 +47,7 @@ Public Class ViewTests
         Assert.Contains("insert into A02 (", CStr(statements.Select("name='zg_A02_insert'")(0)("sql")))
 
         ' saved through the views adapter, as 视图管理 saves it
-        Dim da As SqlDataAdapter = mdlDataAdapter.GetDataAdpterByTableName("views")
+        Dim da As SqlDataAdapter = mdlDataAdapter.GetDataAdapterByTableName("views")
         Dim dt As New DataTable
         da.Fill(dt)
         Dim r As DataRow = dt.NewRow
