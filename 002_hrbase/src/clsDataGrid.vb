@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports System.Data.SqlClient
-#Region " Images Control "
+#Region " Memo Column "
 ''' <summary>
 ''' Column that edits long text in place with a MemoTextbox laid over the cell and draws the text on
 ''' one line.
@@ -350,7 +350,7 @@ Public Class DataGridMemoBoxColumn
     End Sub
 
 End Class
-#End Region 'Images control
+#End Region 'Memo column
 ''' <summary>
 ''' Column whose editor is an ImageBox opened for the record's value-member key; the cell itself
 ''' only paints text.

@@ -299,9 +299,9 @@ err_:
         If txtField.Tag = "" Then
             Exit Sub
         End If
-        Dim str As String, str_ As String
-        str = Split(txtField.Tag, ".")(0)    '表名
-        str_ = Split(txtField.Tag, ".")(1)   '字段名（包括表名）
+        Dim strTable As String, strField As String
+        strTable = Split(txtField.Tag, ".")(0)    '表名
+        strField = Split(txtField.Tag, ".")(1)   '字段名（包括表名）
 
         '根据运算符和pnlField.tag值确定控件和具体内容
         Dim strName As String = cbOperand.SelectedValue.ToString.Trim
@@ -317,16 +317,16 @@ err_:
                         txtVal1.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
                     Case EditType.myComboBox  '文本
-                        If str = "codeitem" Then    '字段类型为代码型
-                            cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, str_), vbCrLf)
+                        If strTable = "codeitem" Then    '字段类型为代码型
+                            cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, strField), vbCrLf)
                         Else
-                            cbVal.AddListItem(CStr(GetStructItemData(str_, "data")), vbCrLf)
+                            cbVal.AddListItem(CStr(GetStructItemData(strField, "data")), vbCrLf)
                         End If
                         Ctrl = cbVal
                     Case EditType.myDTPicker
                         Ctrl = dtStart
                     Case EditType.TreeViewBox
-                        InitTreeViewBox(tvbVal, CInt(GetStructItemData(str_, "collectid")), "code;name", "code;name")
+                        InitTreeViewBox(tvbVal, CInt(GetStructItemData(strField, "collectid")), "code;name", "code;name")
                         Ctrl = tvbVal
                 End Select
             Case ">", ">=", "<", "<="
@@ -335,16 +335,16 @@ err_:
                         txtVal1.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
                     Case EditType.myComboBox '文本
-                        If str = "codeitem" Then    '字段类型为代码型
-                            cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, str_), vbCrLf)
+                        If strTable = "codeitem" Then    '字段类型为代码型
+                            cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, strField), vbCrLf)
                         Else
-                            cbVal.AddListItem(CStr(GetStructItemData(str_, "data")), vbCrLf)
+                            cbVal.AddListItem(CStr(GetStructItemData(strField, "data")), vbCrLf)
                         End If
                         Ctrl = cbVal
                     Case EditType.myDTPicker
                         Ctrl = dtStart
                     Case EditType.TreeViewBox
-                        InitTreeViewBox(tvbVal, CInt(GetStructItemData(str_, "collectid")), "code;name", "code;name")
+                        InitTreeViewBox(tvbVal, CInt(GetStructItemData(strField, "collectid")), "code;name", "code;name")
                         Ctrl = tvbVal
                 End Select
             Case "LIKE"
@@ -353,10 +353,10 @@ err_:
                         txtVal1.DType = CInt(pnlField.Tag)
                         Ctrl = txtVal1
                     Case EditType.myComboBox '文本
-                        If str = "codeitem" Then    '字段类型为代码型
-                            cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, str_), vbCrLf)
+                        If strTable = "codeitem" Then    '字段类型为代码型
+                            cbVal.AddListItem(GetCodeItemListData((CType(tvStructItem.SelectedNode.Parent, myTreeNode)).Value, strField), vbCrLf)
                         Else
-                            cbVal.AddListItem(CStr(GetStructItemData(str_, "data")), vbCrLf)
+                            cbVal.AddListItem(CStr(GetStructItemData(strField, "data")), vbCrLf)
                         End If
                         Ctrl = cbVal
                 End Select
@@ -365,7 +365,7 @@ err_:
                     Case EditType.StringTextBox To EditType.NumericTextBox
                         Ctrl = txtVal1
                     Case EditType.TreeViewBox  '代码
-                        InitTreeViewBox(tvbVal, CInt(GetStructItemData(str_, "collectid")), "code;name", "code;name")
+                        InitTreeViewBox(tvbVal, CInt(GetStructItemData(strField, "collectid")), "code;name", "code;name")
                         Ctrl = tvbVal
                 End Select
             Case "BETWEEN"
